@@ -1,0 +1,703 @@
+Partial Class frmMain
+	Inherits System.Windows.Forms.Form
+#Region "Windows Form Designer generated code "
+	
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponentPart3()
+		ToolTip1.SetToolTip(optDupReceivablesWarn, "Warning Messages - Order IS IMPOTERED")
+		optDupReceivablesWarn.UseVisualStyleBackColor = False
+		optDupReceivablesInfo.BackColor = System.Drawing.SystemColors.Control
+		optDupReceivablesInfo.Cursor = System.Windows.Forms.Cursors.Default
+		optDupReceivablesInfo.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		optDupReceivablesInfo.ForeColor = System.Drawing.SystemColors.ControlText
+		optDupReceivablesInfo.Location = New System.Drawing.Point(8, 64)
+		optDupReceivablesInfo.Name = "optDupReceivablesInfo"
+		optDupReceivablesInfo.RightToLeft = System.Windows.Forms.RightToLeft.No
+		optDupReceivablesInfo.Size = New System.Drawing.Size(49, 17)
+		optDupReceivablesInfo.TabIndex = 140
+		optDupReceivablesInfo.TabStop = True
+		optDupReceivablesInfo.Tag = "optDupReceivablesInfo"
+		optDupReceivablesInfo.Text = "Info"
+		ToolTip1.SetToolTip(optDupReceivablesInfo, "Info Message - Order IS IMPOTERED")
+		optDupReceivablesInfo.UseVisualStyleBackColor = False
+		chkRPDontDoCredits.BackColor = System.Drawing.SystemColors.Control
+		chkRPDontDoCredits.Cursor = System.Windows.Forms.Cursors.Default
+		chkRPDontDoCredits.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkRPDontDoCredits.ForeColor = System.Drawing.SystemColors.ControlText
+		chkRPDontDoCredits.Location = New System.Drawing.Point(152, 287)
+		chkRPDontDoCredits.Name = "chkRPDontDoCredits"
+		chkRPDontDoCredits.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkRPDontDoCredits.Size = New System.Drawing.Size(137, 17)
+		chkRPDontDoCredits.TabIndex = 218
+		chkRPDontDoCredits.Tag = "chkRPDontDoCredits"
+		chkRPDontDoCredits.Text = "Don't do Credit"
+		ToolTip1.SetToolTip(chkRPDontDoCredits,"(For Testing Only)")
+		chkRPDontDoCredits.UseVisualStyleBackColor = False
+		chkRPDontCMApply.AutoSize = True
+		chkRPDontCMApply.BackColor = System.Drawing.SystemColors.Control
+		chkRPDontCMApply.Cursor = System.Windows.Forms.Cursors.Default
+		chkRPDontCMApply.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkRPDontCMApply.ForeColor = System.Drawing.SystemColors.ControlText
+		chkRPDontCMApply.Location = New System.Drawing.Point(13, 286)
+		chkRPDontCMApply.Name = "chkRPDontCMApply"
+		chkRPDontCMApply.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkRPDontCMApply.Size = New System.Drawing.Size(98, 18)
+		chkRPDontCMApply.TabIndex = 217
+		chkRPDontCMApply.Tag = "chkRPDontCMApply"
+		chkRPDontCMApply.Text = "Don't CM Apply"
+		ToolTip1.SetToolTip(chkRPDontCMApply,"(For Testing Only)")
+		chkRPDontCMApply.UseVisualStyleBackColor = False
+		chkRPDoPartialPayments.AutoSize = True
+		chkRPDoPartialPayments.BackColor = System.Drawing.SystemColors.Control
+		chkRPDoPartialPayments.Cursor = System.Windows.Forms.Cursors.Default
+		chkRPDoPartialPayments.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkRPDoPartialPayments.ForeColor = System.Drawing.SystemColors.ControlText
+		chkRPDoPartialPayments.Location = New System.Drawing.Point(13, 201)
+		chkRPDoPartialPayments.Name = "chkRPDoPartialPayments"
+		chkRPDoPartialPayments.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkRPDoPartialPayments.Size = New System.Drawing.Size(121, 18)
+		chkRPDoPartialPayments.TabIndex = 195
+		chkRPDoPartialPayments.Tag = "chkRPDoPartialPayments"
+		chkRPDoPartialPayments.Text = "Do Partial Payments"
+		ToolTip1.SetToolTip(chkRPDoPartialPayments,"(For Testing Only)")
+		chkRPDoPartialPayments.UseVisualStyleBackColor = False
+		chkRPMultiDoMatchingAmtsFirst.AutoSize = True
+		chkRPMultiDoMatchingAmtsFirst.BackColor = System.Drawing.SystemColors.Control
+		chkRPMultiDoMatchingAmtsFirst.Cursor = System.Windows.Forms.Cursors.Default
+		chkRPMultiDoMatchingAmtsFirst.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkRPMultiDoMatchingAmtsFirst.ForeColor = System.Drawing.SystemColors.ControlText
+		chkRPMultiDoMatchingAmtsFirst.Location = New System.Drawing.Point(106, 50)
+		chkRPMultiDoMatchingAmtsFirst.Name = "chkRPMultiDoMatchingAmtsFirst"
+		chkRPMultiDoMatchingAmtsFirst.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkRPMultiDoMatchingAmtsFirst.Size = New System.Drawing.Size(203, 18)
+		chkRPMultiDoMatchingAmtsFirst.TabIndex = 189
+		chkRPMultiDoMatchingAmtsFirst.Tag = "chkRPMultiDoMatchingAmtsFirst"
+		chkRPMultiDoMatchingAmtsFirst.Text = "Do ALL Matching Amts first else date"
+		ToolTip1.SetToolTip(chkRPMultiDoMatchingAmtsFirst,"When doing Amount Matching Do ALL equal amounts first  (Gold Edition or Better)")
+		chkRPMultiDoMatchingAmtsFirst.UseVisualStyleBackColor = False
+		chkRPMulti.AutoSize = True
+		chkRPMulti.BackColor = System.Drawing.SystemColors.Control
+		chkRPMulti.Cursor = System.Windows.Forms.Cursors.Default
+		chkRPMulti.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkRPMulti.ForeColor = System.Drawing.SystemColors.ControlText
+		chkRPMulti.Location = New System.Drawing.Point(13, 224)
+		chkRPMulti.Name = "chkRPMulti"
+		chkRPMulti.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkRPMulti.Size = New System.Drawing.Size(77, 18)
+		chkRPMulti.TabIndex = 188
+		chkRPMulti.Tag = "chkRPMulti"
+		chkRPMulti.Text = "Multi Apply"
+		ToolTip1.SetToolTip(chkRPMulti,"Apply to Multiple invoices by Amount (Gold Edition or Better)")
+		chkRPMulti.UseVisualStyleBackColor = False
+		txtRPDaysBack.AcceptsReturn = True
+		txtRPDaysBack.BackColor = System.Drawing.SystemColors.Window
+		txtRPDaysBack.Cursor = System.Windows.Forms.Cursors.IBeam
+		txtRPDaysBack.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		txtRPDaysBack.ForeColor = System.Drawing.SystemColors.WindowText
+		txtRPDaysBack.Location = New System.Drawing.Point(242, 115)
+		txtRPDaysBack.MaxLength = 0
+		txtRPDaysBack.Name = "txtRPDaysBack"
+		txtRPDaysBack.RightToLeft = System.Windows.Forms.RightToLeft.No
+		txtRPDaysBack.Size = New System.Drawing.Size(41, 20)
+		txtRPDaysBack.TabIndex = 186
+		txtRPDaysBack.Tag = "txtRPDaysBack"
+		ToolTip1.SetToolTip(txtRPDaysBack,"Limits the search back for perfomance (Silver Edition or Better)")
+		optRPApplyByAmt.AutoSize = True
+		optRPApplyByAmt.BackColor = System.Drawing.SystemColors.Control
+		optRPApplyByAmt.Cursor = System.Windows.Forms.Cursors.Default
+		optRPApplyByAmt.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		optRPApplyByAmt.ForeColor = System.Drawing.SystemColors.ControlText
+		optRPApplyByAmt.Location = New System.Drawing.Point(106, 34)
+		optRPApplyByAmt.Name = "optRPApplyByAmt"
+		optRPApplyByAmt.RightToLeft = System.Windows.Forms.RightToLeft.No
+		optRPApplyByAmt.Size = New System.Drawing.Size(77, 18)
+		optRPApplyByAmt.TabIndex = 183
+		optRPApplyByAmt.TabStop = True
+		optRPApplyByAmt.Tag = "optRPApplyByAmt"
+		optRPApplyByAmt.Text = "By Amount"
+		ToolTip1.SetToolTip(optRPApplyByAmt,"(Silver Edition or Better)")
+		optRPApplyByAmt.UseVisualStyleBackColor = False
+		_chkRPInvRefNoInMemo_0.AutoSize = True
+		_chkRPInvRefNoInMemo_0.BackColor = System.Drawing.SystemColors.Control
+		_chkRPInvRefNoInMemo_0.Checked = True
+		_chkRPInvRefNoInMemo_0.CheckState = System.Windows.Forms.CheckState.Checked
+		_chkRPInvRefNoInMemo_0.Cursor = System.Windows.Forms.Cursors.Default
+		_chkRPInvRefNoInMemo_0.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		_chkRPInvRefNoInMemo_0.ForeColor = System.Drawing.SystemColors.ControlText
+		_chkRPInvRefNoInMemo_0.Location = New System.Drawing.Point(13, 94)
+		_chkRPInvRefNoInMemo_0.Name = "_chkRPInvRefNoInMemo_0"
+		_chkRPInvRefNoInMemo_0.RightToLeft = System.Windows.Forms.RightToLeft.No
+		_chkRPInvRefNoInMemo_0.Size = New System.Drawing.Size(118, 18)
+		_chkRPInvRefNoInMemo_0.TabIndex = 182
+		_chkRPInvRefNoInMemo_0.Tag = "chkRPInvRefNoInMemo"
+		_chkRPInvRefNoInMemo_0.Text = "Inv Ref No In Memo"
+		ToolTip1.SetToolTip(_chkRPInvRefNoInMemo_0,"Invoice # (refnum) is in Memo field - Nothing checked = DocNum field")
+		_chkRPInvRefNoInMemo_0.UseVisualStyleBackColor = False
+		_chkRPInvRefNoInMemo_1.AutoSize = True
+		_chkRPInvRefNoInMemo_1.BackColor = System.Drawing.SystemColors.Control
+		_chkRPInvRefNoInMemo_1.Cursor = System.Windows.Forms.Cursors.Default
+		_chkRPInvRefNoInMemo_1.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		_chkRPInvRefNoInMemo_1.ForeColor = System.Drawing.SystemColors.ControlText
+		_chkRPInvRefNoInMemo_1.Location = New System.Drawing.Point(13, 110)
+		_chkRPInvRefNoInMemo_1.Name = "_chkRPInvRefNoInMemo_1"
+		_chkRPInvRefNoInMemo_1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		_chkRPInvRefNoInMemo_1.Size = New System.Drawing.Size(128, 18)
+		_chkRPInvRefNoInMemo_1.TabIndex = 181
+		_chkRPInvRefNoInMemo_1.Tag = "chkRPInvRefNoInMemo"
+		_chkRPInvRefNoInMemo_1.Text = "Inv Ref No In RefNum"
+		ToolTip1.SetToolTip(_chkRPInvRefNoInMemo_1,"Invoice # (refnum) is in Memo field  - Nothing checked = DocNum field")
+		_chkRPInvRefNoInMemo_1.UseVisualStyleBackColor = False
+		optRPApplyByTrans.AutoSize = True
+		optRPApplyByTrans.BackColor = System.Drawing.SystemColors.Control
+		optRPApplyByTrans.Cursor = System.Windows.Forms.Cursors.Default
+		optRPApplyByTrans.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		optRPApplyByTrans.ForeColor = System.Drawing.SystemColors.ControlText
+		optRPApplyByTrans.Location = New System.Drawing.Point(10, 35)
+		optRPApplyByTrans.Name = "optRPApplyByTrans"
+		optRPApplyByTrans.RightToLeft = System.Windows.Forms.RightToLeft.No
+		optRPApplyByTrans.Size = New System.Drawing.Size(79, 18)
+		optRPApplyByTrans.TabIndex = 74
+		optRPApplyByTrans.TabStop = True
+		optRPApplyByTrans.Tag = "optRPApplyByTrans"
+		optRPApplyByTrans.Text = "Trans Ref#"
+		ToolTip1.SetToolTip(optRPApplyByTrans,"Apply by Trans Ref Num. If missing by Amount")
+		optRPApplyByTrans.UseVisualStyleBackColor = False
+		optRPApplyAuto.BackColor = System.Drawing.SystemColors.Control
+		optRPApplyAuto.Checked = True
+		optRPApplyAuto.Cursor = System.Windows.Forms.Cursors.Default
+		optRPApplyAuto.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		optRPApplyAuto.ForeColor = System.Drawing.SystemColors.ControlText
+		optRPApplyAuto.Location = New System.Drawing.Point(10, 19)
+		optRPApplyAuto.Name = "optRPApplyAuto"
+		optRPApplyAuto.RightToLeft = System.Windows.Forms.RightToLeft.No
+		optRPApplyAuto.Size = New System.Drawing.Size(81, 17)
+		optRPApplyAuto.TabIndex = 73
+		optRPApplyAuto.TabStop = True
+		optRPApplyAuto.Tag = "optRPApplyAuto"
+		optRPApplyAuto.Text = "Auto"
+		ToolTip1.SetToolTip(optRPApplyAuto,"Auto Apply by Transaction")
+		optRPApplyAuto.UseVisualStyleBackColor = False
+		fraAddCustomers.BackColor = System.Drawing.SystemColors.Control
+		fraAddCustomers.Controls.Add(OptAddCustomersIfError)
+		fraAddCustomers.Controls.Add(optAddCustomersDont)
+		fraAddCustomers.Controls.Add(optAddEachCustomer)
+		fraAddCustomers.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		fraAddCustomers.ForeColor = System.Drawing.SystemColors.ControlText
+		fraAddCustomers.Location = New System.Drawing.Point(516, 125)
+		fraAddCustomers.Name = "fraAddCustomers"
+		fraAddCustomers.RightToLeft = System.Windows.Forms.RightToLeft.No
+		fraAddCustomers.Size = New System.Drawing.Size(177, 111)
+		fraAddCustomers.TabIndex = 67
+		fraAddCustomers.TabStop = False
+		fraAddCustomers.Text = "Add customers  from transactions"
+		ToolTip1.SetToolTip(fraAddCustomers,"Invoices can NOT be added without customers. Should we add them?")
+		OptAddCustomersIfError.BackColor = System.Drawing.SystemColors.Control
+		OptAddCustomersIfError.Checked = True
+		OptAddCustomersIfError.Cursor = System.Windows.Forms.Cursors.Default
+		OptAddCustomersIfError.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		OptAddCustomersIfError.ForeColor = System.Drawing.SystemColors.ControlText
+		OptAddCustomersIfError.Location = New System.Drawing.Point(6, 42)
+		OptAddCustomersIfError.Name = "OptAddCustomersIfError"
+		OptAddCustomersIfError.RightToLeft = System.Windows.Forms.RightToLeft.No
+		OptAddCustomersIfError.Size = New System.Drawing.Size(137, 17)
+		OptAddCustomersIfError.TabIndex = 70
+		OptAddCustomersIfError.TabStop = True
+		OptAddCustomersIfError.Tag = "OptAddCustomersIfError"
+		OptAddCustomersIfError.Text = "Add Customers if Error"
+		ToolTip1.SetToolTip(OptAddCustomersIfError,"Only add customers if there is an error adding the invoice i.e. not in QuickBooks")
+		OptAddCustomersIfError.UseVisualStyleBackColor = False
+		optAddCustomersDont.BackColor = System.Drawing.SystemColors.Control
+		optAddCustomersDont.Cursor = System.Windows.Forms.Cursors.Default
+		optAddCustomersDont.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		optAddCustomersDont.ForeColor = System.Drawing.SystemColors.ControlText
+		optAddCustomersDont.Location = New System.Drawing.Point(6, 58)
+		optAddCustomersDont.Name = "optAddCustomersDont"
+		optAddCustomersDont.RightToLeft = System.Windows.Forms.RightToLeft.No
+		optAddCustomersDont.Size = New System.Drawing.Size(137, 17)
+		optAddCustomersDont.TabIndex = 69
+		optAddCustomersDont.TabStop = True
+		optAddCustomersDont.Tag = "optAddCustomersDont"
+		optAddCustomersDont.Text = "Don't Add Customers"
+		ToolTip1.SetToolTip(optAddCustomersDont,"NO NO Don't add any customers - I need to know.")
+		optAddCustomersDont.UseVisualStyleBackColor = False
+		optAddEachCustomer.BackColor = System.Drawing.SystemColors.Control
+		optAddEachCustomer.Cursor = System.Windows.Forms.Cursors.Default
+		optAddEachCustomer.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		optAddEachCustomer.ForeColor = System.Drawing.SystemColors.ControlText
+		optAddEachCustomer.Location = New System.Drawing.Point(6, 85)
+		optAddEachCustomer.Name = "optAddEachCustomer"
+		optAddEachCustomer.RightToLeft = System.Windows.Forms.RightToLeft.No
+		optAddEachCustomer.Size = New System.Drawing.Size(137, 17)
+		optAddEachCustomer.TabIndex = 68
+		optAddEachCustomer.TabStop = True
+		optAddEachCustomer.Tag = "optAddEachCustomer"
+		optAddEachCustomer.Text = "Add Each Customers "
+		ToolTip1.SetToolTip(optAddEachCustomer,"Try adding each customer from each invoice - slows down the process.")
+		optAddEachCustomer.UseVisualStyleBackColor = False
+		optAddEachCustomer.Visible = False
+		chkRemoveComma.AutoSize = True
+		chkRemoveComma.BackColor = System.Drawing.SystemColors.Control
+		chkRemoveComma.Cursor = System.Windows.Forms.Cursors.Default
+		chkRemoveComma.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkRemoveComma.ForeColor = System.Drawing.SystemColors.ControlText
+		chkRemoveComma.Location = New System.Drawing.Point(262, 75)
+		chkRemoveComma.Name = "chkRemoveComma"
+		chkRemoveComma.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkRemoveComma.Size = New System.Drawing.Size(109, 18)
+		chkRemoveComma.TabIndex = 66
+		chkRemoveComma.Tag = "chkRemoveComma"
+		chkRemoveComma.Text = "Remove Commas"
+		ToolTip1.SetToolTip(chkRemoveComma,"for testing")
+		chkRemoveComma.UseVisualStyleBackColor = False
+		chkRemoveComma.Visible = False
+		chkUseOldTaxModule.AutoSize = True
+		chkUseOldTaxModule.BackColor = System.Drawing.SystemColors.Control
+		chkUseOldTaxModule.Cursor = System.Windows.Forms.Cursors.Default
+		chkUseOldTaxModule.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkUseOldTaxModule.ForeColor = System.Drawing.SystemColors.ControlText
+		chkUseOldTaxModule.Location = New System.Drawing.Point(62, 349)
+		chkUseOldTaxModule.Name = "chkUseOldTaxModule"
+		chkUseOldTaxModule.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkUseOldTaxModule.Size = New System.Drawing.Size(121, 18)
+		chkUseOldTaxModule.TabIndex = 63
+		chkUseOldTaxModule.Tag = "chkOldNewTaxModule"
+		chkUseOldTaxModule.Text = "Use Old Tax Module"
+		ToolTip1.SetToolTip(chkUseOldTaxModule,"(For Testing Only)")
+		chkUseOldTaxModule.UseVisualStyleBackColor = False
+		cboZeroTaxItem.BackColor = System.Drawing.SystemColors.Window
+		cboZeroTaxItem.Cursor = System.Windows.Forms.Cursors.Default
+		cboZeroTaxItem.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		cboZeroTaxItem.ForeColor = System.Drawing.SystemColors.WindowText
+		cboZeroTaxItem.Location = New System.Drawing.Point(6, 40)
+		cboZeroTaxItem.Name = "cboZeroTaxItem"
+		cboZeroTaxItem.RightToLeft = System.Windows.Forms.RightToLeft.No
+		cboZeroTaxItem.Size = New System.Drawing.Size(177, 22)
+		cboZeroTaxItem.TabIndex = 62
+		cboZeroTaxItem.Tag = "cboZeroTaxItem"
+		ToolTip1.SetToolTip(cboZeroTaxItem,"Use this for using of tax items or AUTOSTAX")
+		chkDontDoAddressFormatting.AutoSize = True
+		chkDontDoAddressFormatting.BackColor = System.Drawing.SystemColors.Control
+		chkDontDoAddressFormatting.Cursor = System.Windows.Forms.Cursors.Default
+		chkDontDoAddressFormatting.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkDontDoAddressFormatting.ForeColor = System.Drawing.SystemColors.ControlText
+		chkDontDoAddressFormatting.Location = New System.Drawing.Point(8, 91)
+		chkDontDoAddressFormatting.Name = "chkDontDoAddressFormatting"
+		chkDontDoAddressFormatting.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkDontDoAddressFormatting.Size = New System.Drawing.Size(163, 18)
+		chkDontDoAddressFormatting.TabIndex = 61
+		chkDontDoAddressFormatting.Tag = "chkDontDoAddressFormatting"
+		chkDontDoAddressFormatting.Text = "Don't Do Address Formatting"
+		ToolTip1.SetToolTip(chkDontDoAddressFormatting,"QuickBooks keeps address as Addr1.Addrx and City, State, Postal, Country.  The IIF file does not. The program will try to format the address unless this box is checked.")
+		chkDontDoAddressFormatting.UseVisualStyleBackColor = False
+		chkAddAndReplaceLists.AutoSize = True
+		chkAddAndReplaceLists.BackColor = System.Drawing.SystemColors.Control
+		chkAddAndReplaceLists.Checked = True
+		chkAddAndReplaceLists.CheckState = System.Windows.Forms.CheckState.Checked
+		chkAddAndReplaceLists.Cursor = System.Windows.Forms.Cursors.Default
+		chkAddAndReplaceLists.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkAddAndReplaceLists.ForeColor = System.Drawing.SystemColors.ControlText
+		chkAddAndReplaceLists.Location = New System.Drawing.Point(8, 344)
+		chkAddAndReplaceLists.Name = "chkAddAndReplaceLists"
+		chkAddAndReplaceLists.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkAddAndReplaceLists.Size = New System.Drawing.Size(160, 32)
+		chkAddAndReplaceLists.TabIndex = 60
+		chkAddAndReplaceLists.Tag = "chkAddAndReplaceLists"
+		chkAddAndReplaceLists.Text = "Replace list if already there " & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "(uncheck = do not replace)"
+		ToolTip1.SetToolTip(chkAddAndReplaceLists,"Add lists - do not replace ")
+		chkAddAndReplaceLists.UseVisualStyleBackColor = False
+		chkCheckOrderTotal.AutoSize = True
+		chkCheckOrderTotal.BackColor = System.Drawing.SystemColors.Control
+		chkCheckOrderTotal.Cursor = System.Windows.Forms.Cursors.Default
+		chkCheckOrderTotal.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkCheckOrderTotal.ForeColor = System.Drawing.SystemColors.ControlText
+		chkCheckOrderTotal.Location = New System.Drawing.Point(8, 155)
+		chkCheckOrderTotal.Name = "chkCheckOrderTotal"
+		chkCheckOrderTotal.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkCheckOrderTotal.Size = New System.Drawing.Size(112, 18)
+		chkCheckOrderTotal.TabIndex = 57
+		chkCheckOrderTotal.Tag = "chkCheckOrderTotal"
+		chkCheckOrderTotal.Text = "Check Order Total"
+		ToolTip1.SetToolTip(chkCheckOrderTotal,"The TRNS Amount total is compared to the QuickBooks Transaction amount and a WARNING is created if not equal (For Testing Only)")
+		chkCheckOrderTotal.UseVisualStyleBackColor = False
+		_lbl_24.AutoSize = True
+		_lbl_24.BackColor = System.Drawing.SystemColors.Control
+		_lbl_24.Cursor = System.Windows.Forms.Cursors.Default
+		_lbl_24.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		_lbl_24.ForeColor = System.Drawing.SystemColors.ControlText
+		_lbl_24.Location = New System.Drawing.Point(258, 163)
+		_lbl_24.Name = "_lbl_24"
+		_lbl_24.RightToLeft = System.Windows.Forms.RightToLeft.No
+		_lbl_24.Size = New System.Drawing.Size(118, 42)
+		_lbl_24.TabIndex = 251
+		_lbl_24.Text = "Use as an" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Account Number/Name" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & " separator"
+		ToolTip1.SetToolTip(_lbl_24,"Use a ~ as a space")
+		txtInventoryAdjAccnt.AcceptsReturn = True
+		txtInventoryAdjAccnt.BackColor = System.Drawing.SystemColors.Window
+		txtInventoryAdjAccnt.Cursor = System.Windows.Forms.Cursors.IBeam
+		txtInventoryAdjAccnt.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		txtInventoryAdjAccnt.ForeColor = System.Drawing.SystemColors.WindowText
+		txtInventoryAdjAccnt.Location = New System.Drawing.Point(264, 328)
+		txtInventoryAdjAccnt.MaxLength = 0
+		txtInventoryAdjAccnt.Name = "txtInventoryAdjAccnt"
+		txtInventoryAdjAccnt.RightToLeft = System.Windows.Forms.RightToLeft.No
+		txtInventoryAdjAccnt.Size = New System.Drawing.Size(177, 20)
+		txtInventoryAdjAccnt.TabIndex = 257
+		txtInventoryAdjAccnt.Tag = "txtInventoryAdjAccnt"
+		txtInventoryAdjAccnt.Text = "quameRioInventoryAdj"
+		ToolTip1.SetToolTip(txtInventoryAdjAccnt,"An Inventory Adjustment Account is needed if you want to Update Quantity On Hand")
+		txtInventoryAdjAccnt.Visible = False
+		cboPaymentMethod.BackColor = System.Drawing.SystemColors.Window
+		cboPaymentMethod.Cursor = System.Windows.Forms.Cursors.Default
+		cboPaymentMethod.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		cboPaymentMethod.ForeColor = System.Drawing.SystemColors.WindowText
+		cboPaymentMethod.Location = New System.Drawing.Point(475, 423)
+		cboPaymentMethod.Name = "cboPaymentMethod"
+		cboPaymentMethod.RightToLeft = System.Windows.Forms.RightToLeft.No
+		cboPaymentMethod.Size = New System.Drawing.Size(129, 22)
+		cboPaymentMethod.TabIndex = 196
+		cboPaymentMethod.Tag = "cboPaymentMethod"
+		ToolTip1.SetToolTip(cboPaymentMethod,"Forces Payment Method (Gold Edition or Better)")
+		chkQBIIFSimulation.AutoSize = True
+		chkQBIIFSimulation.BackColor = System.Drawing.SystemColors.Control
+		chkQBIIFSimulation.Checked = True
+		chkQBIIFSimulation.CheckState = System.Windows.Forms.CheckState.Checked
+		chkQBIIFSimulation.Cursor = System.Windows.Forms.Cursors.Default
+		chkQBIIFSimulation.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkQBIIFSimulation.ForeColor = System.Drawing.SystemColors.ControlText
+		chkQBIIFSimulation.Location = New System.Drawing.Point(8, 16)
+		chkQBIIFSimulation.Name = "chkQBIIFSimulation"
+		chkQBIIFSimulation.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkQBIIFSimulation.Size = New System.Drawing.Size(147, 18)
+		chkQBIIFSimulation.TabIndex = 235
+		chkQBIIFSimulation.Tag = "chkQBIIFSimulation"
+		chkQBIIFSimulation.Text = "QuickBooks IIF Simulation"
+		ToolTip1.SetToolTip(chkQBIIFSimulation,"Match how the QuickBooks IIF functions")
+		chkQBIIFSimulation.UseVisualStyleBackColor = False
+		chkAddItem.AutoSize = True
+		chkAddItem.BackColor = System.Drawing.SystemColors.Control
+		chkAddItem.Checked = True
+		chkAddItem.CheckState = System.Windows.Forms.CheckState.Checked
+		chkAddItem.Cursor = System.Windows.Forms.Cursors.Default
+		chkAddItem.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkAddItem.ForeColor = System.Drawing.SystemColors.ControlText
+		chkAddItem.Location = New System.Drawing.Point(9, 70)
+		chkAddItem.Name = "chkAddItem"
+		chkAddItem.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkAddItem.Size = New System.Drawing.Size(151, 18)
+		chkAddItem.TabIndex = 234
+		chkAddItem.Tag = "chkAddItem"
+		chkAddItem.Text = "Add Items as Service Item"
+		ToolTip1.SetToolTip(chkAddItem,"Add Item as service item if not in QuickBooks")
+		chkAddItem.UseVisualStyleBackColor = False
+		chkDynaAddPaymentMethod.AutoSize = True
+		chkDynaAddPaymentMethod.BackColor = System.Drawing.SystemColors.Control
+		chkDynaAddPaymentMethod.Checked = True
+		chkDynaAddPaymentMethod.CheckState = System.Windows.Forms.CheckState.Checked
+		chkDynaAddPaymentMethod.Cursor = System.Windows.Forms.Cursors.Default
+		chkDynaAddPaymentMethod.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkDynaAddPaymentMethod.ForeColor = System.Drawing.SystemColors.ControlText
+		chkDynaAddPaymentMethod.Location = New System.Drawing.Point(516, 293)
+		chkDynaAddPaymentMethod.Name = "chkDynaAddPaymentMethod"
+		chkDynaAddPaymentMethod.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkDynaAddPaymentMethod.Size = New System.Drawing.Size(193, 18)
+		chkDynaAddPaymentMethod.TabIndex = 185
+		chkDynaAddPaymentMethod.Tag = "chkDynaAddPaymentMethod"
+		chkDynaAddPaymentMethod.Text = "Dyanmically Add Payment Methods"
+		ToolTip1.SetToolTip(chkDynaAddPaymentMethod,"Dynamical add Ship Method (ShipVia)")
+		chkDynaAddPaymentMethod.UseVisualStyleBackColor = False
+		chkDynaAddShipMethod.AutoSize = True
+		chkDynaAddShipMethod.BackColor = System.Drawing.SystemColors.Control
+		chkDynaAddShipMethod.Checked = True
+		chkDynaAddShipMethod.CheckState = System.Windows.Forms.CheckState.Checked
+		chkDynaAddShipMethod.Cursor = System.Windows.Forms.Cursors.Default
+		chkDynaAddShipMethod.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkDynaAddShipMethod.ForeColor = System.Drawing.SystemColors.ControlText
+		chkDynaAddShipMethod.Location = New System.Drawing.Point(516, 317)
+		chkDynaAddShipMethod.Name = "chkDynaAddShipMethod"
+		chkDynaAddShipMethod.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkDynaAddShipMethod.Size = New System.Drawing.Size(221, 18)
+		chkDynaAddShipMethod.TabIndex = 184
+		chkDynaAddShipMethod.Tag = "chkDynaAddShipMethod"
+		chkDynaAddShipMethod.Text = "Dyanmically Add Ship Methods (ShipVia)"
+		ToolTip1.SetToolTip(chkDynaAddShipMethod,"Dynamical add Ship Method (ShipVia)")
+		chkDynaAddShipMethod.UseVisualStyleBackColor = False
+		chkVerifyAll.AutoSize = True
+		chkVerifyAll.BackColor = System.Drawing.SystemColors.Control
+		chkVerifyAll.Cursor = System.Windows.Forms.Cursors.Default
+		chkVerifyAll.Enabled = False
+		chkVerifyAll.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkVerifyAll.ForeColor = System.Drawing.SystemColors.ControlText
+		chkVerifyAll.Location = New System.Drawing.Point(9, 182)
+		chkVerifyAll.Name = "chkVerifyAll"
+		chkVerifyAll.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkVerifyAll.Size = New System.Drawing.Size(150, 18)
+		chkVerifyAll.TabIndex = 122
+		chkVerifyAll.Tag = "chkVerifyAll"
+		chkVerifyAll.Text = "Verify All Predefined Lists"
+		ToolTip1.SetToolTip(chkVerifyAll,"Check that all lists are predefined (Diamond Edition of Better)")
+		chkVerifyAll.UseVisualStyleBackColor = False
+		chkAddParents.AutoSize = True
+		chkAddParents.BackColor = System.Drawing.SystemColors.Control
+		chkAddParents.Checked = True
+		chkAddParents.CheckState = System.Windows.Forms.CheckState.Checked
+		chkAddParents.Cursor = System.Windows.Forms.Cursors.Default
+		chkAddParents.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkAddParents.ForeColor = System.Drawing.SystemColors.ControlText
+		chkAddParents.Location = New System.Drawing.Point(9, 86)
+		chkAddParents.Name = "chkAddParents"
+		chkAddParents.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkAddParents.Size = New System.Drawing.Size(123, 18)
+		chkAddParents.TabIndex = 121
+		chkAddParents.Tag = "chkAddParents"
+		chkAddParents.Text = "Add Parents (Lists) "
+		ToolTip1.SetToolTip(chkAddParents,"Add customers to Jobs, etc. If uncheck it will not. ")
+		chkAddParents.UseVisualStyleBackColor = False
+		chkItemsFirst.AutoSize = True
+		chkItemsFirst.BackColor = System.Drawing.SystemColors.Control
+		chkItemsFirst.Checked = True
+		chkItemsFirst.CheckState = System.Windows.Forms.CheckState.Checked
+		chkItemsFirst.Cursor = System.Windows.Forms.Cursors.Default
+		chkItemsFirst.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkItemsFirst.ForeColor = System.Drawing.SystemColors.ControlText
+		chkItemsFirst.Location = New System.Drawing.Point(9, 54)
+		chkItemsFirst.Name = "chkItemsFirst"
+		chkItemsFirst.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkItemsFirst.Size = New System.Drawing.Size(108, 18)
+		chkItemsFirst.TabIndex = 120
+		chkItemsFirst.Tag = "chkItemsFirst"
+		chkItemsFirst.Text = "Check Items First"
+		ToolTip1.SetToolTip(chkItemsFirst,"Check the Items before doing the import")
+		chkItemsFirst.UseVisualStyleBackColor = False
+		chkItemsFirst.Visible = False
+		chkUseSubItems.AutoSize = True
+		chkUseSubItems.BackColor = System.Drawing.SystemColors.Control
+		chkUseSubItems.Checked = True
+		chkUseSubItems.CheckState = System.Windows.Forms.CheckState.Checked
+		chkUseSubItems.Cursor = System.Windows.Forms.Cursors.Default
+		chkUseSubItems.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkUseSubItems.ForeColor = System.Drawing.SystemColors.ControlText
+		chkUseSubItems.Location = New System.Drawing.Point(9, 38)
+		chkUseSubItems.Name = "chkUseSubItems"
+		chkUseSubItems.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkUseSubItems.Size = New System.Drawing.Size(95, 18)
+		chkUseSubItems.TabIndex = 119
+		chkUseSubItems.Tag = "chkUseSubItems"
+		chkUseSubItems.Text = "Use Sub Items"
+		ToolTip1.SetToolTip(chkUseSubItems,"Use Sub-items - the fill name is not needed. Sub-Items must be unique otherwise the wrong item may be used. (Silver Edition or Better)")
+		chkUseSubItems.UseVisualStyleBackColor = False
+		chkMakeInactiveIfCantDelete.AutoSize = True
+		chkMakeInactiveIfCantDelete.BackColor = System.Drawing.SystemColors.Control
+		chkMakeInactiveIfCantDelete.Cursor = System.Windows.Forms.Cursors.Default
+		chkMakeInactiveIfCantDelete.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkMakeInactiveIfCantDelete.ForeColor = System.Drawing.SystemColors.ControlText
+		chkMakeInactiveIfCantDelete.Location = New System.Drawing.Point(9, 214)
+		chkMakeInactiveIfCantDelete.Name = "chkMakeInactiveIfCantDelete"
+		chkMakeInactiveIfCantDelete.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkMakeInactiveIfCantDelete.Size = New System.Drawing.Size(158, 18)
+		chkMakeInactiveIfCantDelete.TabIndex = 118
+		chkMakeInactiveIfCantDelete.Tag = "chkMakeInactiveIfCantDelete"
+		chkMakeInactiveIfCantDelete.Text = "Make Inactive if can't delete"
+		ToolTip1.SetToolTip(chkMakeInactiveIfCantDelete,"Lists with Transactions can NOT be delete. Check to make it inactive (Silver Edition or Better)")
+		chkMakeInactiveIfCantDelete.UseVisualStyleBackColor = False
+		cboDefaultItem.BackColor = System.Drawing.SystemColors.Window
+		cboDefaultItem.Cursor = System.Windows.Forms.Cursors.Default
+		cboDefaultItem.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+		cboDefaultItem.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		cboDefaultItem.ForeColor = System.Drawing.SystemColors.WindowText
+		cboDefaultItem.Items.AddRange(New Object(){"", "Blank", "Misc"})
+		cboDefaultItem.Location = New System.Drawing.Point(9, 278)
+		cboDefaultItem.Name = "cboDefaultItem"
+		cboDefaultItem.RightToLeft = System.Windows.Forms.RightToLeft.No
+		cboDefaultItem.Size = New System.Drawing.Size(169, 22)
+		cboDefaultItem.TabIndex = 117
+		cboDefaultItem.Tag = "cboDefaultItem"
+		ToolTip1.SetToolTip(cboDefaultItem,"If the item is blank use this item (Silver Edition or Better)")
+		chkUpdateQty.AutoSize = True
+		chkUpdateQty.BackColor = System.Drawing.SystemColors.Control
+		chkUpdateQty.Checked = True
+		chkUpdateQty.CheckState = System.Windows.Forms.CheckState.Checked
+		chkUpdateQty.Cursor = System.Windows.Forms.Cursors.Default
+		chkUpdateQty.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkUpdateQty.ForeColor = System.Drawing.SystemColors.ControlText
+		chkUpdateQty.Location = New System.Drawing.Point(9, 302)
+		chkUpdateQty.Name = "chkUpdateQty"
+		chkUpdateQty.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkUpdateQty.Size = New System.Drawing.Size(167, 32)
+		chkUpdateQty.TabIndex = 116
+		chkUpdateQty.Tag = "chkUpdateQty"
+		chkUpdateQty.Text = "Update Qnty On Hand" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & " (Requires Single User Mode)"
+		ToolTip1.SetToolTip(chkUpdateQty,"For Inventory Item Updates (Silver Edition or Better)")
+		chkUpdateQty.UseVisualStyleBackColor = False
+		chkExceedsMaxLenIsErr.AutoSize = True
+		chkExceedsMaxLenIsErr.BackColor = System.Drawing.SystemColors.Control
+		chkExceedsMaxLenIsErr.Checked = True
+		chkExceedsMaxLenIsErr.CheckState = System.Windows.Forms.CheckState.Checked
+		chkExceedsMaxLenIsErr.Cursor = System.Windows.Forms.Cursors.Default
+		chkExceedsMaxLenIsErr.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkExceedsMaxLenIsErr.ForeColor = System.Drawing.SystemColors.ControlText
+		chkExceedsMaxLenIsErr.Location = New System.Drawing.Point(9, 230)
+		chkExceedsMaxLenIsErr.Name = "chkExceedsMaxLenIsErr"
+		chkExceedsMaxLenIsErr.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkExceedsMaxLenIsErr.Size = New System.Drawing.Size(140, 18)
+		chkExceedsMaxLenIsErr.TabIndex = 115
+		chkExceedsMaxLenIsErr.Tag = "chkExceedsMaxLenIsErr"
+		chkExceedsMaxLenIsErr.Text = "Exceeds Max Len Is Err"
+		ToolTip1.SetToolTip(chkExceedsMaxLenIsErr,"Consider exceeding max len of a field an error otherwise truncate  (Silver Edition or Better)")
+		chkExceedsMaxLenIsErr.UseVisualStyleBackColor = False
+		chkRemoveExtraWhiteSpaces.AutoSize = True
+		chkRemoveExtraWhiteSpaces.BackColor = System.Drawing.SystemColors.Control
+		chkRemoveExtraWhiteSpaces.Cursor = System.Windows.Forms.Cursors.Default
+		chkRemoveExtraWhiteSpaces.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkRemoveExtraWhiteSpaces.ForeColor = System.Drawing.SystemColors.ControlText
+		chkRemoveExtraWhiteSpaces.Location = New System.Drawing.Point(9, 102)
+		chkRemoveExtraWhiteSpaces.Name = "chkRemoveExtraWhiteSpaces"
+		chkRemoveExtraWhiteSpaces.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkRemoveExtraWhiteSpaces.Size = New System.Drawing.Size(238, 18)
+		chkRemoveExtraWhiteSpaces.TabIndex = 114
+		chkRemoveExtraWhiteSpaces.Tag = "chkRemoveExtraWhiteSpaces"
+		chkRemoveExtraWhiteSpaces.Text = "Remove Extra White Spaces (before import)"
+		ToolTip1.SetToolTip(chkRemoveExtraWhiteSpaces,"ON TRANSACTIONS: This will REMOVE and extra white spaces in the name field (Premier Edition or Better)")
+		chkRemoveExtraWhiteSpaces.UseVisualStyleBackColor = False
+		chkRemoveExtraWhiteSpacesIfErr.AutoSize = True
+		chkRemoveExtraWhiteSpacesIfErr.BackColor = System.Drawing.SystemColors.Control
+		chkRemoveExtraWhiteSpacesIfErr.Cursor = System.Windows.Forms.Cursors.Default
+		chkRemoveExtraWhiteSpacesIfErr.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkRemoveExtraWhiteSpacesIfErr.ForeColor = System.Drawing.SystemColors.ControlText
+		chkRemoveExtraWhiteSpacesIfErr.Location = New System.Drawing.Point(9, 118)
+		chkRemoveExtraWhiteSpacesIfErr.Name = "chkRemoveExtraWhiteSpacesIfErr"
+		chkRemoveExtraWhiteSpacesIfErr.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkRemoveExtraWhiteSpacesIfErr.Size = New System.Drawing.Size(189, 18)
+		chkRemoveExtraWhiteSpacesIfErr.TabIndex = 113
+		chkRemoveExtraWhiteSpacesIfErr.Tag = "chkRemoveExtraWhiteSpacesIfErr"
+		chkRemoveExtraWhiteSpacesIfErr.Text = "Remove Extra White Spaces If Err"
+		ToolTip1.SetToolTip(chkRemoveExtraWhiteSpacesIfErr,"ON TRANSACTIONS: If a NOT FOUND error occurs, not in list,and an error this will REMOVE and extra white spaces in the name field and retry (Gold Edition or Better)")
+		chkRemoveExtraWhiteSpacesIfErr.UseVisualStyleBackColor = False
+		chkDontRepConvert.AutoSize = True
+		chkDontRepConvert.BackColor = System.Drawing.SystemColors.Control
+		chkDontRepConvert.Cursor = System.Windows.Forms.Cursors.Default
+		chkDontRepConvert.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkDontRepConvert.ForeColor = System.Drawing.SystemColors.ControlText
+		chkDontRepConvert.Location = New System.Drawing.Point(9, 134)
+		chkDontRepConvert.Name = "chkDontRepConvert"
+		chkDontRepConvert.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkDontRepConvert.Size = New System.Drawing.Size(227, 18)
+		chkDontRepConvert.TabIndex = 111
+		chkDontRepConvert.Tag = "chkDontRepConvert"
+		chkDontRepConvert.Text = "Don't change Sales Rep Field - it is initials "
+		ToolTip1.SetToolTip(chkDontRepConvert,"Don't Change the Sales Rep field - it is the initials (Silver Edition or Better)")
+		chkDontRepConvert.UseVisualStyleBackColor = False
+		cboItemTaxSub.BackColor = System.Drawing.SystemColors.Window
+		cboItemTaxSub.Cursor = System.Windows.Forms.Cursors.Default
+		cboItemTaxSub.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+		cboItemTaxSub.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		cboItemTaxSub.ForeColor = System.Drawing.SystemColors.WindowText
+		cboItemTaxSub.Location = New System.Drawing.Point(267, 425)
+		cboItemTaxSub.Name = "cboItemTaxSub"
+		cboItemTaxSub.RightToLeft = System.Windows.Forms.RightToLeft.No
+		cboItemTaxSub.Size = New System.Drawing.Size(249, 22)
+		cboItemTaxSub.TabIndex = 109
+		cboItemTaxSub.Tag = "cboItemTaxSub"
+		ToolTip1.SetToolTip(cboItemTaxSub,"Substitute this tax item (Silver Edition or Better)")
+		_Frame3_0.BackColor = System.Drawing.SystemColors.Control
+		_Frame3_0.Controls.Add(chkDoClass)
+		_Frame3_0.Controls.Add(chkDoPriceLevels)
+		_Frame3_0.Controls.Add(chkAddAndReplaceLists)
+		_Frame3_0.Controls.Add(chkDoReps)
+		_Frame3_0.Controls.Add(chkDoTerms)
+		_Frame3_0.Controls.Add(chkDoPaymentMethod)
+		_Frame3_0.Controls.Add(chkDoShipMethod)
+		_Frame3_0.Controls.Add(chkDoOtherNames)
+		_Frame3_0.Controls.Add(chkDoEmployees)
+		_Frame3_0.Controls.Add(chkDoVends)
+		_Frame3_0.Controls.Add(chkDoCusts)
+		_Frame3_0.Controls.Add(chkDoInvItems)
+		_Frame3_0.Controls.Add(chkDoAccnts)
+		_Frame3_0.Controls.Add(chkDoAllLists)
+		_Frame3_0.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		_Frame3_0.ForeColor = System.Drawing.SystemColors.ControlText
+		_Frame3_0.Location = New System.Drawing.Point(9, 16)
+		_Frame3_0.Name = "_Frame3_0"
+		_Frame3_0.RightToLeft = System.Windows.Forms.RightToLeft.No
+		_Frame3_0.Size = New System.Drawing.Size(201, 399)
+		_Frame3_0.TabIndex = 96
+		_Frame3_0.TabStop = False
+		_Frame3_0.Text = "Lists to Import"
+		ToolTip1.SetToolTip(_Frame3_0,"Will only import what is checked")
+		chkDoClass.AutoSize = True
+		chkDoClass.BackColor = System.Drawing.SystemColors.Control
+		chkDoClass.Cursor = System.Windows.Forms.Cursors.Default
+		chkDoClass.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkDoClass.ForeColor = System.Drawing.SystemColors.ControlText
+		chkDoClass.Location = New System.Drawing.Point(8, 224)
+		chkDoClass.Name = "chkDoClass"
+		chkDoClass.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkDoClass.Size = New System.Drawing.Size(53, 18)
+		chkDoClass.TabIndex = 175
+		chkDoClass.Tag = "chkDoClass"
+		chkDoClass.Text = "Class"
+		chkDoClass.UseVisualStyleBackColor = False
+		chkDoPriceLevels.AutoSize = True
+		chkDoPriceLevels.BackColor = System.Drawing.SystemColors.Control
+		chkDoPriceLevels.Cursor = System.Windows.Forms.Cursors.Default
+		chkDoPriceLevels.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkDoPriceLevels.ForeColor = System.Drawing.SystemColors.ControlText
+		chkDoPriceLevels.Location = New System.Drawing.Point(8, 248)
+		chkDoPriceLevels.Name = "chkDoPriceLevels"
+		chkDoPriceLevels.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkDoPriceLevels.Size = New System.Drawing.Size(85, 18)
+		chkDoPriceLevels.TabIndex = 108
+		chkDoPriceLevels.Tag = "chkDoPriceLevels"
+		chkDoPriceLevels.Text = "Price Levels"
+		chkDoPriceLevels.UseVisualStyleBackColor = False
+		chkDoReps.AutoSize = True
+		chkDoReps.BackColor = System.Drawing.SystemColors.Control
+		chkDoReps.Cursor = System.Windows.Forms.Cursors.Default
+		chkDoReps.Enabled = False
+		chkDoReps.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkDoReps.ForeColor = System.Drawing.SystemColors.ControlText
+		chkDoReps.Location = New System.Drawing.Point(8, 136)
+		chkDoReps.Name = "chkDoReps"
+		chkDoReps.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkDoReps.Size = New System.Drawing.Size(45, 18)
+		chkDoReps.TabIndex = 107
+		chkDoReps.Tag = "chkDoReps"
+		chkDoReps.Text = "Rep"
+		chkDoReps.UseVisualStyleBackColor = False
+		chkDoTerms.AutoSize = True
+		chkDoTerms.BackColor = System.Drawing.SystemColors.Control
+		chkDoTerms.Cursor = System.Windows.Forms.Cursors.Default
+		chkDoTerms.Enabled = False
+		chkDoTerms.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkDoTerms.ForeColor = System.Drawing.SystemColors.ControlText
+		chkDoTerms.Location = New System.Drawing.Point(8, 184)
+		chkDoTerms.Name = "chkDoTerms"
+		chkDoTerms.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkDoTerms.Size = New System.Drawing.Size(55, 18)
+		chkDoTerms.TabIndex = 106
+		chkDoTerms.Tag = "chkDoTerms"
+		chkDoTerms.Text = "Terms"
+		chkDoTerms.UseVisualStyleBackColor = False
+		chkDoPaymentMethod.AutoSize = True
+		chkDoPaymentMethod.BackColor = System.Drawing.SystemColors.Control
+		chkDoPaymentMethod.Cursor = System.Windows.Forms.Cursors.Default
+		chkDoPaymentMethod.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkDoPaymentMethod.ForeColor = System.Drawing.SystemColors.ControlText
+		chkDoPaymentMethod.Location = New System.Drawing.Point(8, 200)
+		chkDoPaymentMethod.Name = "chkDoPaymentMethod"
+		chkDoPaymentMethod.RightToLeft = System.Windows.Forms.RightToLeft.No
+		chkDoPaymentMethod.Size = New System.Drawing.Size(105, 18)
+		chkDoPaymentMethod.TabIndex = 105
+		chkDoPaymentMethod.Tag = "chkDoPaymentMethod"
+		chkDoPaymentMethod.Text = "Payment Method"
+		chkDoPaymentMethod.UseVisualStyleBackColor = False
+		chkDoShipMethod.AutoSize = True
+		chkDoShipMethod.BackColor = System.Drawing.SystemColors.Control
+		chkDoShipMethod.Cursor = System.Windows.Forms.Cursors.Default
+		chkDoShipMethod.Font = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		chkDoShipMethod.ForeColor = System.Drawing.SystemColors.ControlText
+		chkDoShipMethod.Location = New System.Drawing.Point(8, 160)
+		chkDoShipMethod.Name = "chkDoShipMethod"
+		chkDoShipMethod.RightToLeft = System.Windows.Forms.RightToLeft.No
+		
+	End Sub
+#End Region 
+End Class
