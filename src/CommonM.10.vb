@@ -7,7 +7,6 @@ Partial Module CommonM
     ''' These constants build the tab-separated log lines below. The error reports put a severity
     ''' tag, a tab, record counts and the message into separate columns.
     ''' </summary>
-    Public Const NL As String = ControlChars.NewLine, t = ControlChars.Tab, Ts2 = t & t, Ts3 = Ts2 & t, MsgYesNo = "YES to continue, NO to terminate"
 
     ''' <summary>
     ''' Copies one field of a split record into pTo, trimmed and optionally upper-cased. pNdxAR maps

@@ -28,7 +28,7 @@ Partial Module CommonM
         Dim KYWD As String
         Dim XVal As Object
         Dim kywdtst As String
-        Dim DidOne As Boolean
+        Dim DidOne, ao As Boolean
         Dim AnyAct As Control
         Dim Frmno As Int16
         Dim lno As Int16

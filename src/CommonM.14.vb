@@ -7,7 +7,6 @@ Partial Module CommonM
     ''' Five tabs that DoWriteLog places between the summary text and the ID column of each log
     ''' line.
     ''' </summary>
-    Public Const TS5 = t & t & t & t & t
 
 #Region "Log"
 

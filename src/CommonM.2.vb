@@ -9,14 +9,12 @@ Partial Module CommonM
     ''' reused, so every reopen in a run targets the same file. FnDebugsMyOutCnt counts how many
     ''' deferred lines have been flushed.
     ''' </summary>
-    Private FnDebugsDt$, FnDebugsMyOutCnt&
-    Public Const NL = vbNewLine
+    Private FnDebugsDt$
 
     ''' <summary>
     ''' This holds lines that fnDebug failed to write, each with its error text. The next call that
     ''' reaches the file prints them before its own line, so the log keeps its order.
     ''' </summary>
-    Private FnDebugMsg2Do$
 
     ''' <summary>
     ''' fnDebug writes one line per call to the debug log on file number 111. The first call opens
@@ -378,8 +376,9 @@ derror:
     ''' <summary>
     ''' B4DLM returns the trimmed text before the first delimiter, or pS unchanged when there is
     ''' none. For example, "Bank      -Checking" with the default delimiter gives p2 = 5, a return
-    ''' value of "Bank", and pOutPrice = "-Checking". An empty pS returns "" and leaves every output
-    ''' untouched.
+    ''' value of "Bank", and pOutPrice = "-Checking". pOutAfter is the text after the whole
+    ''' delimiter, without a closing ")": "a.dat     (GL)" with sepCommon gives "GL". An empty pS
+    ''' returns "" and leaves every output untouched.
     ''' </summary>
     Public Function B4DLM(pS$, Optional ByVal pDLM As String = "",
                           Optional ByRef pOutPrice As String = "", Optional ByRef pOutIsGroup As Object = Nothing, Optional ByRef pOutAfter As String = "") As String
@@ -406,6 +405,7 @@ derror:
                 Next p3
                 AfterS = Trim(Mid(pS, p3))
             End If
+            pOutAfter = Trim(Replace(Mid(pS, p2 + Len(dlm)), sepCommonEnd, ""))
         End If
 
         Exit Function

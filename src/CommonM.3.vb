@@ -14,8 +14,6 @@ Partial Module CommonM
     ''' settings form in a fixed order through SaveSettingsDoIt, closes file 9, may rewrite the
     ''' cache, and always ends by writing the control file.
     ''' </summary>
-    Public Const NL As String = "" & vbCrLf & ""
-    Public Const t As String = "" & vbTab & ""
     Private r As Boolean
 
   
@@ -86,6 +84,8 @@ Partial Module CommonM
             SaveSettingsDoIt(frmHTTPSettings, CBool(0), CBool(0), pJustDump, pFFn)
         End If
         SaveSettingsDoIt(frmSettingsBase, CBool(0), CBool(0), pJustDump, pFFn)
+        If thisPV >= 9 Then SaveSettingsDoIt(frmQBFiles, CBool(0), CBool(0), pJustDump, pFFn)
+        SaveSettingsDoIt(frmListMappings, CBool(0), CBool(0), pJustDump, pFFn)
         SaveSettingsDoIt(frmSettings, CBool(0), CBool(1), pJustDump, pFFn)
         FileClose(9)
         ' The cache rewrite is skipped on a dump, when caching is unchecked, or when thisPV is

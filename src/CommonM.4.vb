@@ -2,7 +2,6 @@ Imports System.IO
 Imports Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Module CommonM
-    Public Const ErrorC As String = "ERROR"
     ''' <summary>
     ''' Writes one "[FormName]" section with a line per tagged control whose text differs from its
     ''' default, then "[]". pOpen starts a new temp file with a version line, pClose renames it into
@@ -44,7 +43,7 @@ Partial Module CommonM
         On Error GoTo ErrHand
 
         If pForm IsNot Nothing Then NamS = pForm.Name
-        fnDebug("Save Settings Do It Entered form=" & NamS, pDebugLevel:=5)
+        fnDebug("Save Settings Do It Entered form=" & NamS, pLevel:=5)
 
         If pForm IsNot Nothing Then
             frmx = pForm
@@ -70,7 +69,7 @@ Partial Module CommonM
         ' Exits before any file is touched, so an unknown form leaves the existing settings file
         ' unchanged.
         If fik < 0 Then
-            fnDebug("Save Settings Do It Form not found " & frmx.Name & " no=" & CStr(fik), pDebugLevel:=5, pErrorFound:=False, pDisplay:=True, pBeepOnError:=True)
+            fnDebug("Save Settings Do It Form not found " & frmx.Name & " no=" & CStr(fik), pLevel:=5)
             MyMsgBox("Form not found " & frmx.Name & " settings may not have saved successfully")
             Exit Sub
         End If
@@ -81,7 +80,7 @@ Partial Module CommonM
 ' are all redone on each retry.
 ErrTryAgain:
         If pOpen Then
-            fnDebug("Save Settings Entered " & frmx.Name, pDebugLevel:=5)
+            fnDebug("Save Settings Entered " & frmx.Name, pLevel:=5)
 
             ' Any old .bak is deleted and the current file moved onto it. Errors are ignored here,
             ' so a missing .bak or a failed move does not stop the save.
@@ -367,7 +366,7 @@ NextCtl:
         ' deleted first, because MoveFile here does not overwrite.
         If pClose Then
             FileClose(IniFileNo)
-            fnDebug("Save Settings Exit close=" & CStr(pClose), pDebugLevel:=5)
+            fnDebug("Save Settings Exit close=" & CStr(pClose), pLevel:=5)
 
             If My.Computer.FileSystem.FileExists(iniFFn) Then
                 Kill(iniFFn)
@@ -376,7 +375,7 @@ NextCtl:
 
         End If
 
-        fnDebug("Save Settings Do It Exit ", pDebugLevel:=5)
+        fnDebug("Save Settings Do It Exit ", pLevel:=5)
 
         Exit Sub
 
@@ -450,7 +449,7 @@ ErrHand:
     ''' Forwards every field to WriteLog, with False fixed as the third argument and the optional
     ''' fields in the same order.
     ''' </summary>
-    Sub WriteNew2Log(ByVal pMsg As String, Optional ByVal pDisplay As Boolean = True _
+    Sub WriteNew2Log(ByVal pMsg As String, Optional ByVal pDisplay As Boolean = False _
             , Optional ByVal pName As String = "", Optional ByVal pAmtStr As String = "" _
             , Optional ByVal pRefNo As String = "", Optional ByVal pDoingTrns As String = "" _
             , Optional ByVal pDate As String = "", Optional ByVal pTrns As String = "")

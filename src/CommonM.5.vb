@@ -17,12 +17,10 @@ Partial Module CommonM
 
 	'== Actually declared in CommonM =====
 
-	Public Const NL As String = vbNewLine 'new line
     ''' <summary>
     ''' These tags are matched exactly, case included, against the first tab-separated field of a
     ''' message to decide its severity and routing.
     ''' </summary>
-    Public Const ErrorC As String = "ERROR", Warning As String = "WARNING", Info As String = "INFO"
 
     Public Sub WriteLog(ByRef pMsg As String, Optional ByRef pDisplay As Boolean = False, Optional ByRef pForce As Boolean = False, Optional ByRef pName As String = "", Optional ByRef pAmtStr As String = "", Optional ByRef pRefNo As String = "", Optional ByRef pDoingTrns As Object = "", Optional ByRef pDate As String = "", Optional ByVal pTrns As String = "")
         'write information to log file and if display, show to user
@@ -240,9 +238,9 @@ ErrorHandler:
 
             ' Counting tests only the first four letters and ignores case, so "Error" is counted
             ' even though the LNU checks further down would not match it.
-            If UCase$(Left$(Msg2File, 4)) = "ERRO" Then
+            If UCase$(Strings.Left(Msg2File, 4)) = "ERRO" Then
                 If pAddToErrCnt Then TheCountsAR(0) = TheCountsAR(0) + 1
-            ElseIf UCase$(Left$(Msg2File, 4)) = "WARN" Then
+            ElseIf UCase$(Strings.Left(Msg2File, 4)) = "WARN" Then
                 If pAddToErrCnt Then TheCountsAR(1) = TheCountsAR(1) + 1
             End If
 
@@ -383,7 +381,7 @@ ErrorHandler:
         Else
             ' A leading "(" marks a negative: "(1,234.50)" becomes "-1,234.50)", then loses the
             ' ")" and "," to give "-1234.50".
-            If Left$(pAmt, 1) = "(" Then pAmt = "-" & Mid$(pAmt, 2)
+            If Strings.Left(pAmt, 1) = "(" Then pAmt = "-" & Mid$(pAmt, 2)
             pAmt = Replace(pAmt, ")", "")
             pAmt = Replace(pAmt, ",", "")
             pAmt = Replace(pAmt, "$", "")
@@ -408,7 +406,7 @@ ErrorHandler:
                 ' the check below returns "0".
                 If pAmt.EndsWith("%") Then
                     If pConvertPC Then
-                        pAmt = Left$(pAmt, pAmt.Length - 1)
+                        pAmt = Strings.Left(pAmt, pAmt.Length - 1)
                         If IsNumeric(pAmt) Then
                             pAmt = CStr(Val(pAmt) / 100)
                             pbGood = True

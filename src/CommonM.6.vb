@@ -6,7 +6,6 @@ Imports System.Net.NetworkInformation
 #End Region
 
 Partial Module CommonM
-   Public Const NL As String = vbNewLine
    ''' <summary>
    ''' Walks pS one character at a time. An unquoted field is taken whole up to the next pDLM with
    ''' InStr. A quoted field is built character by character until its closing quote. Returns True

@@ -4,7 +4,6 @@ Imports Microsoft.VisualBasic.ControlChars
 
 Partial Module CommonM
 
-    Public Const NL As String = vbNewLine
 
     ' *******************************************************
     '* These 3 variables should be put at the start of each

@@ -5,13 +5,10 @@ Imports System.Runtime.InteropServices
 Imports Microsoft.VisualBasic.Compatibility
 Partial Module CommonM
 
-    Public Const NL = vbNewLine
     ''' <summary>
     ''' Ts2 and Ts3 are two and three tabs; Ts3 separates the "ERROR" label from the message in the
     ''' text passed to DoErrorsNoReturn.
     ''' </summary>
-    Public Const Ts2 = t & t
-    Public Const Ts3 = t & t & vbTab
 
     ''' <summary>
     ''' Returns an edition level: -999 for a blank name, 7 for the sample company, -9999 when no

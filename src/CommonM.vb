@@ -9,31 +9,9 @@ Imports Microsoft.Win32
 Partial Module CommonM
 
   ''' <summary>
-  ''' Uses the ANSI entry point, so the operation, file, parameter and directory strings are
-  ''' marshaled as single-byte text.
-  ''' </summary>
-  Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
-  ''' <summary>
   ''' Starts at -3, which lies outside the 1 to 7 range of the standard message box result codes.
   ''' </summary>
   Public VBYesNoOkCancelMine As Integer = -3
-  ''' <summary>
-  ''' Window flags are added or Or-ed together; for example, conSwpNoSize + conSwpNoMove = 3 keeps a
-  ''' window's size and position so that only its z-order changes, as when passing conHwndTopmost as
-  ''' hWndInsertAfter.
-  ''' </summary>
-  Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags_ As Integer) As Integer
-  ''' <summary>
-  ''' Blocks the calling thread for the given number of milliseconds; on the UI thread the forms
-  ''' also stop repainting until it returns.
-  ''' </summary>
-  Declare Sub Sleep Lib "Kernel32" (ByVal dwMilliseconds As Integer)
-  Declare Function SetFileAttributes Lib "kernel32.dll" Alias "SetFileAttributesA" (ByVal lpFileName As String, ByVal dwFileAttributes As Integer) As Integer
-  ''' <summary>
-  ''' The result is a bit mask matching the fa...con constants at the end of the module; test one
-  ''' bit with And, e.g. 33 And faREADONLYcon gives 1, meaning read-only (with archive also set).
-  ''' </summary>
-  Declare Function GetFileAttributes Lib "Kernel32" Alias "GetFileAttributesA" (ByVal lpFileName As String) As Integer
 
   ''' <summary>
   ''' Declared with upper bound 12, so the array has 13 slots numbered 0 to 12 and a month number 1
@@ -441,7 +419,6 @@ Partial Module CommonM
     Public Const SP3 As String = "   "
     Public Const SP4 As String = "    "
     Public Const SP5 As String = "     "
-    Public Const NL As String = vbCrLf
     Public Const Ts2 As String = vbTab & vbTab
     Public Const Ts3 As String = vbTab & vbTab & vbTab
     Public Const Ts4 As String = vbTab & vbTab & vbTab & vbTab

@@ -12,7 +12,6 @@ Partial Friend Module qbCommon
     ''' Both add handlers resume at the next statement on this error number, so a field that
     ''' raises it is skipped rather than aborting the add.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     Private bx As Integer
     Private ca As Boolean

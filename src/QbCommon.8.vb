@@ -4,7 +4,6 @@ Option Explicit On
 Imports Interop.QBFC13
 Partial Module qbCommon
 	
-    Public Const QBErrQBOENotInVer As Integer = &H80040302
 
     ''' <summary>
     ''' Reads the FullName child of a list reference into pDat. pDat stays empty when pObj is

@@ -63,8 +63,6 @@ Module SecurityIncludeM
     Private Const faSYSTEMcon As Short = &H4s
     Private Const faARCHIVEcon As Short = &H20s
     Private Const faNORMALcon As Short = &H80s
-    Public Declare Function SetFileAttributes Lib "kernel32.dll" Alias "SetFileAttributesA" (ByVal lpFileName As String, ByVal dwFileAttributes As Integer) As Integer
-    Public Declare Function GetFileAttributes Lib "Kernel32" Alias "GetFileAttributesA" (ByVal lpFileName As String) As Integer
 
     Public Const AntiPirFilePrefix As String = "MSqbSystek"
     Public Const AntiPirFileExt As String = "sys"
@@ -391,7 +389,7 @@ EriTrap:
 
             DoAntiPiracy = wErr
             If wErr < 0 Then
-                wErr = Abs(wErr) - 10000
+                wErr = Math.Abs(wErr) - 10000
                 wTrialMonths = wErr \ 10
                 wDaysLeft = wErr Mod 10
                 pvTrial = True

@@ -19,13 +19,11 @@ Partial Module aIIFImporterM
     ''' routines report errors through shared helpers that ask the user whether to go on, and set
     ''' retB to 2 when the run is cancelled.
     ''' </summary>
-    Private c As Short
     ''' <summary>
     ''' Settings form whose cost-format text and rounding checkbox decide whether cost and price are
     ''' reformatted in DoCommonItemNonInventoryIIF. It must be assigned before that call, or the
     ''' error handler runs.
     ''' </summary>
-    Public FormSettingsBase As frmSettingsBase
 
     ''' <summary>
     ''' Returns True only when the add is accepted with status 0 or 530. Every other path, including
@@ -87,13 +85,13 @@ Partial Module aIIFImporterM
             ItemInventoryAssemblyRet = Response.Detail
             If Not RequestMsgSetI Is Nothing Then
                 lClass = "ResponseXML " & ResponseMsgSetI.ToXMLString
-                fnDebug(lClass, isnozer:=False)
+                fnDebug(lClass)
             Else
                 lClass = "ResponseXML is nothing"
-                fnDebug(lClass, isnozer:=False)
+                fnDebug(lClass)
             End If
             lClass = "RequestXML " & RequestMsgSetI.ToXMLString
-            fnDebug(lClass, isnozer:=False)
+            fnDebug(lClass)
             retB = StatusCode
             ' Only the name-in-use message combined with code 3100 leads to an update. Other
             ' messages go to the user prompt, and name-in-use with any other code does nothing

@@ -7,7 +7,7 @@ Partial Module aIIFImporterM
     ''' status. The item name is read from pFlds, while the other columns are looked up through
     ''' sNdxAR and the shared row.
     ''' </summary>
-    Function ItemSalesTaxAddSubIIF(ByRef pNdxAR() As Int16, ByRef pFlds) As Boolean
+    Function ItemSalesTaxAddSubIIF(ByRef pNdxAR() As Int16, ByRef pFlds As Object) As Boolean
 
         ' Any runtime error jumps to the handler at the end of the function. Some error numbers
         ' resume at the next statement; all others are reported and end at NextRec.

@@ -103,7 +103,7 @@ Partial Module aIIFImporterM
             qbCommon.ItemObj = Nothing
             qbCommon.ItemType = ""
             qbCommon.ItemObj = qbCommon.Response.Detail
-            qbCommon.ItemType = Item_SubTotalAdd
+            qbCommon.ItemType = ENORItemRet.oriItemSubtotalRet
 
             ' The returned item goes into both the general and the subtotal collections so later
             ' lookups by name can find it without querying again.

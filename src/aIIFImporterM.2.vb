@@ -142,7 +142,6 @@ Partial Module aIIFImporterM
         If Not MyTesting Then thisPV = -88 - 4
 
 
-        eomState_Renamed = EomState
 
         '------ basic variable initialization ------
 
@@ -208,7 +207,7 @@ Partial Module aIIFImporterM
 
         ' This call must come before the folder check below, because CommonHousekeeper is what
         ' sets ProdPath.
-        CommonM.CommonHousekeeper()
+        CommonHousekeeper()
 
         BpVcPtr = 0
 
@@ -542,13 +541,13 @@ ErrExit:
         lcTxnDel.TxnID.SetValue(pTxnID)
 
         ' Timer gives seconds since midnight, so TmeSpnt is the time DoRequests took, in seconds.
-        tm1 = (Timer)
+        tm1 = (DateAndTime.Timer)
 
         RequestXML = RequestMsgSetD.ToXMLString()
 
         ResponseMsgSetD = QBSessionManager.DoRequests(RequestMsgSetD)
 
-        tm2 = (Timer)
+        tm2 = (DateAndTime.Timer)
         TmeSpnt = tm2 - tm1
 
         Response = ResponseMsgSetD.ResponseList.GetAt(0)

@@ -3,7 +3,7 @@ Imports Microsoft.VisualBasic
 Imports DialogResult = System.Windows.Forms.DialogResult
 Imports System.Linq
 Imports Interop.QBFC13
-Imports VB6 = Microsoft.VisualBasic.Compatibility
+Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Module aIIFImporterM
 

@@ -29,7 +29,7 @@ Partial Module aIIFImporterM
                 CustomerNm = Replace(Replace(CustomerNm, " :", ":"), ": ", ":")
                 ' When the customer is not found, the reason is set and the function leaves
                 ' through SkipIt, returning False.
-                If CustomerQuerySub(CustomerNm, "", "", Nothing, Nothing, Nothing, Nothing, "", "", "", "", "", "", True, 500, 0, False, False, "") = False Then
+                If CustomerQuerySub(Nothing, CustomerNm, "", Nothing, Nothing, Nothing, Nothing, "", "", "", "", "", "", True, 500, 0, False, False, "") = False Then
                     pOutReason = "Use Old Tax Cust Not found " & CustomerNm
                     GoTo SkipIt
                 End If

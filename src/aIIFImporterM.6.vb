@@ -168,9 +168,9 @@ Partial Module aIIFImporterM
         StatusCode = Response.StatusCode
         StatusMessage = Response.StatusMessage
 
-        ' Status 530 is handled exactly like qbOK. The added item is counted and stored in both
+        ' Status 530 is handled exactly like success (0). The added item is counted and stored in both
         ' item collections.
-        If Response.StatusCode = qbOK Or Response.StatusCode = 530 Then
+        If Response.StatusCode = 0 Or Response.StatusCode = 530 Then
 
             TheCountsAR(4) += 1
             ItemInventoryAddSubIIF = True

@@ -187,7 +187,7 @@ Add2:
                 TheCountsAR(4) = TheCountsAR(4) + 1
                 ItemInventoryAssemblyAddSubIIFNG = True
                 ItemObj = Response.Detail
-                ItemType = ENqbObjectType.Inventory
+                ItemType = ENORItemRet.oriItemInventoryAssemblyRet
                 ' The new item is kept in both the general and the assembly collections for later
                 ' lookups.
                 ItemCollection.Add(ItemObj)

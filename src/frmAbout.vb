@@ -61,7 +61,7 @@ Partial Friend Class frmAbout
     Private Sub cmdOpen_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOpen.Click
         Dim objfile As Microsoft.VisualBasic.Compatibility.VB6.FileListBox
         Dim i As Short
-        Dim s1, retFN As String
+        Dim s1, retFN, sFN As String
         '
         For Each objfile In filErrDebug
             For i = 0 To objfile.Items.Count - 1
@@ -414,10 +414,10 @@ L1:
                     If I3 > 0 Then
                         SS = "_" & GetDateTimeString(pDateStr)
                         I5 = InStr(2, SS, "_")
-                        If I5 > 0 Then SS = Trim(Left(SS, I5 - 1))
+                        If I5 > 0 Then SS = Trim(Strings.Left(SS, I5 - 1))
                         ' ss2 now holds only the prefix, so later parts of a multi-part pattern
                         ' are rewritten only if that prefix contains "_" or "*".
-                        ss2 = Left(ss2, I3 - 1)
+                        ss2 = Strings.Left(ss2, I3 - 1)
                         ' Only the text before the first dot is replaced, so the extension and any
                         ' later dotted pieces are kept.
                         sAR(0) = ss2 & SS & "*"
@@ -427,8 +427,8 @@ L1:
                 Next I2
                 ss2 = Join(sAR2, ";")
                 ' Drops one trailing separator before the pattern is stored.
-                If Right(ss2, 1) = ";" Then
-                    ss2 = Left(ss2, Len(ss2) - 1)
+                If Strings.Right(ss2, 1) = ";" Then
+                    ss2 = Strings.Left(ss2, Len(ss2) - 1)
                 End If
                 ' Assigning Pattern makes the FileListBox re-read its folder with the new filter.
                 pFLB.Pattern = ss2
@@ -533,9 +533,9 @@ SysInfoErr:
         ' The returned size counts a terminating NUL when present. For example, "C:\X" stored with
         ' its NUL gives KeyValSize 5; character 5 is Chr(0), so Left keeps 4 characters.
         If Asc(Mid(tmpVal, KeyValSize, 1)) = 0 Then 'Win95 Adds Null Terminated String...
-            tmpVal = Left(tmpVal, KeyValSize - 1) '...Null Found, Extract From String
+            tmpVal = Strings.Left(tmpVal, KeyValSize - 1) '...Null Found, Extract From String
         Else 'WinNT Does NOT Null Terminate String...
-            tmpVal = Left(tmpVal, KeyValSize) '...Null Not Found, Extract String Only
+            tmpVal = Strings.Left(tmpVal, KeyValSize) '...Null Not Found, Extract String Only
         End If
         '------------------------------------------------------------
         'Determine Key Value Type For Conversion...

@@ -313,7 +313,7 @@ L0:
             If lstFTPFileIn.GetItemChecked(Ndx) = True Then
                 ' Turns the list text back into the bare file name for conversion; TheType is
                 ' passed to the call as well.
-                F0 = B4DLM(CStr(lstFTPFileIn.Items(Ndx)), "", "", Nothing, TheType)
+                F0 = B4DLM(CStr(lstFTPFileIn.Items(Ndx)), sepCommon, "", Nothing, TheType)
                 lblMsg.Text = "Converting of downloaded file=" & F0 & " file #=" & CStr(Ndx + 1) & " out of " & lstFiles.Items.Count
                 lblMsg.Refresh()
                 ' Mapping is prepared only when the type differs from that of the previous

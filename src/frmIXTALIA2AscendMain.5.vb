@@ -237,7 +237,7 @@ GetFilesInFolderByPattternSub_disp:
           SLine = lstFTPFileIn.Items(LI).ToString
           ' The returned text is kept as the file name, and the value B4DLM leaves in SErn is
           ' compared with the current type.
-          SData = B4DLM(SLine, "", "", Nothing, SErn)
+          SData = B4DLM(SLine, sepCommon, "", Nothing, SErn)
           If SErn <> aIXTALIA2Ascend.TheType Then
             GoTo NxtFile
           End If

@@ -40,6 +40,7 @@ Partial Friend Class frmMain
         AccntNumberSplit = ""
 
         Dim currRec1 As String = pRecord
+        Static bh As Short
         If currRec1 <> "" Then
             If currRec1.StartsWith("ENDCUSTNAMEDICT") Then L = L
         End If

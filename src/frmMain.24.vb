@@ -39,7 +39,7 @@ Partial Friend Class frmMain
         Dim WhichRowTrns, FullnameStr, FoundAdrs2, FoundAdrs As String
         Dim Ern, X, X1, IBa As Short
         Dim CustNotDefinedStr, EndTrnsAddSubRow, sInfoLine, FoundTrans, CheckRefNo As String
-        Dim DoTotAmtCheck As Boolean
+        Dim DoTotAmtCheck, bk, ax As Boolean
         Dim TheVarTrnsType As Object
 
         ' Passed to qbDoRequest as the name of this caller.
@@ -1373,7 +1373,7 @@ NoAutoClrd:
                     ' When bQBLineDEsNotSupported is set, line custom fields are written
                     ' separately, using the OrLineCollection that was passed to qbDoRequest.
                     If qbCommon.bQBLineDEsNotSupported Then
-                        UpdateTrnsLinesCFs(, qbCommon.OrLineCollection, aIIFImporterM.CFLineDataAR, qbCommon.TxnID)
+                        UpdateTrnsLinesCFs(ENTxnDataExtType.tdetInvoice, qbCommon.OrLineCollection, aIIFImporterM.CFLineDataAR, qbCommon.TxnID)
 
                     End If
                     ' With optRPApplyAutoBySPL ticked, the first character of the saveAR entry

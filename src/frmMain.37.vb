@@ -326,20 +326,6 @@ Get_Out:
 
     End Sub
 
-    ''' <summary>
-    ''' Selects every listed file; an empty list is left as it is.
-    ''' </summary>
-    Private Sub cmdSelectAll_click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSelectAll.Click
-
-        Dim i As Integer
-
-        If filIIF.Items.Count > 0 Then
-            For i = 0 To filIIF.Items.Count - 1
-                filIIF.SetSelected(i, True)
-            Next i
-        End If
-
-    End Sub
 
     ''' <summary>
     ''' Selects every listed file and then starts the import; with an empty list no import is

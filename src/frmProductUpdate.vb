@@ -274,7 +274,7 @@ ExitSub:
 
         Dim RetVal As String = ""
         Dim RetDocDomDocument As Object
-        Dim ts As Short
+        Dim ts, iNOP As Short
 
         ProductMsgDate = ""
         pOutReason = ""

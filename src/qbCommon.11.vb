@@ -7,7 +7,6 @@ Partial Module qbCommon
     ''' log it and continue with the next statement, and DataExtAddListSub logs it and returns
     ''' False.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     '========================================
     '*Important QB! Data

@@ -11,7 +11,6 @@ Partial Module qbCommon
 	''' When InvoiceModSub's error handler sees this number, it returns False without prompting the
 	''' operator.
 	''' </summary>
-	Public Const qbErrNotInVer As Integer = &H8004030B
 	
 	'sales Tax Line Add
 	'sales Line Add

@@ -3,7 +3,6 @@ Option Explicit On
 
 Partial Module qbCommon
 
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     Public InvDate As Object 'there can be null
 

@@ -7,7 +7,6 @@ Partial Module qbCommon
     ''' ErrorExit treats this error number and 438 alike: it turns iteration off and resumes at the
     ''' next statement instead of reporting a failure.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = &H8004030B
 
 
     ''' <summary>

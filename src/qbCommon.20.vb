@@ -9,7 +9,6 @@ Partial Module qbCommon
     ''' Both error handlers in this module resume at the next statement when this error number is
     ''' raised, so a field that raises it is skipped instead of aborting the call.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 #End Region ' Variables
 
 

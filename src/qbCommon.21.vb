@@ -11,7 +11,6 @@ Partial Module qbCommon
     ''' Error number that both error handlers treat as non-fatal: they resume at the next statement,
     ''' so only the failing field is left unset.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
     'Always list the order end up with, EXCEPT for the XML ERR'S FIRST !!!
 
     ''' <summary>

@@ -9,7 +9,6 @@ Partial Module qbCommon
     ''' The error handlers in this module treat this error number as skippable and resume at the
     ''' next statement, so a failing field assignment is dropped rather than stopping the request.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = &H8004030B
 
     Public ownerID As Object
 

@@ -6,7 +6,6 @@ Partial Module qbCommon
     ''' ReceivePaymentAddSub's error handler resumes at the next statement for this error number, so
     ''' that one step is skipped and building continues.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 
 
     ''' <summary>

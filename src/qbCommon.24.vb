@@ -11,7 +11,6 @@ Partial Module qbCommon
     ''' testing and normal runs alike, so a failing field read or setting is skipped instead of
     ''' reported.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = &H8004030B
     '**********
 
 

@@ -7,7 +7,6 @@ Partial Module qbCommon
 
 
 
-    Public Const qbErrNotInVer As Integer = &H8004030B 'This QuickBooks function does not exist or is not supported in your QuickBooks version
 
 
     Public Function PaymentMethodQuerySub(Optional ByRef pName As String = "", Optional ByRef pListID As String = "", Optional ByRef pType As String = "", Optional ByRef pActive As String = "", Optional ByRef pOutReason As String = "") As Boolean

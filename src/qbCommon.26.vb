@@ -10,7 +10,6 @@ Partial Module qbCommon
     ''' Compared with Err.Number in CustomerMsgQuerySub's handler; when this error is raised,
     ''' execution resumes at the next statement instead of showing an error dialog.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 
 
     ''' <summary>

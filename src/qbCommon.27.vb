@@ -12,7 +12,6 @@ Partial Module qbCommon
 	''' CreditMemoAddSub compares Err.Number with this value so it can skip a field the connected
 	''' SDK version lacks and carry on with the next field.
 	''' </summary>
-	Public Const qbErrNotInVer As Integer = -2147220725 'the field isnt in this version error
 	
 	''' <summary>
 	''' bUseQBFC always ends True. The three XMLRP flags are assigned only for the six listed

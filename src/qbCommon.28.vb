@@ -9,7 +9,6 @@ Partial Module qbCommon
     ''' The error handlers below resume at the next statement on this code, so a field the connected
     ''' QuickBooks version lacks is skipped rather than failing the whole transaction.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = &H8004030B '' -2147220725 (Function Is Not Available In This Version Of QuickBooks)
 
     Public Function CreditMemoLineAddSub(ByVal pItem As String, ByVal pAmount As String _
     , Optional ByVal pMemo As String = "", Optional ByVal pQty As String = "" _
@@ -109,7 +108,7 @@ ProcErr:
     Public Function JournalEntryAddSubFromIIFI(Optional ByRef pName As String = "", Optional ByRef pDocNum As String = "", Optional ByRef pAmt As String = "" _
      , Optional ByRef pAccnt As String = "", Optional ByRef pAccnt2 As String = "", Optional ByRef pDate As String = "", Optional ByRef pMemo As String = "" _
      , Optional ByRef pClass As String = "", Optional ByRef pDoBothAndQB As Boolean = True, Optional ByRef pDoNow As Boolean = True _
-     , Optional ByRef pOutTxnID = Nothing) As Boolean
+     , Optional ByRef pOutTxnID As Object = Nothing) As Boolean
         '2 version s of JournalEntryAddSub
         'Modified   Reason
         'xx/xx/xx   Converted from 20000

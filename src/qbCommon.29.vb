@@ -12,7 +12,6 @@ Partial Module qbCommon
     ''' Error number that every handler here answers with Resume Next, so the failing statement is
     ''' skipped and the rest of the entry is still built.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = &H8004030B
 
 
 

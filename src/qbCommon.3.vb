@@ -1,5 +1,4 @@
 Partial Module qbCommon
-    Public Const qbErrNotInVer As Integer = -2147220725
     Public DataExtType As Object
     Public DataExtName As Object
     Public DataExtValue As Object

@@ -1,7 +1,6 @@
 Partial Module qbCommon
 
     'Errors
-    Public Const qbErrNotInVer As Integer = -2147220725
 
 
     ''' <summary>

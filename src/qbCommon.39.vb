@@ -9,7 +9,6 @@ Imports System.DirectoryServices
 Imports Interop.QBFC13
 Partial Module qbCommon
 
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     ''' <summary>
     ''' Returns True only when the whole report is read without a runtime error. Any error jumps to

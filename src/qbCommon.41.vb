@@ -20,7 +20,6 @@ Partial Module qbCommon
     ''' Error number that the handlers below answer with Resume Next, so the statement that raised
     ''' it is skipped and request building carries on with the next field.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 
 
 #End Region

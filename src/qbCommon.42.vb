@@ -9,18 +9,14 @@ Partial Module qbCommon
     ''' Error number that VASErr treats as already reported: it resumes at the next statement
     ''' instead of prompting.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     'Vendor
     Public PostalCode$
     Public City$
     Public State$
     Public Vendor$
-    Public EditSequence$, ListID$
 
     ' Generic Stuff
-    Public StatusMessage$
-    Public StatusSeverity$
 
 #Region "IS   Vendor"
     '======================================================================

@@ -6,7 +6,6 @@ Partial Module qbCommon
     ''' Both error handlers compare Err.Number with this value and use Resume Next, which skips only
     ''' the statement that raised the error and carries on with the rest of the request.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = &H8004030B
 
     ''' <summary>
     ''' Tracks recursion depth in AccountAddSub: it goes up on entry, and DoneWithAddSub takes it

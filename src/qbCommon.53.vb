@@ -14,7 +14,6 @@ Module qbCommon
     ''' Both error handlers below answer this error number with Resume Next, so a field the
     ''' connected QuickBooks version does not support is skipped instead of failing the whole add.
     ''' </summary>
-    Public Const qbErrNotInVer As Int32 = -2147220725
 
     ''' <summary>
     ''' ClassAddSub appends the returned IClassRet here only when its caller passes no collection of
@@ -56,7 +55,6 @@ Module qbCommon
     Public ResponseMsgSet As IMsgSetResponse
     Public ResponseMsgSetC As IMsgSetResponse
 
-    Public QBSessionManager As QBSessionManager
 
     ''' <summary>
     ''' Recursion depth for ClassAddSub: raised on entry, lowered at Exit_, and forced to 1 before a

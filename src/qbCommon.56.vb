@@ -9,7 +9,6 @@ Partial Module qbCommon
     ''' The error handlers compare this against Err.Number, along with 1030. For either value they
     ''' use Resume Next instead of failing the call.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     ''' <summary>
     ''' Queries employees by ListID if one is given, otherwise by name (exact, or filtered when

@@ -16,7 +16,6 @@ Partial Module qbCommon
     ''' work differently: they append to RequestMsgSet without clearing it and hand the new request
     ''' back through a ByRef Object, so the caller fills in its fields and sends the set later.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     ''' <summary>
     ''' Returns True when the modify request comes back with status 0 or 530. pName and pActive

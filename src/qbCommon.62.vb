@@ -9,7 +9,6 @@ Partial Module qbCommon
 	''' An error number that CustomerTypeAddSub's handler catches and skips with Resume Next,
 	''' without showing the user a message.
 	''' </summary>
-	Public Const qbErrNotInVer As Integer = -2147220725
 	
 	''' <summary>
 	''' Returns True only when at least one credit memo comes back. A failed status, an empty result

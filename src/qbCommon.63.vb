@@ -3,10 +3,10 @@ Option Explicit On
 Imports Interop.QBFC13
 
 Partial Module qbCommon
+    Private Const vbLog As Short = 1, vbContinueStop As Short = MsgBoxResult.No
     '##################################### QB Common routines & globals ###############################################
 
     'for qb vers 6 and above
-    Public Const qbErrNotInVer As Integer = -2147220725
     ' <errorCode>0x8004040b</errorCode>
     ' <errorDesc>The specified list element is not available in the requested QuickBooks version. Please upgrade your QuickBooks version to access the element you specified.</errorDesc>
     ' <errorSrc>Request.TxnLineAdd.ItemRef.InvItemRef.FullName</errorSrc>

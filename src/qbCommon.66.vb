@@ -15,7 +15,6 @@ Imports System.Web.Mail
 Imports IIFImporter2.CommonM
 Partial Module qbCommon
 
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     ''' <summary>
     ''' Returns True when the customer is created, or when the add reports a duplicate that a query

@@ -15,7 +15,6 @@ Partial Module qbCommon
     ''' GetVendorNdx resumes at the statement after the failing one on this error number, just as it
     ''' does on error 438.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725 ' 0x8004030B
 
     ' ****************************************************************************************************************
 

@@ -17,69 +17,40 @@ Partial Module qbCommon
     ''' fields keep the detail of the last response of each kind, so any later code sees whichever
     ''' call ran last.
     ''' </summary>
-    Public Const QuickBooks As String = "QuickBooks"
     ''' <summary>
     ''' Read only in ErrExit, where error number -2147220735 adds a note about a lost QBO connection
     ''' when this is True.
     ''' </summary>
-    Public DoingQBOE As Boolean
-    Public Doing As String
     ''' <summary>
     ''' A request whose XML is shorter than this is not sent; qbDoRequest returns with reason
     ''' "Length too small". As a Short it starts at 0, so every request passes until it is set.
     ''' </summary>
-    Public MinReqSize As Short
     ''' <summary>
     ''' ErrExit matches this error number and prefixes the message with a note that critical
     ''' information was omitted.
     ''' </summary>
-    Public Const qbErrXML As Integer = -2147220480
 
-    Public ORPurchaseOrderLineRetList As IORPurchaseOrderLineRetList
-    Public ORPurchaseOrderLineRet As IORPurchaseOrderLineRet
 
     ''' <summary>
     ''' Set from a PurchaseOrderAdd response; also read for the vendor ListID when the returned
     ''' record has no customer reference.
     ''' </summary>
-    Public PurchaseOrderRet As IPurchaseOrderRet
-    Public ORInvoiceLineRetList As IORInvoiceLineRetList
-    Public InvoiceRet As IInvoiceRet
     ''' <summary>
     ''' Cleared by qbDoRequest when lines are requested and no collection of the caller's is given.
     ''' </summary>
-    Public InvoiceLineCollection As Collection
-    Public ORInvoiceLineCollection As Collection
-    Public orInvoiceLineRet As IORInvoiceLineRet
-    Public EstimateRet As IEstimateRet
-    Public SalesOrderRet As ISalesOrderRet
-    Public TxnID As String
-    Public EditSequence As String
-    Public ListID As String
     ''' <summary>
     ''' Overwritten for each response in turn, so after a call these hold the last status examined;
     ''' an error status stops the loop, so that is the failing one.
     ''' </summary>
-    Public StatusCode As Integer
-    Public StatusMessage As String
-    Public StatusSeverity As String
-    Public Response As IResponse
-    Public orEstimateLineRet As IOREstimateLineRet
-    Public OrSalesOrderLineRet As IORSalesOrderLineRet
-    Public ResponseList As IResponseList
     ''' <summary>
     ''' When not empty, this XML is sent in place of any request set; normal and error exits both
     ''' blank it, so it applies to a single call.
     ''' </summary>
-    Public RequestMsgSetTempXML As String
     ''' <summary>
     ''' Default request set, used when the caller passes none; cleared after the call when
     ''' pClearRequest is True.
     ''' </summary>
-    Public RequestMsgSet As IMsgSetRequest
-    Public ResponseMsgSet As IMsgSetResponse
 
-    Public QBSessionManager As QBSessionManager
 
 #Region "QBFC"
     ''' <summary>

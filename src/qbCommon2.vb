@@ -10,7 +10,6 @@ Partial Module qbCommon
     ''' The error handler resumes at the next statement on this error code instead of reporting it,
     ''' so a field or call the connected version does not support is skipped.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = &H8004030B
 
 
     ''' <summary>

@@ -5,7 +5,6 @@ Partial Module qbCommon
     ''' <summary>
     ''' Upper-case payment type name, kept with the other shared query objects of this module.
     ''' </summary>
-    Public Const [Payment] As String = "PAYMENT"
     ' Error codes
 
     'An IResponseList interface is used to receive the QuickBooks response to our query request

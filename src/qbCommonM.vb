@@ -8,7 +8,6 @@ Partial Module qbCommon
 	''' Error number that the handlers treat, like 438, as skippable: execution resumes at the next
 	''' statement and nothing is reported.
 	''' </summary>
-	Public Const qbErrNotInVer As Integer = -2147220725
 	
 	''' <summary>
 	''' pRequestMsgSet must be supplied: with the default Nothing, ClearRequests raises an error

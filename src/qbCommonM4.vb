@@ -7,7 +7,6 @@ Partial Module qbCommon
     ''' When EntityQuerySub's handler sees an error with this code, it continues with the next
     ''' statement instead of reporting it.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 
     ''' <summary>
     ''' Returns True when the UOM arrays are ready, and False after an error has been reported. A

@@ -8,7 +8,6 @@ Partial Friend Module qbCommon
     ''' Error number the handlers skip over with Resume Next, so the query carries on past that one
     ''' failing statement.
     ''' </summary>
-    Public Const qbErrNotInVer As Integer = -2147220725
 
 #Region "Price Level query functions"
     ''' <summary>

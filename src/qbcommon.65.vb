@@ -11,10 +11,7 @@ Partial Module qbCommon
     ''' The query's error handler compares Err.Number with these: qbErrNotInVer resumes at the next
     ''' statement, and qbErrCommErr also dumps the request and response XML to the debug log.
     ''' </summary>
-    Public Const qbErrNotInVer = &H8004030B 'Unable to change runtime version
 
-    Public Const qbErrCommErr = &H80040403 'General communication error
-    Public Const qbErrOENoConn = &H80040420 'no connection error
 
     'Customer Query
     '-----------------------------------------------------------------------

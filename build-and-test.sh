@@ -1,0 +1,13 @@
+#!/usr/bin/env bash
+# Builds both programs and the tests, then runs the tests under Mono inside Xvfb.
+set -euo pipefail
+cd "$(dirname "$0")"
+dotnet build ixtalia/IXTALIA2Ascend.vbproj -v q -nologo
+dotnet build tests/Tests.vbproj -v q -nologo
+export MONO_IOMAP=all
+cd tests/bin/Debug/net48
+# The program reads its command line at start-up; one that begins with ";" is ignored, so the
+# runner is given the test assembly under that name.
+cp Tests.dll ";Tests.dll"
+xvfb-run -a mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
+  ";Tests.dll" -parallel none -noshadow "$@"

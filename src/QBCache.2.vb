@@ -1,0 +1,54 @@
+Option Strict Off
+Option Explicit On
+
+Imports Interop.QBFC13
+
+Partial Module QBCache
+
+    ''' <summary>
+    ''' Returns the item inside an item-return union, chosen by its ortype, which pOutOrir gives
+    ''' back; -1 and Nothing when there is none. Unlike GetItemRetObjFromOrItemRet it only logs a
+    ''' missing item: pReportIfNone also tells the user, and pStopIfNone breaks while testing.
+    ''' </summary>
+    Public Function GetItemRetFromOrType(ByVal pOrObj As IORItemRet, Optional ByVal pStopIfNone As Boolean = False,
+                                         Optional ByVal pReportIfNone As Boolean = False, Optional ByRef pOutOrir As ENORItemRet = -1) As Object
+        Dim RetVal As Object = Nothing
+
+        On Error GoTo LocalErr
+        pOutOrir = -1
+        If pOrObj IsNot Nothing Then
+            pOutOrir = pOrObj.ortype
+            Select Case pOutOrir
+                Case ENORItemRet.orirItemServiceRet : RetVal = pOrObj.ItemServiceRet
+                Case ENORItemRet.orirItemInventoryRet : RetVal = pOrObj.ItemInventoryRet
+                Case ENORItemRet.orirItemInventoryAssemblyRet : RetVal = pOrObj.ItemInventoryAssemblyRet
+                Case ENORItemRet.orirItemNonInventoryRet : RetVal = pOrObj.ItemNonInventoryRet
+                Case ENORItemRet.orirItemOtherChargeRet : RetVal = pOrObj.ItemOtherChargeRet
+                Case ENORItemRet.orirItemSubtotalRet : RetVal = pOrObj.ItemSubtotalRet
+                Case ENORItemRet.orirItemDiscountRet : RetVal = pOrObj.ItemDiscountRet
+                Case ENORItemRet.orirItemPaymentRet : RetVal = pOrObj.ItemPaymentRet
+                Case ENORItemRet.orirItemSalesTaxRet : RetVal = pOrObj.ItemSalesTaxRet
+                Case ENORItemRet.orirItemSalesTaxGroupRet : RetVal = pOrObj.ItemSalesTaxGroupRet
+                Case ENORItemRet.orirItemGroupRet : RetVal = pOrObj.ItemGroupRet
+                Case ENORItemRet.orirItemFixedAssetRet : RetVal = pOrObj.ItemFixedAssetRet
+            End Select
+        End If
+        If RetVal Is Nothing Then
+            Msg = "Get Item Ret From Or Type - no item, ortype=" & pOutOrir
+            GoTo NoItem
+        End If
+        Return RetVal
+
+LocalErr:
+        Ern = Err.Number
+        Erd = Err.Description
+        Msg = "Get Item Ret From Or Type Err=" & Ern & " " & Erd
+        Resume NoItem
+NoItem:
+        fnDebug(Msg, 5, False, True, True)
+        If pReportIfNone Then DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        If pStopIfNone AndAlso MyTesting Then Stop
+        Return Nothing
+    End Function
+
+End Module

@@ -1,0 +1,85 @@
+Option Strict Off
+Option Explicit On
+Imports System.Collections.Generic
+Imports System.Linq
+Imports System.Windows.Forms
+
+''' <summary>
+''' Starts the program once per test run as a user does: the data folder and the QuickBooks
+''' stand-in's company point at a temporary folder, frmMain is shown (its Load runs
+''' aIIFImporterM.Main), and the program's questions are answered as a user would.
+''' </summary>
+Friend Module ProgramStart
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "iif-tests-" & Process.GetCurrentProcess().Id)
+    ''' <summary>Every question the program asked, with the button pressed.</summary>
+    Public ReadOnly Asked As New List(Of String)
+    ''' <summary>Answers by a part of the question's text; any other question gets its first button.</summary>
+    Public ReadOnly Answers As New Dictionary(Of String, String) From {{"different edition", "No"}}
+    Private Answerer As System.Threading.Timer
+    Private LastBox As Form
+
+    Public Function Started() As frmMain
+        If Answerer Is Nothing Then
+            Environment.SetEnvironmentVariable("ALLUSERSPROFILE", Root)
+            Environment.SetEnvironmentVariable("Public", Root)
+            Environment.SetEnvironmentVariable("QBSTANDIN_COMPANY", Path.Combine(Root, "company.xml"))
+            Dim Prod As String = Path.Combine(Root, "Documents", "LorveTor", "IIFImporter2")
+            Directory.CreateDirectory(Prod)
+            ' The update check needs the maker's server: the user's setting turns it off.
+            File.WriteAllText(Path.Combine(Prod, "IIFImporter2.ini"), "[frmSettings]" & vbCrLf & "chkDontCheckUpdates=True" & vbCrLf)
+            Answerer = New System.Threading.Timer(AddressOf Answer, Nothing, 300, 300)
+        End If
+        Dim FM As frmMain = aIIFImporterM.FormMain
+        If Not CommonM.MainComplete Then
+            FM.Show()
+            Application.DoEvents()
+        End If
+        Return FM
+    End Function
+
+    ''' <summary>Presses a button of the modal box on top, as chosen by Answers.</summary>
+    Private Sub Answer(ByVal pState As Object)
+        Try
+            Dim Box As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+            If Box Is Nothing OrElse Box Is LastBox Then Return
+            Dim Texts As String = String.Join(" ", AllControls(Box).Where(Function(c) Not TypeOf c Is Button).Select(Function(c) c.Text))
+            ' Mono's message box draws its text itself and keeps it in a field.
+            Dim MsgField = Box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If MsgField IsNot Nothing Then Texts = MsgField.GetValue(Box) & " " & Texts
+            Dim Buttons = AllControls(Box).OfType(Of Button)().Where(Function(b) b.Visible).ToList()
+            If Buttons.Count = 0 Then Return
+            Dim Pick As Button = Buttons(0)
+            For Each kv In Answers
+                If Texts.IndexOf(kv.Key, StringComparison.OrdinalIgnoreCase) >= 0 Then
+                    Pick = If(Buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = kv.Value), Pick)
+                End If
+            Next
+            LastBox = Box
+            SyncLock Asked
+                Asked.Add(Box.Text & ": " & Texts & " -> " & Pick.Text)
+            End SyncLock
+            Console.WriteLine("[question] " & Box.Text & ": " & Texts & " -> " & Pick.Text)
+            Box.BeginInvoke(New MethodInvoker(AddressOf Pick.PerformClick))
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Function AllControls(ByVal pParent As Control) As IEnumerable(Of Control)
+        Return pParent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+End Module
+
+''' <summary>Job 1: the program's own start-up.</summary>
+Public Class StartUpTests
+    <Fact>
+    Public Sub StartUpSetsThePathsMakesTheFoldersAndStaysInTrial()
+        Dim FM As frmMain = ProgramStart.Started()
+        Assert.True(CommonM.MainComplete)
+        Assert.StartsWith(ProgramStart.Root, OSCommon.ProdPath.Replace("\", "/"))
+        Assert.True(Directory.Exists(OSCommon.ProdPath.Replace("\", "/")))
+        Assert.True(Directory.Exists(OSCommon.CTLPath.Replace("\", "/")))
+        Assert.True(CommonM.pvTrial)
+        Assert.Contains("TRIAL", FM.Text)
+        Assert.Contains(ProgramStart.Asked, Function(q) q.Contains("Trial"))
+    End Sub
+End Class

@@ -1,0 +1,106 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' The settings forms (job 10): what is set on them survives a restart through the INI, and an
+''' option of frmSettings changes what an import sends to QuickBooks (job 2).
+''' </summary>
+Public Class SettingsFormsTests
+
+    ''' <summary>
+    ''' A text box, a check box, an option of a control array and a checked list item, set on
+    ''' frmSettings and frmSettingsBase, go to the INI through SaveSettings; at the next start the
+    ''' forms' Logical_Form_Load reads them back into new forms.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsSavedToTheIniAreReadBackAtTheNextStart()
+        ProgramStart.Started()
+        Try
+            SetForced("Forced Customer", True, 1, True)
+            CommonM.SaveSettings()
+            Dim Ini As String = File.ReadAllText(CommonM.iniFFn)
+            Assert.Contains("txtCustomerIfNeeded=Forced Customer", Ini)
+            Assert.Contains("optOverrideHidden(1)=True", Ini)
+
+            NextStart()
+            With aIIFImporterM.FormSettings
+                Assert.Equal("Forced Customer", .txtCustomerIfNeeded.Text)
+                Assert.True(.chkForceCustomer.Checked)
+                Assert.True(.optOverrideHidden(1).Checked)
+                Assert.False(.optOverrideHidden(0).Checked)
+            End With
+            Assert.True(aIIFImporterM.FormSettingsBase.lstOptMisc.GetItemChecked(1))
+        Finally
+            SetForced("", False, 0, False)
+            CommonM.SaveSettings()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The same customer record (HIDDEN N) imported through PreDoIt makes an active customer with
+    ''' frmSettings' "as the HIDDEN field says" and an inactive one with "All inactive".
+    ''' </summary>
+    <Fact>
+    Public Sub CustomerStatusOptionOfFrmSettingsDecidesWhatTheImportSends()
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim Dir As String = Path.Combine(Path.GetTempPath(), "SettingsFormsTests")
+        Dim Stamp As String = Now.ToString("HHmmssfff")
+        Directory.CreateDirectory(Dir)
+        Try
+            ImportCustomer(FM, Dir, "Status File " & Stamp, 0)
+            ImportCustomer(FM, Dir, "Status Inactive " & Stamp, 1)
+            Assert.True(IsActive("Status File " & Stamp))
+            Assert.False(IsActive("Status Inactive " & Stamp))
+        Finally
+            aIIFImporterM.FormSettings.optOverrideHidden(0).Checked = True
+        End Try
+    End Sub
+
+    Private Shared Sub SetForced(ByVal pCust As String, ByVal pForce As Boolean, ByVal pHidden As Integer, ByVal pMisc As Boolean)
+        With aIIFImporterM.FormSettings
+            .txtCustomerIfNeeded.Text = pCust
+            .chkForceCustomer.Checked = pForce
+            .optOverrideHidden(pHidden).Checked = True
+        End With
+        aIIFImporterM.FormSettingsBase.lstOptMisc.SetItemChecked(1, pMisc)
+    End Sub
+
+    ''' <summary>
+    ''' What a new run has: new settings forms, the INI not yet read, and the other forms registered
+    ''' again as the start registers them.
+    ''' </summary>
+    Private Shared Sub NextStart()
+        Dim Old() As System.Windows.Forms.Form = CommonM.FormsAR
+        IIFImporter2.My.MyProject.Forms.frmSettingsBase = Nothing
+        IIFImporter2.My.MyProject.Forms.frmInternal = Nothing
+        IIFImporter2.My.MyProject.Forms.frmSettings = Nothing
+        aIIFImporterM.FormSettingsBase = IIFImporter2.My.MyProject.Forms.frmSettingsBase
+        aIIFImporterM.FormInternal = IIFImporter2.My.MyProject.Forms.frmInternal
+        aIIFImporterM.FormSettings = IIFImporter2.My.MyProject.Forms.frmSettings
+        ReDim CommonM.FormsAR(UBound(Old))
+        ReDim CommonM.CtlCollectionAR(UBound(Old))
+        CommonM.iniNdx = 0
+        For Each F As System.Windows.Forms.Form In Old
+            If F IsNot Nothing AndAlso Not F.IsDisposed Then CommonM.CreateCtlCollection(F, -3)
+        Next
+        Assert.True(aIIFImporterM.FormSettingsBase.Logical_Form_Load())
+        Assert.True(aIIFImporterM.FormInternal.Logical_Form_Load())
+        Assert.True(aIIFImporterM.FormSettings.Logical_Form_Load())
+    End Sub
+
+    Private Shared Sub ImportCustomer(ByVal FM As frmMain, ByVal pDir As String, ByVal pName As String, ByVal pHidden As Integer)
+        Dim Fn As String = pName.Replace(" ", "") & ".iif"
+        File.WriteAllText(Path.Combine(pDir, Fn), "!CUST" & vbTab & "NAME" & vbTab & "HIDDEN" & vbCrLf & "CUST" & vbTab & pName & vbTab & "N" & vbCrLf)
+        aIIFImporterM.FormSettings.optOverrideHidden(pHidden).Checked = True
+        FM.filIIF.Path = pDir
+        FM.filIIF.ClearSelected()
+        FM.filIIF.SetSelected(FM.filIIF.Items.IndexOf(Fn), True)
+        FM.PreDoIt()
+    End Sub
+
+    Private Shared Function IsActive(ByVal pName As String) As Boolean
+        Dim Ret As Object = Nothing
+        Assert.True(qbCommon.CustomerQuerySub(Ret, pName, "ALL"), pName & " not in QuickBooks: " & aIIFImporterM.FormMain.lblMsg.Text)
+        Return Ret.IsActive.GetValue
+    End Function
+End Class
