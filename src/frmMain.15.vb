@@ -453,14 +453,14 @@ CheckHeader:     'Now have name (row) of field from file and QB field in a line
             GoTo L6
         End If
 ' L3 stores the transaction header. It marks a transaction as open, clears HdrWritten, and
-' snapshots the raw line, its fields and sNdxAR into tHdr, TrnsHdrAR and tNdxAR before DoTrnsHdr
-' runs.
+' snapshots the raw line, its fields and the !TRNS map (xNdxAR) into tHdr, TrnsHdrAR and tNdxAR
+' before DoTrnsHdr runs.
 L3:
         bInTrns = True
         HdrWritten = False
         tHdr = OrigRec
         TrnsHdrAR = VB6.CopyArray(Flds)
-        tNdxAR = VB6.CopyArray(sNdxAR)
+        tNdxAR = VB6.CopyArray(xNdxAR)
         L = L
         L = L
         DoTrnsHdr()

@@ -1190,9 +1190,9 @@ Partial Module qbCommon
     Public ItemDiscountAdd As IItemDiscountAdd
     Public ItemDiscountMod As IItemDiscountMod
     ''' <summary>
-    ''' SupQtyTypesAR holds SDK item-type enum values.
+    ''' SupQtyTypesAR holds SDK item-type enum values: the item types whose lines take a quantity.
     ''' </summary>
-    Public SupQtyTypesAR() As ENORItemRet
+    Public SupQtyTypesAR() As ENORItemRet = {ENORItemRet.orirItemServiceRet, ENORItemRet.orirItemInventoryRet, ENORItemRet.orirItemNonInventoryRet, ENORItemRet.orirItemOtherChargeRet, ENORItemRet.orirItemInventoryAssemblyRet}
     Public TxnID As String
     Public TxnLineID As String
     ''' <summary>

@@ -1,0 +1,40 @@
+Option Strict Off
+Option Explicit On
+Imports System.Xml.Linq
+Imports System.Linq
+
+''' <summary>Job 2: an IIF file imported from frmMain's Go button reaches QuickBooks.</summary>
+Public Class ImportTests
+
+    ''' <summary>Writes pText as pFn in a new folder and imports it with frmMain's Go button.</summary>
+    Friend Shared Function ImportWithGo(ByVal pFn As String, ByVal pText As String) As XElement
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim Dir As String = Path.Combine(ProgramStart.Root, "in-" & Now.Ticks)
+        Directory.CreateDirectory(Dir)
+        File.WriteAllText(Path.Combine(Dir, pFn), pText.Replace("|", vbTab))
+        FM.filIIF.Path = Dir
+        FM.filIIF.ClearSelected()
+        FM.filIIF.SetSelected(FM.filIIF.Items.IndexOf(pFn), True)
+        FM.cmdGO.PerformClick()
+        Return XElement.Load(Path.Combine(ProgramStart.Root, "company.xml"))
+    End Function
+
+    <Fact>
+    Public Sub CustomerItemAndInvoiceReachTheCompany()
+        Dim Co As XElement = ImportWithGo("inv.iif",
+            "!CUST|NAME|BADDR1|PHONE1" & vbCrLf & "CUST|Harbor Cafe|1 Pier St|555-0111" & vbCrLf &
+            "!INVITEM|NAME|INVITEMTYPE|DESC|ACCNT|PRICE" & vbCrLf & "INVITEM|Espresso Beans|SERV|Beans per kg|Sales|20.00" & vbCrLf &
+            "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf &
+            "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM|INVITEM|QNTY|PRICE" & vbCrLf & "!ENDTRNS" & vbCrLf &
+            "TRNS|INVOICE|7/1/2024|Accounts Receivable|Harbor Cafe|60.00|5001" & vbCrLf &
+            "SPL|INVOICE|7/1/2024|Sales||-60.00|5001|Espresso Beans|-3|20.00" & vbCrLf & "ENDTRNS" & vbCrLf)
+        Assert.Contains(Co.Elements("CustomerRet"), Function(c) c.Element("Name").Value = "Harbor Cafe")
+        Assert.Contains(Co.Elements("ItemServiceRet"), Function(c) c.Element("Name").Value = "Espresso Beans")
+        Dim Inv As XElement = Co.Elements("InvoiceRet").Single(Function(i) i.Element("RefNumber").Value = "5001")
+        Assert.Equal("Harbor Cafe", Inv.Element("CustomerRef").Element("FullName").Value)
+        Assert.Equal("Espresso Beans", Inv.Descendants("ItemRef").First().Element("FullName").Value)
+        Assert.Equal(3.0, Val(Inv.Descendants("Quantity").First().Value))
+        Assert.Equal(60.0, Val(Inv.Element("Subtotal").Value))
+        Assert.DoesNotContain(ProgramStart.Asked, Function(q) q.Contains("Err="))
+    End Sub
+End Class
