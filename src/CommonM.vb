@@ -605,7 +605,7 @@ Partial Module CommonM
     Public CurryyYY As String
     Public iCurryyyy As Short
 
-    Public MyCustAR() As String
+    Public MyCustAR() As String = {}
     Public MyCustLevelAR() As String
     Public MyCountryAR() As String
     Public MyRegOwnerAR() As String

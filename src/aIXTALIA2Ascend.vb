@@ -117,7 +117,7 @@ Module aIXTALIA2Ascend
         ThisVerNo = s
         ReDim TheCountsAR(10)
         ReDim TheAmtsAR(TheAmtsMaxEn)
-        CurrDateYYYYMMYY = GetDateTimeDBFormat(Today)
+        CurrDateYYYYMMYY = GetDateTimeDBFormat((Today))
 
         ' A command line starting with a semicolon is ignored, and MyCommand keeps its previous
         ' value.
