@@ -37,4 +37,16 @@ Public Class ImportTests
         Assert.Equal(60.0, Val(Inv.Element("Subtotal").Value))
         Assert.DoesNotContain(ProgramStart.Asked, Function(q) q.Contains("Err="))
     End Sub
+
+    ''' <summary>Job 7: File > Delete transactions, given the file that added them, deletes them.</summary>
+    <Fact>
+    Public Sub TransactionsOfAnIifFileAreDeleted()
+        Dim Text As String = "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &
+            "TRNS|INVOICE|7/2/2024|Accounts Receivable|Pier Bakery|15.00|5002" & vbCrLf & "SPL|INVOICE|7/2/2024|Sales||-15.00|5002" & vbCrLf & "ENDTRNS" & vbCrLf
+        Assert.Contains(ImportWithGo("del.iif", Text).Elements("InvoiceRet"), Function(i) i.Element("RefNumber").Value = "5002")
+        ProgramStart.FileToOpen = Path.Combine(aIIFImporterM.FormMain.filIIF.Path.Replace("\", "/"), "del.iif")
+        aIIFImporterM.FormMain.ToolStripMenuDeleteTrns.PerformClick()
+        Dim Co As XElement = XElement.Load(Path.Combine(ProgramStart.Root, "company.xml"))
+        Assert.DoesNotContain(Co.Elements("InvoiceRet"), Function(i) i.Element("RefNumber").Value = "5002")
+    End Sub
 End Class

@@ -15,6 +15,8 @@ Friend Module ProgramStart
     Public ReadOnly Asked As New List(Of String)
     ''' <summary>Answers by a part of the question's text; any other question gets its first button.</summary>
     Public ReadOnly Answers As New Dictionary(Of String, String) From {{"different edition", "No"}}
+    ''' <summary>The file that the next Open file dialog is given.</summary>
+    Public FileToOpen As String = ""
     Private Answerer As System.Threading.Timer
     Private LastBox As Form
 
@@ -48,6 +50,16 @@ Friend Module ProgramStart
             If MsgField IsNot Nothing Then Texts = MsgField.GetValue(Box) & " " & Texts
             Dim Buttons = AllControls(Box).OfType(Of Button)().Where(Function(b) b.Visible).ToList()
             If Buttons.Count = 0 Then Return
+            If Box.Text = "Open" AndAlso FileToOpen <> "" Then
+                Dim Fn As String = FileToOpen
+                FileToOpen = ""
+                LastBox = Box
+                Box.BeginInvoke(New MethodInvoker(Sub()
+                                                      AllControls(Box).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Fn
+                                                      Buttons.First(Function(b) b.Text = "Open").PerformClick()
+                                                  End Sub))
+                Return
+            End If
             Dim Pick As Button = Buttons(0)
             For Each kv In Answers
                 If Texts.IndexOf(kv.Key, StringComparison.OrdinalIgnoreCase) >= 0 Then
