@@ -9,5 +9,13 @@ cd tests/bin/Debug/net48
 # The program reads its command line at start-up; one that begins with ";" is ignored, so the
 # runner is given the test assembly under that name.
 cp Tests.dll ";Tests.dll"
+out=$(mktemp)
+set +e
 xvfb-run -a mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
-  ";Tests.dll" -parallel none -noshadow "$@"
+  ";Tests.dll" -parallel none -noshadow "$@" | tee "$out"
+rc=${PIPESTATUS[0]}
+set -e
+sed -n 's/.*Total: \([0-9]*\), Errors: [0-9]*, Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3/p' "$out" |
+  while read -r t f s; do echo "$((t - f - s)) passed, $f failed, $s skipped"; done
+rm -f "$out"
+exit "$rc"

@@ -1,0 +1,129 @@
+Option Strict Off
+Option Explicit On
+Imports System.Xml.Linq
+
+''' <summary>
+''' Receive payments, credit memos and bill payments (DoReceivePayments, DoCreditMemos, DoBillPMT):
+''' an IIF file with a transaction and then its payment or credit is imported from frmMain, and the
+''' stand-in's company file shows the payment or credit applied.
+''' </summary>
+Public Class PaymentsTests
+
+    ''' <summary>A PAYMENT whose split memo names an open invoice is applied to that invoice.</summary>
+    <Fact>
+    Public Sub PaymentIsAppliedToItsOpenInvoice()
+        Dim S As String = Now.ToString("HHmmssfff")
+        Dim FM As frmMain = ProgramStart.Started()
+        FM.optRPApplyByTrans.Checked = True
+        Try
+            Import(FM, "Pay" & S, Lists(S) &
+                Trns("INVOICE", "01/15/2024", "Accounts Receivable", "Pay Cust " & S, "100.00", "I" & S, "") &
+                Spl("INVOICE", "01/15/2024", "Pay Sales " & S, "Pay Cust " & S, "-100.00", "I" & S, "", "Pay Item " & S & vbTab & "100" & vbTab & "-1") & "ENDTRNS" & vbCrLf &
+                Trns("PAYMENT", "01/20/2024", "Undeposited Funds", "Pay Cust " & S, "100.00", "C" & S, "") &
+                Spl("PAYMENT", "01/20/2024", "Accounts Receivable", "Pay Cust " & S, "-100.00", "C" & S, "I" & S, "") & "ENDTRNS" & vbCrLf)
+        Finally
+            FM.optRPApplyAuto.Checked = True
+        End Try
+        Dim Co As XElement = Company()
+        Dim Inv As XElement = Rec(Co, "InvoiceRet", "I" & S)
+        Dim Pay As XElement = Rec(Co, "ReceivePaymentRet", "C" & S)
+        Assert.NotNull(Inv)
+        Assert.NotNull(Pay)
+        Assert.True(Applies(Pay, CStr(Inv.Element("TxnID"))), Pay.ToString())
+        Assert.Equal(0.0, Val(CStr(Inv.Element("BalanceRemaining"))))
+    End Sub
+
+    ''' <summary>A CREDIT MEMO whose split memo names an invoice is added and set as a credit on it.</summary>
+    <Fact>
+    Public Sub CreditMemoIsAppliedToItsInvoice()
+        Dim S As String = Now.ToString("HHmmssfff")
+        Dim FM As frmMain = ProgramStart.Started()
+        FM.optCMApplyByTrans.Checked = True
+        Try
+            Import(FM, "CM" & S, Lists(S) &
+                Trns("INVOICE", "01/15/2024", "Accounts Receivable", "Pay Cust " & S, "100.00", "J" & S, "") &
+                Spl("INVOICE", "01/15/2024", "Pay Sales " & S, "Pay Cust " & S, "-100.00", "J" & S, "", "Pay Item " & S & vbTab & "100" & vbTab & "-1") & "ENDTRNS" & vbCrLf &
+                Trns("CREDIT MEMO", "01/18/2024", "Accounts Receivable", "Pay Cust " & S, "-40.00", "M" & S, "") &
+                Spl("CREDIT MEMO", "01/18/2024", "Pay Sales " & S, "Pay Cust " & S, "40.00", "M" & S, "J" & S, "Pay Item " & S & vbTab & "40" & vbTab & "1") & "ENDTRNS" & vbCrLf)
+        Finally
+            FM.optCMApplyDont.Checked = True
+        End Try
+        Dim Co As XElement = Company()
+        Dim Inv As XElement = Rec(Co, "InvoiceRet", "J" & S)
+        Dim CM As XElement = Rec(Co, "CreditMemoRet", "M" & S)
+        Assert.NotNull(Inv)
+        Assert.NotNull(CM)
+        Dim CMTxnID As String = CStr(CM.Element("TxnID"))
+        Assert.True(Inv.Descendants().Any(Function(e) Not e.HasElements AndAlso e.Name.LocalName.EndsWith("TxnID") AndAlso e.Value = CMTxnID), Inv.ToString())
+    End Sub
+
+    ''' <summary>A BILLPMT with the bill's reference number pays that bill by check.</summary>
+    <Fact>
+    Public Sub BillPaymentPaysItsBill()
+        Dim S As String = Now.ToString("HHmmssfff")
+        Dim FM As frmMain = ProgramStart.Started()
+        Import(FM, "BP" & S,
+            "!VEND" & vbTab & "NAME" & vbCrLf & "VEND" & vbTab & "Pay Vend " & S & vbCrLf &
+            "!ACCNT" & vbTab & "NAME" & vbTab & "ACCNTTYPE" & vbCrLf &
+            "ACCNT" & vbTab & "Pay Bank " & S & vbTab & "BANK" & vbCrLf & "ACCNT" & vbTab & "Pay Exp " & S & vbTab & "EXP" & vbCrLf & Hdr() &
+            Trns("BILL", "01/10/2024", "Accounts Payable", "Pay Vend " & S, "-75.00", "B" & S, "") &
+            Spl("BILL", "01/10/2024", "Pay Exp " & S, "Pay Vend " & S, "75.00", "B" & S, "", "") & "ENDTRNS" & vbCrLf &
+            Trns("BILLPMT", "01/25/2024", "Pay Bank " & S, "Pay Vend " & S, "-75.00", "B" & S, "") &
+            Spl("BILLPMT", "01/25/2024", "Accounts Payable", "Pay Vend " & S, "75.00", "B" & S, "", "") & "ENDTRNS" & vbCrLf)
+        Dim Co As XElement = Company()
+        Dim Bill As XElement = Rec(Co, "BillRet", "B" & S)
+        Assert.NotNull(Bill)
+        Dim BillTxnID As String = CStr(Bill.Element("TxnID"))
+        Assert.True(Co.Elements("BillPaymentCheckRet").Any(Function(p) Applies(p, BillTxnID)), "no bill payment check applied to B" & S)
+        Assert.Equal("true", CStr(Bill.Element("IsPaid")))
+    End Sub
+
+    ''' <summary>Writes pText to a folder of its own and imports it as frmMain's GO does.</summary>
+    Private Shared Sub Import(ByVal FM As frmMain, ByVal pName As String, ByVal pText As String)
+        Dim Dir As String = Path.Combine(ProgramStart.Root, "PaymentsTests")
+        Dim Fn As String = pName & ".iif"
+        Directory.CreateDirectory(Dir)
+        File.WriteAllText(Path.Combine(Dir, Fn), pText)
+        FM.chkDoAllLists.Checked = True
+        FM.chkDoAllTrans.Checked = True
+        FM.filIIF.Path = Dir
+        FM.filIIF.Refresh()
+        FM.filIIF.ClearSelected()
+        FM.filIIF.SetSelected(FM.filIIF.Items.IndexOf(Fn), True)
+        FM.PreDoIt()
+    End Sub
+
+    ''' <summary>An income account, a customer and a service item of their own for each run.</summary>
+    Private Shared Function Lists(ByVal S As String) As String
+        Return "!ACCNT" & vbTab & "NAME" & vbTab & "ACCNTTYPE" & vbCrLf & "ACCNT" & vbTab & "Pay Sales " & S & vbTab & "INC" & vbCrLf &
+            "!CUST" & vbTab & "NAME" & vbCrLf & "CUST" & vbTab & "Pay Cust " & S & vbCrLf &
+            "!INVITEM" & vbTab & "NAME" & vbTab & "INVITEMTYPE" & vbTab & "ACCNT" & vbCrLf & "INVITEM" & vbTab & "Pay Item " & S & vbTab & "SERV" & vbTab & "Pay Sales " & S & vbCrLf & Hdr()
+    End Function
+
+    Private Shared Function Hdr() As String
+        Return "!TRNS" & vbTab & "TRNSTYPE" & vbTab & "DATE" & vbTab & "ACCNT" & vbTab & "NAME" & vbTab & "AMOUNT" & vbTab & "DOCNUM" & vbTab & "MEMO" & vbCrLf &
+            "!SPL" & vbTab & "TRNSTYPE" & vbTab & "DATE" & vbTab & "ACCNT" & vbTab & "NAME" & vbTab & "AMOUNT" & vbTab & "DOCNUM" & vbTab & "MEMO" & vbTab & "INVITEM" & vbTab & "PRICE" & vbTab & "QNTY" & vbCrLf &
+            "!ENDTRNS" & vbCrLf
+    End Function
+
+    Private Shared Function Trns(ParamArray pFlds() As String) As String
+        Return "TRNS" & vbTab & String.Join(vbTab, pFlds) & vbCrLf
+    End Function
+
+    Private Shared Function Spl(ParamArray pFlds() As String) As String
+        Return "SPL" & vbTab & String.Join(vbTab, pFlds) & vbCrLf
+    End Function
+
+    ''' <summary>The stand-in's company file, as QuickBooks keeps it after the import.</summary>
+    Private Shared Function Company() As XElement
+        Return XDocument.Load(qbCommon.QBCompanyFileNameCurr).Root
+    End Function
+
+    Private Shared Function Rec(ByVal pCo As XElement, ByVal pType As String, ByVal pRefNo As String) As XElement
+        Return pCo.Elements(pType).FirstOrDefault(Function(e) CStr(e.Element("RefNumber")) = pRefNo)
+    End Function
+
+    Private Shared Function Applies(ByVal pPayment As XElement, ByVal pTxnID As String) As Boolean
+        Return pPayment.Descendants("AppliedToTxnRet").Any(Function(a) CStr(a.Element("TxnID")) = pTxnID)
+    End Function
+End Class
