@@ -27,6 +27,7 @@ Public Class CommonHeaderTests
 
     <Fact>
     Public Sub HeaderLinePutsEachFieldAtItsColumn()
+        ProgramStart.Started()
         Dim s As String = ""
         ' Case is ignored and "_" dropped, so "Doc_Num" is DOCNUM.
         Assert.True(ReadHeader("!SPL" & vbTab & "TRNSTYPE" & vbTab & "DATE" & vbTab & "ACCNT" & vbTab & "NAME" & vbTab &
@@ -53,6 +54,7 @@ Public Class CommonHeaderTests
 
     <Fact>
     Public Sub EveryIndexNameHasItsOwnColumnName()
+        ProgramStart.Started()
         CommonHeaderM.CommonHeaderHouseKeeper()
         Assert.Equal("NAME", CommonHeaderM.IIFNamesAR(CommonHeaderM.pgmFName))
         Assert.Equal("CUSTFLD15", CommonHeaderM.IIFNamesAR(CommonHeaderM.pgmFCustFld15))
@@ -65,6 +67,7 @@ Public Class CommonHeaderTests
 
     <Fact>
     Public Sub InvItemRecordReachesQuickBooksWithItsFields()
+        ProgramStart.Started()
         Dim f As frmMain = aIIFImporterM.FormMain
         Dim sReason As String = ""
         Dim oItem As Object = Nothing
@@ -86,6 +89,7 @@ Public Class CommonHeaderTests
 
     <Fact>
     Public Sub VendRecordReachesQuickBooksWithItsFields()
+        ProgramStart.Started()
         Dim sReason As String = ""
         Assert.True(qbCommon.QBOpen("", "", ENOpenMode.omDontCare, ENConnectionType.ctLocalQBD, True, sReason), sReason)
         Assert.True(ReadHeader("!VEND" & vbTab & "NAME" & vbTab & "ADDR1" & vbTab & "ADDR2" & vbTab & "ADDR3" & vbTab & "PHONE1" & vbTab &

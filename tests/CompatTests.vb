@@ -21,6 +21,7 @@ Public Class CompatTests
 
     <Fact>
     Public Sub AboutListsTheLogsOfTheWorkingFolderAndSelectAllPicksThem()
+        ProgramStart.Started()
         Dim sFld As String = NewFolder()
         For Each sFn As String In {"Trans_2.log", "Err_1.log", "Debug_3.log", "notes.txt", "a.iif"}
             System.IO.File.WriteAllText(System.IO.Path.Combine(sFld, sFn), "x")
@@ -49,6 +50,7 @@ Public Class CompatTests
 
     <Fact>
     Public Sub DeleteOldFilesRemovesOnlyOldLogsOfThePattern()
+        ProgramStart.Started()
         Dim sFld As String = NewFolder()
         Dim sOldErr As String = System.IO.Path.Combine(sFld, "Err_old.log")
         Dim sNewErr As String = System.IO.Path.Combine(sFld, "Err_new.log")
@@ -69,6 +71,7 @@ Public Class CompatTests
 
     <Fact>
     Public Sub SysFileBesideTheProgramMovesTheWorkingFolder()
+        ProgramStart.Started()
         Dim sFld As String = NewFolder()
         Dim sWork As String = System.IO.Path.Combine(sFld, "work")
         System.IO.File.WriteAllText(System.IO.Path.Combine(sFld, "IIFImporter2.SYS"), "WF=" & sWork & vbCrLf & "NOSERVER" & vbCrLf)

@@ -120,6 +120,7 @@ Public Class FtpTests
     ''' </summary>
     <Fact>
     Public Sub IXTALIA_ListsACompanysRemoteFolderAndDownloadsItsFiles()
+        ProgramStart.Started()
         Using Srv As New LocalFtpServer()
             Srv.Put("AP/FtpCo/FtpCoAP1.csv", "1,2,3" & vbCrLf)
             Srv.Put("AP/FtpCo/FtpCoAP2.csv", "4,5,6" & vbCrLf)

@@ -116,7 +116,7 @@ Public Class PaymentsTests
 
     ''' <summary>The stand-in's company file, as QuickBooks keeps it after the import.</summary>
     Private Shared Function Company() As XElement
-        Return XDocument.Load(qbCommon.QBCompanyFileNameCurr).Root
+        Return XDocument.Load(Path.Combine(ProgramStart.Root, "company.xml")).Root
     End Function
 
     Private Shared Function Rec(ByVal pCo As XElement, ByVal pType As String, ByVal pRefNo As String) As XElement

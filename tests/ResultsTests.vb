@@ -32,6 +32,7 @@ Public Class ResultsTests
 
     <Fact>
     Public Sub AddedListRecordsReachTheirPages()
+        ProgramStart.Started()
         WithLogFolder(
             Sub()
                 Dim f As frmImportResults = aIIFImporterM.FormImportResults
@@ -60,6 +61,7 @@ Public Class ResultsTests
 
     <Fact>
     Public Sub AddedTransactionsReachTheTransactionsPageAndErrorsDoNot()
+        ProgramStart.Started()
         WithLogFolder(
             Sub()
                 Dim f As frmImportResults = aIIFImporterM.FormImportResults
@@ -82,6 +84,7 @@ Public Class ResultsTests
 
     <Fact>
     Public Sub ClosingTheResultsWindowKeepsItsRowsAndLaterOnes()
+        ProgramStart.Started()
         WithLogFolder(
             Sub()
                 Dim f As frmImportResults = aIIFImporterM.FormImportResults

@@ -43,7 +43,8 @@ Namespace Interop.QBFC13
         End Sub
 
         Public Function GetCurrentCompanyFileName() As String
-            Return mFile
+            ' QuickBooks names the file as Windows does, with backslashes.
+            Return mFile.Replace("/", "\")
         End Function
 
         Public Function CreateMsgSetRequest(pCountry As String, pMajor As Short, pMinor As Short) As IMsgSetRequest
