@@ -58,4 +58,15 @@ Public Class JobTests
             CommonM.ArgAR = Split("", "/") : CommonM.ArgCnt = 0
         End Try
     End Sub
+
+    ''' <summary>Job 15: with no answer from the maker's server, activation refuses and the trial stays.</summary>
+    <Fact>
+    Public Sub ActivationWithNoServerReplyRefusesAndTheTrialStays()
+        ProgramStart.Started()
+        Dim Reason As String = ""
+        Assert.False(IIFImporter2.My.MyProject.Forms.frmRegister.DoRegistration("", False, Reason))
+        Assert.Contains("Activation Failure", Reason)
+        Assert.True(CommonM.pvTrial)
+        Assert.Contains("TRIAL", aIIFImporterM.FormMain.Text)
+    End Sub
 End Class
