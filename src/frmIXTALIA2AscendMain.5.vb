@@ -71,7 +71,7 @@ FormHouseKeeperErr:
 
   Private Sub cmdSaveSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSaveSettings.Click
     iniChanged = True
-    SaveSettings()
+    SaveSettingsDoIt(Me)
   End Sub
 
   Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
@@ -88,10 +88,10 @@ FormHouseKeeperErr:
   Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
     retB = MsgBox("Are you sure you want to save the settings and close the program?", MsgBoxStyle.YesNo)
     If retB = MsgBoxResult.Yes Then
-      ' The settings are marked as changed before SaveSettings, the same as the Save Settings
+      ' The settings are marked as changed before the form's save, the same as the Save Settings
       ' button does.
       iniChanged = True
-      SaveSettings()
+      SaveSettingsDoIt(Me)
       CloseEnd()
     End If
   End Sub
