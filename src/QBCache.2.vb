@@ -6,9 +6,9 @@ Imports Interop.QBFC13
 Partial Module QBCache
 
     ''' <summary>
-    ''' Returns the item inside an item-return union, chosen by its ortype, which pOutOrir gives
-    ''' back; -1 and Nothing when there is none. Unlike GetItemRetObjFromOrItemRet it only logs a
-    ''' missing item: pReportIfNone also tells the user, and pStopIfNone breaks while testing.
+    ''' Returns the item inside an item-return union, unwrapped by GetItemRetObjFromOrItemRet, with
+    ''' its ortype in pOutOrir; -1 and Nothing when there is none. A missing item is only logged:
+    ''' pReportIfNone also tells the user, and pStopIfNone breaks while testing.
     ''' </summary>
     Public Function GetItemRetFromOrType(ByVal pOrObj As IORItemRet, Optional ByVal pStopIfNone As Boolean = False,
                                          Optional ByVal pReportIfNone As Boolean = False, Optional ByRef pOutOrir As ENORItemRet = -1) As Object
@@ -16,23 +16,7 @@ Partial Module QBCache
 
         On Error GoTo LocalErr
         pOutOrir = -1
-        If pOrObj IsNot Nothing Then
-            pOutOrir = pOrObj.ortype
-            Select Case pOutOrir
-                Case ENORItemRet.orirItemServiceRet : RetVal = pOrObj.ItemServiceRet
-                Case ENORItemRet.orirItemInventoryRet : RetVal = pOrObj.ItemInventoryRet
-                Case ENORItemRet.orirItemInventoryAssemblyRet : RetVal = pOrObj.ItemInventoryAssemblyRet
-                Case ENORItemRet.orirItemNonInventoryRet : RetVal = pOrObj.ItemNonInventoryRet
-                Case ENORItemRet.orirItemOtherChargeRet : RetVal = pOrObj.ItemOtherChargeRet
-                Case ENORItemRet.orirItemSubtotalRet : RetVal = pOrObj.ItemSubtotalRet
-                Case ENORItemRet.orirItemDiscountRet : RetVal = pOrObj.ItemDiscountRet
-                Case ENORItemRet.orirItemPaymentRet : RetVal = pOrObj.ItemPaymentRet
-                Case ENORItemRet.orirItemSalesTaxRet : RetVal = pOrObj.ItemSalesTaxRet
-                Case ENORItemRet.orirItemSalesTaxGroupRet : RetVal = pOrObj.ItemSalesTaxGroupRet
-                Case ENORItemRet.orirItemGroupRet : RetVal = pOrObj.ItemGroupRet
-                Case ENORItemRet.orirItemFixedAssetRet : RetVal = pOrObj.ItemFixedAssetRet
-            End Select
-        End If
+        If pOrObj IsNot Nothing Then RetVal = GetItemRetObjFromOrItemRet(pOrObj, pOutOrir)
         If RetVal Is Nothing Then
             Msg = "Get Item Ret From Or Type - no item, ortype=" & pOutOrir
             GoTo NoItem
