@@ -6,22 +6,9 @@ Imports System.Linq
 ''' <summary>Job 2: an IIF file imported from frmMain's Go button reaches QuickBooks.</summary>
 Public Class ImportTests
 
-    ''' <summary>Writes pText as pFn in a new folder and imports it with frmMain's Go button.</summary>
-    Friend Shared Function ImportWithGo(ByVal pFn As String, ByVal pText As String) As XElement
-        Dim FM As frmMain = ProgramStart.Started()
-        Dim Dir As String = Path.Combine(ProgramStart.Root, "in-" & Now.Ticks)
-        Directory.CreateDirectory(Dir)
-        File.WriteAllText(Path.Combine(Dir, pFn), pText.Replace("|", vbTab))
-        FM.filIIF.Path = Dir
-        FM.filIIF.ClearSelected()
-        FM.filIIF.SetSelected(FM.filIIF.Items.IndexOf(pFn), True)
-        FM.cmdGO.PerformClick()
-        Return XElement.Load(Path.Combine(ProgramStart.Root, "company.xml"))
-    End Function
-
     <Fact>
     Public Sub CustomerVendorItemAndInvoiceReachTheCompany()
-        Dim Co As XElement = ImportWithGo("inv.iif",
+        ProgramStart.Import("inv.iif",
             "!CUST|NAME|BADDR1|PHONE1" & vbCrLf & "CUST|Harbor Cafe|1 Pier St|555-0111" & vbCrLf &
             "!VEND|NAME|COMPANYNAME|PHONE1" & vbCrLf & "VEND|Bean Supplier|Bean Supplier Co|555-0122" & vbCrLf &
             "!INVITEM|NAME|INVITEMTYPE|DESC|ACCNT|PRICE" & vbCrLf & "INVITEM|Espresso Beans|SERV|Beans per kg|Sales|20.00" & vbCrLf &
@@ -29,6 +16,7 @@ Public Class ImportTests
             "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM|INVITEM|QNTY|PRICE" & vbCrLf & "!ENDTRNS" & vbCrLf &
             "TRNS|INVOICE|7/1/2024|Accounts Receivable|Harbor Cafe|60.00|5001" & vbCrLf &
             "SPL|INVOICE|7/1/2024|Sales||-60.00|5001|Espresso Beans|-3|20.00" & vbCrLf & "ENDTRNS" & vbCrLf)
+        Dim Co As XElement = ProgramStart.Company()
         Assert.Contains(Co.Elements("CustomerRet"), Function(c) c.Element("Name").Value = "Harbor Cafe")
         Assert.Contains(Co.Elements("CustomerRet"), Function(c) c.Element("Name").Value = "Harbor Cafe" AndAlso c.Element("Phone").Value = "555-0111")
         Assert.Contains(Co.Elements("VendorRet"), Function(c) c.Element("Name").Value = "Bean Supplier" AndAlso c.Element("CompanyName").Value = "Bean Supplier Co")
@@ -46,10 +34,11 @@ Public Class ImportTests
     Public Sub TransactionsOfAnIifFileAreDeleted()
         Dim Text As String = "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &
             "TRNS|INVOICE|7/2/2024|Accounts Receivable|Pier Bakery|15.00|5002" & vbCrLf & "SPL|INVOICE|7/2/2024|Sales||-15.00|5002" & vbCrLf & "ENDTRNS" & vbCrLf
-        Assert.Contains(ImportWithGo("del.iif", Text).Elements("InvoiceRet"), Function(i) i.Element("RefNumber").Value = "5002")
+        ProgramStart.Import("del.iif", Text)
+        Assert.Contains(ProgramStart.Company().Elements("InvoiceRet"), Function(i) i.Element("RefNumber").Value = "5002")
         ProgramStart.FileToOpen = Path.Combine(aIIFImporterM.FormMain.filIIF.Path.Replace("\", "/"), "del.iif")
         aIIFImporterM.FormMain.ToolStripMenuDeleteTrns.PerformClick()
-        Dim Co As XElement = XElement.Load(Path.Combine(ProgramStart.Root, "company.xml"))
+        Dim Co As XElement = ProgramStart.Company()
         Assert.DoesNotContain(Co.Elements("InvoiceRet"), Function(i) i.Element("RefNumber").Value = "5002")
     End Sub
 End Class

@@ -16,8 +16,7 @@ Public Class JobTests
     End Function
 
     Private Shared Function InCompany(ByVal pCustomer As String) As Boolean
-        Dim Co As XElement = XElement.Load(Path.Combine(ProgramStart.Root, "company.xml"))
-        Return Co.Elements("CustomerRet").Any(Function(c) c.Element("Name").Value = pCustomer)
+        Return ProgramStart.Company().Elements("CustomerRet").Any(Function(c) c.Element("Name").Value = pCustomer)
     End Function
 
     <Fact>

@@ -24,7 +24,7 @@ Public Class PaymentsTests
         Finally
             FM.optRPApplyAuto.Checked = True
         End Try
-        Dim Co As XElement = Company()
+        Dim Co As XElement = ProgramStart.Company()
         Dim Inv As XElement = Rec(Co, "InvoiceRet", "I" & S)
         Dim Pay As XElement = Rec(Co, "ReceivePaymentRet", "C" & S)
         Assert.NotNull(Inv)
@@ -48,7 +48,7 @@ Public Class PaymentsTests
         Finally
             FM.optCMApplyDont.Checked = True
         End Try
-        Dim Co As XElement = Company()
+        Dim Co As XElement = ProgramStart.Company()
         Dim Inv As XElement = Rec(Co, "InvoiceRet", "J" & S)
         Dim CM As XElement = Rec(Co, "CreditMemoRet", "M" & S)
         Assert.NotNull(Inv)
@@ -70,7 +70,7 @@ Public Class PaymentsTests
             Spl("BILL", "01/10/2024", "Pay Exp " & S, "Pay Vend " & S, "75.00", "B" & S, "", "") & "ENDTRNS" & vbCrLf &
             Trns("BILLPMT", "01/25/2024", "Pay Bank " & S, "Pay Vend " & S, "-75.00", "B" & S, "") &
             Spl("BILLPMT", "01/25/2024", "Accounts Payable", "Pay Vend " & S, "75.00", "B" & S, "", "") & "ENDTRNS" & vbCrLf)
-        Dim Co As XElement = Company()
+        Dim Co As XElement = ProgramStart.Company()
         Dim Bill As XElement = Rec(Co, "BillRet", "B" & S)
         Assert.NotNull(Bill)
         Dim BillTxnID As String = CStr(Bill.Element("TxnID"))
@@ -78,19 +78,11 @@ Public Class PaymentsTests
         Assert.Equal("true", CStr(Bill.Element("IsPaid")))
     End Sub
 
-    ''' <summary>Writes pText to a folder of its own and imports it as frmMain's GO does.</summary>
+    ''' <summary>Imports pText, with every list and transaction type switched on.</summary>
     Private Shared Sub Import(ByVal FM As frmMain, ByVal pName As String, ByVal pText As String)
-        Dim Dir As String = Path.Combine(ProgramStart.Root, "PaymentsTests")
-        Dim Fn As String = pName & ".iif"
-        Directory.CreateDirectory(Dir)
-        File.WriteAllText(Path.Combine(Dir, Fn), pText)
         FM.chkDoAllLists.Checked = True
         FM.chkDoAllTrans.Checked = True
-        FM.filIIF.Path = Dir
-        FM.filIIF.Refresh()
-        FM.filIIF.ClearSelected()
-        FM.filIIF.SetSelected(FM.filIIF.Items.IndexOf(Fn), True)
-        FM.PreDoIt()
+        ProgramStart.Import(pName & ".iif", pText)
     End Sub
 
     ''' <summary>An income account, a customer and a service item of their own for each run.</summary>
@@ -112,11 +104,6 @@ Public Class PaymentsTests
 
     Private Shared Function Spl(ParamArray pFlds() As String) As String
         Return "SPL" & vbTab & String.Join(vbTab, pFlds) & vbCrLf
-    End Function
-
-    ''' <summary>The stand-in's company file, as QuickBooks keeps it after the import.</summary>
-    Private Shared Function Company() As XElement
-        Return XDocument.Load(Path.Combine(ProgramStart.Root, "company.xml")).Root
     End Function
 
     Private Shared Function Rec(ByVal pCo As XElement, ByVal pType As String, ByVal pRefNo As String) As XElement

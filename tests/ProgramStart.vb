@@ -39,6 +39,23 @@ Friend Module ProgramStart
         Return FM
     End Function
 
+    ''' <summary>Writes pText ("|" stands for a tab) as pFn in a new folder and imports it with frmMain's Go button.</summary>
+    Public Sub Import(ByVal pFn As String, ByVal pText As String)
+        Dim FM As frmMain = Started()
+        Dim Dir As String = Path.Combine(Root, "in-" & Now.Ticks)
+        Directory.CreateDirectory(Dir)
+        File.WriteAllText(Path.Combine(Dir, pFn), pText.Replace("|", vbTab))
+        FM.filIIF.Path = Dir
+        FM.filIIF.ClearSelected()
+        FM.filIIF.SetSelected(FM.filIIF.Items.IndexOf(pFn), True)
+        FM.cmdGO.PerformClick()
+    End Sub
+
+    ''' <summary>The QuickBooks stand-in's company file, as it stands now.</summary>
+    Public Function Company() As Xml.Linq.XElement
+        Return Xml.Linq.XElement.Load(Path.Combine(Root, "company.xml"))
+    End Function
+
     ''' <summary>Presses a button of the modal box on top, as chosen by Answers.</summary>
     Private Sub Answer(ByVal pState As Object)
         Try

@@ -37,18 +37,15 @@ Public Class SettingsFormsTests
     End Sub
 
     ''' <summary>
-    ''' The same customer record (HIDDEN N) imported through PreDoIt makes an active customer with
+    ''' The same customer record (HIDDEN N) imported with frmMain's Go button makes an active customer with
     ''' frmSettings' "as the HIDDEN field says" and an inactive one with "All inactive".
     ''' </summary>
     <Fact>
     Public Sub CustomerStatusOptionOfFrmSettingsDecidesWhatTheImportSends()
-        Dim FM As frmMain = ProgramStart.Started()
-        Dim Dir As String = Path.Combine(Path.GetTempPath(), "SettingsFormsTests")
         Dim Stamp As String = Now.ToString("HHmmssfff")
-        Directory.CreateDirectory(Dir)
         Try
-            ImportCustomer(FM, Dir, "Status File " & Stamp, 0)
-            ImportCustomer(FM, Dir, "Status Inactive " & Stamp, 1)
+            ImportCustomer("Status File " & Stamp, 0)
+            ImportCustomer("Status Inactive " & Stamp, 1)
             Assert.True(IsActive("Status File " & Stamp))
             Assert.False(IsActive("Status Inactive " & Stamp))
         Finally
@@ -88,14 +85,9 @@ Public Class SettingsFormsTests
         Assert.True(aIIFImporterM.FormSettings.Logical_Form_Load())
     End Sub
 
-    Private Shared Sub ImportCustomer(ByVal FM As frmMain, ByVal pDir As String, ByVal pName As String, ByVal pHidden As Integer)
-        Dim Fn As String = pName.Replace(" ", "") & ".iif"
-        File.WriteAllText(Path.Combine(pDir, Fn), "!CUST" & vbTab & "NAME" & vbTab & "HIDDEN" & vbCrLf & "CUST" & vbTab & pName & vbTab & "N" & vbCrLf)
+    Private Shared Sub ImportCustomer(ByVal pName As String, ByVal pHidden As Integer)
         aIIFImporterM.FormSettings.optOverrideHidden(pHidden).Checked = True
-        FM.filIIF.Path = pDir
-        FM.filIIF.ClearSelected()
-        FM.filIIF.SetSelected(FM.filIIF.Items.IndexOf(Fn), True)
-        FM.PreDoIt()
+        ProgramStart.Import(pName.Replace(" ", "") & ".iif", "!CUST|NAME|HIDDEN" & vbCrLf & "CUST|" & pName & "|N" & vbCrLf)
     End Sub
 
     Private Shared Function IsActive(ByVal pName As String) As Boolean
