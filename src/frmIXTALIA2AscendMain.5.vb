@@ -270,7 +270,9 @@ NxtFile:
             If MyTesting Then
               Stop
             Else
-              FTP.Delete(SData, False, Nothing)
+              For SI = 0 To UBound(OBSFFns)
+                If OBSFFns(SI) <> "" Then FTPClient.FtpDelete(OBSFFns(SI))
+              Next
               lblMsg.Text = "Files downloaded and deleted count=" & Format(lstFTPFileIn.Items.Count, "#,###,##0")
               lblMsg.Refresh()
             End If

@@ -116,10 +116,11 @@ Public Class FtpTests
     ''' <summary>
     ''' Jobs 18-19: IXTALIA2Ascend lists the company folders under AP on the server, selecting a
     ''' company lists its remote files, and "Download files for company" fetches them into the
-    ''' output folder, all through frmIXTALIA2AscendMain's own routines.
+    ''' output folder and, with "Delete File from FTP AFTER: Download", deletes them from the
+    ''' company's remote folder, all through frmIXTALIA2AscendMain's own routines.
     ''' </summary>
     <Fact>
-    Public Sub IXTALIA_ListsACompanysRemoteFolderAndDownloadsItsFiles()
+    Public Sub IXTALIA_ListsACompanysRemoteFolderDownloadsItsFilesAndDeletesThem()
         ProgramStart.Started()
         Using Srv As New LocalFtpServer()
             Srv.Put("AP/FtpCo/FtpCoAP1.csv", "1,2,3" & vbCrLf)
@@ -139,6 +140,7 @@ Public Class FtpTests
                 F.txtFTPPw.Text = LocalFtpServer.Pw
                 F.txtOutPath.Text = OutDir
                 F.chkFTPOverwrite.Checked = True
+                F.optFTPDeleteAfterDownload.Checked = True
                 F.lstFolderToUse.SetItemChecked(F.lstFolderToUse.Items.IndexOf("AP"), True)
 
                 Dim Args() As Object = {""}
@@ -154,7 +156,10 @@ Public Class FtpTests
                 Assert.Equal("1,2,3" & vbCrLf, IO.File.ReadAllText(OutDir & "FtpCoAP1.csv"))
                 Assert.Equal("4,5,6" & vbCrLf, IO.File.ReadAllText(OutDir & "FtpCoAP2.csv"))
                 Assert.False(IO.File.Exists(OutDir & "OtherAP1.csv"))
+                Assert.Empty(Directory.GetFileSystemEntries(Path.Combine(Srv.Root, "AP", "FtpCo")))
+                Assert.True(IO.File.Exists(Path.Combine(Srv.Root, "AP", "OtherCo", "OtherAP1.csv")))
             Finally
+                F.optFTPDeleteNever.Checked = True
                 OSCommon.DataPath = OldDataPath
                 OSCommon.MapPath = OldMapPath
             End Try
