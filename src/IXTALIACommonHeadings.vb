@@ -54,8 +54,8 @@ Module IXTALIACommonHeadings
     Public Const DownloadInd As String = "{Download}"
     Public OthNamesAR() As String, OthNamesCntAR() As Short
     ''' <summary>
-    ''' Holds the tFile index of each keyword line; after a load, the slot after the last one holds
-    ''' UBound(othMapNmAR) as an end marker.
+    ''' Holds, for each keyword line, the PgmMapNmAR index of the name after it; after a load, the
+    ''' slot after the last one holds UBound(othMapNmAR) as an end marker.
     ''' </summary>
     Public MapFilesNdxAR() As Short
     ''' <summary>
@@ -274,7 +274,7 @@ DoMap:
                 If Len(MapKeyValAR(MapKeyMax)) = 0 Then MapKeyValAR(MapKeyMax) = Trim(w1(1))
                 MapKeyMax += 1
                 If MiscCnt > UBound(MapFilesNdxAR) Then ReDim Preserve MapFilesNdxAR(MiscCnt + 1)
-                MapFilesNdxAR(MiscCnt) = TSub : MiscCnt += 1
+                MapFilesNdxAR(MiscCnt) = MapMax + 1 : MiscCnt += 1
                 ' A keyword line also takes a PgmMapNmAR slot holding its whole first field.
                 PgmMapNmAR(MapMax) = Trim(w1(0))
                 X = X

@@ -34,7 +34,7 @@ Public Class IxtaliaTests
         Assert.StartsWith(Today.ToString("yyMMdd"), V1)
         Assert.Equal(V1 & T & "V100" & T & "IX01" & T & "15.25", Hdr(1))
         Assert.Equal((CLng(V1) + 1).ToString() & T & "V200" & T & "IX01" & T & "7.00", Hdr(2))
-        Assert.Equal({"Account" & T & "Amount" & T & T & T, "6100" & T & "10.00", "6200" & T & "5.25", "6300" & T & "7.00"},
+        Assert.Equal({"Account" & T & "Amount" & T & T, "6100" & T & "10.00", "6200" & T & "5.25", "6300" & T & "7.00"},
                      File.ReadAllLines(Directory.GetFiles(Dir, "IxCoAP1Line_*.txt").Single()))
     End Sub
 
@@ -142,9 +142,8 @@ Public Class IxtaliaTests
         Dim OldCompany As String = aIXTALIA2Ascend.TheCompany
         Dim OldOutPath As String = F.txtOutPath.Text
         Dim OldHeaders As Boolean = F.chkHeaders.Checked
-        ' The one title line above each map is part of the map format: the keyword lines'
-        ' indexes count it.
-        File.WriteAllText(MapDir & "IIFImporter2AP.map", Join({";AP map", "HEADER=AP", "Voucher" & T & "*v", "Vendor" & T & "1",
+        ' The AP map has no title line; the GL map has one, a comment line.
+        File.WriteAllText(MapDir & "IIFImporter2AP.map", Join({"HEADER=AP", "Voucher" & T & "*v", "Vendor" & T & "1",
             "Company" & T & "*L,0,company", "Total" & T & "*S", "LINE=AP", "Account" & T & "3", "Amount" & T & "*f,11,0.00"}, vbCrLf) & vbCrLf)
         File.WriteAllText(MapDir & "IIFImporter2GL.map", Join({";GL map", "Date" & T & "*f,1,yyyyMMdd", "Account" & T & "2",
             "Amount" & T & "*f,3,0.00", "Voucher" & T & "*v", "Period" & T & "*P,1", "Year" & T & "*P,1,Y"}, vbCrLf) & vbCrLf)
