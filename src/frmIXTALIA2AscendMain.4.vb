@@ -234,10 +234,10 @@ Partial Public Class frmIXTALIA2AscendMain
                             GoTo SkipScanRow
                         End If
                         If N <= RowCnt Then
-                            If N >= RowCnt Then
-                                GoTo RowsDone
+                            NxtLn = ""
+                            If N < RowCnt Then
+                                NxtLn = InRowAr(N + 1)
                             End If
-                            NxtLn = InRowAr(N + 1)
                             If NxtLn = "" Then
                                 ' With no following row, the next-row fields become a blank array
                                 ' the size of the current row, so a row with a non-blank field 0
