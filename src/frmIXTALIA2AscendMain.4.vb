@@ -31,6 +31,7 @@ Partial Public Class frmIXTALIA2AscendMain
         Dim ProcessedFnCnt As Short = 0
         Dim Fld1, LastFld1, MapFld, MapDefLine As String
         Dim MapNdx, GrpCnt As Short
+        Dim MapNdxAR() As Short
         Dim BaseFilename, ln, NxtLn As String
         Dim RowCnt As Integer
         Dim InRowAr() As String
@@ -170,18 +171,17 @@ Partial Public Class frmIXTALIA2AscendMain
             ' AP lines go to a file named with Line after the base name; GL lines use the base
             ' name alone.
             InBuf = "Line"
+            MapNdxAR = IXTALIACommonHeadings.MapFilesNdxAR
         Else
             InBuf = ""
-            ' For GL the indexes are rewritten so the headings and the map walk run from index 0
-            ' up to the old start index. The change is made to the shared MapFilesNdxAR and stays
-            ' after this call returns.
-            IXTALIACommonHeadings.MapFilesNdxAR(2) = IXTALIACommonHeadings.MapFilesNdxAR(0)
-            IXTALIACommonHeadings.MapFilesNdxAR(0) = 0
-            IXTALIACommonHeadings.MapFilesNdxAR(1) = 0
+            ' For GL the headings and the map walk run from index 0 up to the map's start index,
+            ' on indexes of their own, so the shared MapFilesNdxAR stays as loaded for the next
+            ' file of the run.
+            MapNdxAR = New Short() {0, 0, IXTALIACommonHeadings.MapFilesNdxAR(0)}
         End If
         TheOutFullFn = txtOutPath.Text & BaseFilename & InBuf & DtSuffix & "." & aIXTALIA2Ascend.TheFileSuffix
         OutLine = ""
-        For Ndx = IXTALIACommonHeadings.MapFilesNdxAR(1) To IXTALIACommonHeadings.MapFilesNdxAR(2)
+        For Ndx = MapNdxAR(1) To MapNdxAR(2)
             OutLine = OutLine & IXTALIACommonHeadings.PgmMapNmAR(Ndx) & aIXTALIA2Ascend.TheDLMOut
         Next
         ' The line file is opened for both types; its heading line is written only when chkHeaders
@@ -338,7 +338,7 @@ SkipScanRow:
                     For Ndx = 0 To UBound(CommonM.Flds) - 1
                         CommonM.Flds(Ndx) = Trim(CommonM.Flds(Ndx))
                     Next
-                    ' The map is walked from MapFilesNdxAR(0) to the end of othMapNmAR. PgmMapNmAR
+                    ' The map is walked from MapNdxAR(0) to the end of othMapNmAR. PgmMapNmAR
                     ' supplies each entry's name and othMapNmAR its rule; an entry with an empty
                     ' name produces no column.
                     MapFld = ""
@@ -346,7 +346,7 @@ SkipScanRow:
                     FldNdx = -3
 
                     'walk the map and build the output columns
-                    For MapNdx = IXTALIACommonHeadings.MapFilesNdxAR(0) To CShort(UBound(IXTALIACommonHeadings.othMapNmAR))
+                    For MapNdx = MapNdxAR(0) To CShort(UBound(IXTALIACommonHeadings.othMapNmAR))
                         OutFld = ""
                         If IXTALIACommonHeadings.PgmMapNmAR(MapNdx) = "" Then
                             Continue For

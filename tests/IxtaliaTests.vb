@@ -39,14 +39,17 @@ Public Class IxtaliaTests
     End Sub
 
     ''' <summary>
-    ''' Job 19, GL: each run takes one voucher number from the month counter in
-    ''' CTL\&lt;Co&gt;GLCtl.csv and writes the counter back, so the next run continues it; the
-    ''' period columns use the company's fiscal month end from Companies.txt.
+    ''' Job 19, one run of an AP file whose last row has no line break and two GL files: the AP
+    ''' file's last voucher is written too. Each GL file takes one voucher number from the month
+    ''' counter in CTL\&lt;Co&gt;GLCtl.csv and writes the counter back, so the next one continues
+    ''' it; the period columns use the company's fiscal month end from Companies.txt. The run
+    ''' loads the GL map once, and the second GL file gets all its headings as the first.
     ''' </summary>
     <Fact>
-    Public Sub ConvertDownloadedGLFiles_NumberEachRunFromTheMonthCounterInTheCtlFile()
+    Public Sub ConvertARunOfAnAPFileAndTwoGLFiles_WritesEveryVoucherAndHeadingInPlace()
         ProgramStart.Started()
         Dim Dir As String = NewDir("gl")
+        File.WriteAllText(Dir & "IxCoAP1.csv", "V300,INV3,6400,a,b,c,d,e,f,g,20.00" & vbCrLf & "V400,INV4,6500,a,b,c,d,e,f,g,30.5")
         Dim Rows As String = "Date,Account,Amount,Desc,Ref,Job" & vbCrLf & "2026-03-15,4000,12.5,Sales,R1,J1" & vbCrLf &
                              "2026-03-20,1200,-12.5,Sales,R1,J1" & vbCrLf
         File.WriteAllText(Dir & "IxCoGL1.csv", Rows)
@@ -54,13 +57,18 @@ Public Class IxtaliaTests
         Dim Ctl As String = (OSCommon.CTLPath & Co & "GLCtl.csv").Replace("\", "/")
         File.Delete(Ctl)
         Try
-            Assert.Equal("", Convert(Dir, "GL", "IxCoGL1.csv"))
-            Assert.Equal(",,1,,,,,,,,,,2026", File.ReadAllText(Ctl))
-            Assert.Equal("", Convert(Dir, "GL", "IxCoGL2.csv"))
+            Assert.Equal("", Convert(Dir, "AP", "IxCoAP1.csv", "GL", "IxCoGL1.csv", "GL", "IxCoGL2.csv"))
             Assert.Equal(",,2,,,,,,,,,,2026", File.ReadAllText(Ctl))
         Finally
             File.Delete(Ctl)
         End Try
+
+        Dim Hdr() As String = File.ReadAllLines(Directory.GetFiles(Dir, "IxCoAP1HDR_*.txt").Single())
+        Dim V1 As String = Hdr(1).Split(CChar(vbTab))(0)
+        Assert.Equal({"Voucher" & T & "Vendor" & T & "Company" & T & "Total" & T, V1 & T & "V300" & T & "IX01" & T & "20.00",
+                      (CLng(V1) + 1).ToString() & T & "V400" & T & "IX01" & T & "30.50"}, Hdr)
+        Assert.Equal({"Account" & T & "Amount" & T & T, "6400" & T & "20.00", "6500" & T & "30.50"},
+                     File.ReadAllLines(Directory.GetFiles(Dir, "IxCoAP1Line_*.txt").Single()))
 
         For Each Run As String In {"1", "2"}
             Dim Vchr As String = Today.ToString("yyMMdd-") & "00" & Run
@@ -128,11 +136,12 @@ Public Class IxtaliaTests
     End Sub
 
     ''' <summary>
-    ''' Converts pFn in pDir as the user's "Convert downloaded files" does for a listed file of
-    ''' type pType of company Co, with the maps and Companies.txt the job needs, and returns the
-    ''' reason (empty when the routine succeeded). Everything shared is put back afterwards.
+    ''' Converts the files in pDir as one run of the user's "Convert downloaded files" does for
+    ''' the listed files of company Co, given as type and name pairs, with the maps and
+    ''' Companies.txt the job needs, and returns the reason (empty when the routine succeeded).
+    ''' Everything shared is put back afterwards.
     ''' </summary>
-    Private Shared Function Convert(ByVal pDir As String, ByVal pType As String, ByVal pFn As String) As String
+    Private Shared Function Convert(ByVal pDir As String, ByVal ParamArray pTypeFns() As String) As String
         Dim F As frmIXTALIA2AscendMain = MyProject.Forms.frmIXTALIA2AscendMain
         Dim MapDir As String = NewDir("maps")
         Dim Companies As String = (OSCommon.ProdPath & "Companies.txt").Replace("\", "/")
@@ -156,7 +165,9 @@ Public Class IxtaliaTests
             F.txtOutPath.Text = pDir
             F.chkHeaders.Checked = True
             F.lstFTPFileIn.Items.Clear()
-            F.lstFTPFileIn.Items.Add(pFn & aIXTALIA2Ascend.sepCommon & pType & ")", True)
+            For i As Integer = 0 To UBound(pTypeFns) Step 2
+                F.lstFTPFileIn.Items.Add(pTypeFns(i + 1) & aIXTALIA2Ascend.sepCommon & pTypeFns(i) & ")", True)
+            Next
             Dim Args() As Object = {""}
             Dim Ok As Boolean = CallFormRoutine(F, "DocmdConvertDownloadedFiles", Args)
             Return If(Ok, "", "failed: " & CStr(Args(0)))
