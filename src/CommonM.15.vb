@@ -489,7 +489,7 @@ DoErr1:
         Next
 
         frmMain.filIIF.Refresh()
-        pOutFn = ctlCDOpen.FileName
+        pOutFn = ctlCDOpen.FileName.Replace("/", "\")
         ' pOutFn is filled even when the result is False because the chosen file equals pPath.
         DoBrowse = Not (ctlCDOpen.FileName = pPath)
 

@@ -499,7 +499,7 @@ ftpclientExit:
       End If
       fnDebug("cmdCD_Click showopen returned " & SFFn)
       lblMsg.Text = ""
-      CommonM.Pth = SlashAdd(.SelectedPath)
+      CommonM.Pth = SlashAdd(.SelectedPath.Replace("/", "\"))
       txtOutPath.Text = CommonM.Pth
       DataPath = CommonM.Pth
       fnDebug("Browse folder returned OK " & CommonM.Pth)

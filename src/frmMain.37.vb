@@ -65,6 +65,8 @@ Partial Friend Class frmMain
                 lblMsg.Text = pOutReason
                 GoTo Get_Out
             End If
+            ' A Linux file manager gives "/home/u/a.iif": the names take the program's "\" form.
+            files = files.Select(Function(f) f.Replace("/", "\")).ToArray()
             ' 20200306
             ' If i don't make the program start with two drag events, at least
             ' i can guard against reentrant drag events. Ugh.

@@ -167,7 +167,7 @@ Partial Friend Class frmMain
             ' DoOpen returns False on cancel or when the same file is chosen again, and then both
             ' text boxes stay as they were.
             If DoOpen(Fn, txtQBPth.Text, "All QBW files (*.qbw)|*.qbw|All files (*.*)|*.*", ".qbw") Then
-                Fn = .FileName
+                Fn = .FileName.Replace("/", "\")
                 i = Len(Fn)
                 ' Scans back to the last backslash. For example, "C:\QB\Co.qbw" stops at i=6,
                 ' giving Pth "C:\QB\" and Fn "Co.qbw". With no backslash, i is 0 and Pth becomes
@@ -199,7 +199,7 @@ Partial Friend Class frmMain
             If DoOpen(filIIF.FileName, labIIFFolder.Text(), "All iif files (*.iif)|*.iif|All files (*.*)|*.*", ".iif") Then
 
                 fnDebug("cmd Browse fn was " & Fn & " now changed to " & .FileName, 5, False, True, True)
-                Fn = .FileName
+                Fn = .FileName.Replace("/", "\")
                 ' The pattern uses the text after the last dot. For example, "C:\In\Jan.iif" gives
                 ' "*.iif".
                 lst = Split(Fn, ".")

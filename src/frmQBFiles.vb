@@ -51,7 +51,7 @@ Partial Friend Class frmQBFiles
         Dim lbl As Label = eventSender
         Using dlg As New FolderBrowserDialog
             dlg.SelectedPath = lbl.Text
-            If dlg.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then lbl.Text = dlg.SelectedPath
+            If dlg.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then lbl.Text = dlg.SelectedPath.Replace("/", "\")
         End Using
     End Sub
 End Class

@@ -23,8 +23,8 @@ Public Class JobTests
     Public Sub FileDroppedOnTheFormIsImported()
         Dim FM As frmMain = ProgramStart.Started()
         Dim Fn As String = NewFile("Dropped Deli")
-        ' Windows hands the form the file's path with backslashes.
-        Dim Data As New DataObject(DataFormats.FileDrop, New String() {Path.GetDirectoryName(Fn) & "\" & Path.GetFileName(Fn)})
+        ' A Linux file manager hands the form the file's path with "/".
+        Dim Data As New DataObject(DataFormats.FileDrop, New String() {Fn})
         Dim e As New DragEventArgs(Data, 0, 10, 10, DragDropEffects.Copy, DragDropEffects.Copy)
         ' The form raises DragDrop as Windows does when a file is let go over it.
         GetType(Form).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(FM, {e})
