@@ -28,13 +28,13 @@ Public Module WinApi
 
     ''' <summary>
     ''' Opens lpFile, a URL or a file, with the desktop's opener: returns 42 when that started and
-    ''' 2 (file not found) when not, as the API answers above and below 32. A local path has its
-    ''' backslashes turned into "/".
+    ''' 2 (file not found) when not, as the API answers above and below 32. A local path and the
+    ''' working folder lpDirectory have their backslashes turned into "/".
     ''' </summary>
     Public Function ShellExecute(ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
         If Not lpFile.Contains("://") Then lpFile = lpFile.Replace("\"c, "/"c)
         Dim Psi As New ProcessStartInfo("xdg-open", """" & lpFile & """") With {.UseShellExecute = False}
-        If lpDirectory <> "" AndAlso IO.Directory.Exists(lpDirectory) Then Psi.WorkingDirectory = lpDirectory
+        If lpDirectory <> "" AndAlso IO.Directory.Exists(lpDirectory) Then Psi.WorkingDirectory = lpDirectory.Replace("\"c, "/"c)
         Try
             Process.Start(Psi)
             Return 42
