@@ -564,14 +564,11 @@ GetKeyError: 'Cleanup After An Error Has Occured...
     End Function
 
     ''' <summary>
-    ''' Opens Explorer's /e view on AppPath. The path is quoted so folders with spaces work, and
-    ''' errors are ignored.
+    ''' Opens the folder AppPath; errors are ignored.
     ''' </summary>
     Private Sub lblExeFolder_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblExeFolder.Click
-        Dim winexplr As String
         On Error Resume Next
-        winexplr = WinDir & "\Explorer.exe /e, """ & OSCommon.AppPath & """"
-        retB = Shell(winexplr, 1)
+        retB = ShellExecute(0, Nothing, OSCommon.AppPath, Nothing, OSCommon.DordavioTeXEXEPath, 1)
     End Sub
     ''' <summary>
     ''' Like lblExeFolder_Click, but uses the text of the clicked label, which frmAbout_Load sets to
@@ -579,12 +576,8 @@ GetKeyError: 'Cleanup After An Error Has Occured...
     ''' </summary>
     Private Sub lblWorkingFolder_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblWorkingFolder.Click
         Dim Index As Short = lblWorkingFolder.GetIndex(eventSender)
-        Dim winexplr As String
         On Error Resume Next
-        With lblWorkingFolder(Index)
-            winexplr = WinDir & "\Explorer.exe /e, """ & .Text & """"
-            retB = Shell(winexplr, 1)
-        End With
+        retB = ShellExecute(0, Nothing, lblWorkingFolder(Index).Text, Nothing, OSCommon.DordavioTeXEXEPath, 1)
     End Sub
 
 End Class

@@ -280,24 +280,18 @@ ERROR_Renamed:
     End Sub
 
     Private Sub labIIFFolder_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles labIIFFolder.Click
-        Dim Command As String
-        ' On Error Resume Next means a failing Shell call ends the click quietly with no message.
+        ' On Error Resume Next means a failing open ends the click quietly with no message.
         On Error Resume Next
         If labIIFFolder.Text <> "" Then
             If My.Computer.FileSystem.DirectoryExists(labIIFFolder.Text) Then
-                ' The /e, switch opens Explorer on the folder, and the path is wrapped in quotes
-                ' so spaces survive.
-                Command = WinDir & "\Explorer.exe" & " /e, " & Chr(34) & labIIFFolder.Text & Chr(34)
+                retB = ShellExecute(0, Nothing, labIIFFolder.Text, Nothing, DordavioTeXEXEPath, 1)
             End If
         End If
-        retB = Shell(Command, 1)
     End Sub
     Private Sub lblWorkingFolder_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblWorkingFolder.DoubleClick
-        Dim Command As String
         On Error Resume Next
-        ' Opens Explorer on ProdPath, the working folder, without first checking that it exists.
-        Command = WinDir & "\Explorer.exe" & " /e, " & Chr(34) & ProdPath & Chr(34)
-        retB = Shell(Command, 1)
+        ' Opens ProdPath, the working folder, without first checking that it exists.
+        retB = ShellExecute(0, Nothing, ProdPath, Nothing, DordavioTeXEXEPath, 1)
     End Sub
 
     Sub mnuAddQBCompany_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuAddQBCompany.Click

@@ -201,8 +201,8 @@ Partial Friend Class frmMain
 	
 	''' <summary>
 	''' Closes the error log if it is open, then copies it beside itself under the same name
-	''' prefixed with "~". The copy is opened in Notepad, so Notepad never holds the live log.
-	''' Afterwards the log is reopened in APPEND mode, but only if it was open before.
+	''' prefixed with "~". The copy is opened with ShellExecute, so its viewer never holds the live
+	''' log. Afterwards the log is reopened in APPEND mode, but only if it was open before.
 	''' </summary>
 	Public Sub mnuHelpSeeLog_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuHelpSeeLog.Click
 		
@@ -210,7 +210,6 @@ Partial Friend Class frmMain
 		Dim Fext As String
 		Dim Fn As String
 		Dim FDir As String
-		Dim Cmd As String
 		Dim l As Integer
 		Dim ErrLog As Boolean
 		Dim errMFN As String
@@ -273,10 +272,9 @@ Partial Friend Class frmMain
 			End If
 			' Overwrite is True, so a copy left by an earlier viewing is replaced.
 			My.Computer.FileSystem.CopyFile(TheErrFFN, newF, True)
-			Cmd = "Notepad " & newF
-			' Shell does not wait for Notepad. The one-second pause with DoEvents comes before the
-			' log is reopened.
-			l = Shell(Cmd, AppWinStyle.NormalFocus, False)
+			' ShellExecute does not wait for the opener. The one-second pause with DoEvents comes
+			' before the log is reopened.
+			l = ShellExecute(0, Nothing, newF, Nothing, DordavioTeXEXEPath, 1)
 			Call DoEvents()
 			Call Sleep(1000)
 			If ErrLog = True Then OpenErrLog("APPEND", True, True, "")
