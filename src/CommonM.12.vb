@@ -787,7 +787,6 @@ FillCombo:
                                             ' leaves the picker unchanged.
                                             If KeyVal <> "" Then
                                                 If IsDate(KeyVal) Then
-                                                    dtp.Text = CDate(KeyVal)
                                                     dtp.Value = CDate(KeyVal)
                                                 Else
                                                     Msg = ("invalid date/time" & " (" & KeyVal & ") in " & hdl)

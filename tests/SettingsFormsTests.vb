@@ -10,19 +10,25 @@ Public Class SettingsFormsTests
     ''' <summary>
     ''' A text box, a check box, an option of a control array and a checked list item, set on
     ''' frmSettings and frmSettingsBase, go to the INI through SaveSettings; at the next start the
-    ''' forms' Logical_Form_Load reads them back into new forms.
+    ''' forms' Logical_Form_Load reads them back into new forms. frmMain's scan date (a date at
+    ''' midnight) and the controls saved after it come back through frmMain's own ReadIni.
     ''' </summary>
     <Fact>
     Public Sub SettingsSavedToTheIniAreReadBackAtTheNextStart()
-        ProgramStart.Started()
+        Dim FM As frmMain = ProgramStart.Started()
         Try
             SetForced("Forced Customer", True, 1, True)
+            SetMain(New Date(2012, 3, 15), True, "300")
             CommonM.SaveSettings()
             Dim Ini As String = File.ReadAllText(CommonM.iniFFn)
             Assert.Contains("txtCustomerIfNeeded=Forced Customer", Ini)
             Assert.Contains("optOverrideHidden(1)=True", Ini)
 
+            SetMain(New Date(2011, 1, 1), False, "600")
             NextStart()
+            Assert.Equal(New Date(2012, 3, 15), FM.dtpScanCM.Value)
+            Assert.True(FM.optDispDeleteFile.Checked)
+            Assert.Equal("300", FM.txtFolderMonitoringSecs.Text)
             With aIIFImporterM.FormSettings
                 Assert.Equal("Forced Customer", .txtCustomerIfNeeded.Text)
                 Assert.True(.chkForceCustomer.Checked)
@@ -32,6 +38,7 @@ Public Class SettingsFormsTests
             Assert.True(aIIFImporterM.FormSettingsBase.lstOptMisc.GetItemChecked(1))
         Finally
             SetForced("", False, 0, False)
+            SetMain(New Date(2011, 1, 1), False, "600")
             CommonM.SaveSettings()
         End Try
     End Sub
@@ -62,6 +69,15 @@ Public Class SettingsFormsTests
         aIIFImporterM.FormSettingsBase.lstOptMisc.SetItemChecked(1, pMisc)
     End Sub
 
+    Private Shared Sub SetMain(ByVal pScan As Date, ByVal pDelete As Boolean, ByVal pSecs As String)
+        With aIIFImporterM.FormMain
+            .dtpScanCM.Value = pScan
+            .optDispDeleteFile.Checked = pDelete
+            .optDispRenameFileDont.Checked = Not pDelete
+            .txtFolderMonitoringSecs.Text = pSecs
+        End With
+    End Sub
+
     ''' <summary>
     ''' What a new run has: new settings forms, the INI not yet read, and the other forms registered
     ''' again as the start registers them.
@@ -83,6 +99,8 @@ Public Class SettingsFormsTests
         Assert.True(aIIFImporterM.FormSettingsBase.Logical_Form_Load())
         Assert.True(aIIFImporterM.FormInternal.Logical_Form_Load())
         Assert.True(aIIFImporterM.FormSettings.Logical_Form_Load())
+        ' frmMain's own section, read as its Load reads it.
+        Assert.True(CommonM.ReadIni(aIIFImporterM.FormMain, False, True, Nothing, False, ""))
     End Sub
 
     Private Shared Sub ImportCustomer(ByVal pName As String, ByVal pHidden As Integer)
