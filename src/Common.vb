@@ -200,6 +200,9 @@ ExitProc:
     On Error GoTo ErrHand
     LOC = pForm.Name
 
+    ' A dialog shown with ShowDialog ends through its DialogResult: Hide alone leaves its owner
+    ' disabled under Mono.
+    pForm.DialogResult = DialogResult.Cancel
     pForm.hide()
     frmMain.BringToFront()
 
@@ -227,6 +230,7 @@ ErrHand:
 
     SetCtls(True)
 
+    pForm.DialogResult = DialogResult.Cancel
     pForm.hide()
 
 ExitProc:
