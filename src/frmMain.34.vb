@@ -199,6 +199,12 @@ Partial Friend Class frmMain
 		End If
 	End Sub
 	
+	Private Sub HTTPSettingsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HTTPSettingsToolStripMenuItem.Click
+		If frmHTTPSettings.Logical_Form_Load(0, "") = True Then
+			frmHTTPSettings.ShowDialog()
+		End If
+	End Sub
+	
 	''' <summary>
 	''' Closes the error log if it is open, then copies it beside itself under the same name
 	''' prefixed with "~". The copy is opened in Notepad, so Notepad never holds the live log.
