@@ -288,8 +288,8 @@ ERRR:
     ''' Starts a new copy of this program's executable and then closes the running one.
     ''' </summary>
     Sub RestartMe()
-        ' Path is the running assembly's folder plus its assembly name with ".exe".
-        Dim pAppPath = My.Application.Info.DirectoryPath & "\" & My.Application.Info.AssemblyName & ".exe"
+        ' Path is the running executable's, as the runtime gives it.
+        Dim pAppPath = Application.ExecutablePath
         Dim Msg = "Restart Me " & pAppPath
         fnDebug(Msg)
         If LCase(Right(pAppPath, 4)) <> ".exe" Then pAppPath = pAppPath & ".exe"
