@@ -11,14 +11,14 @@ Partial Module aIIFImporterM
 #End Region
     ''' <summary>
     ''' Spends one payment amount on one transaction. It fills in the amount from the balance when
-    ''' none is given and lowers the running totals. It then adds a receive-payment line (RP) or an
-    ''' optional credit-memo line, sends the pending request to create the credit memo, and links
-    ''' the resulting credit to the invoice through PostCreditToInvoice. It returns True only when
-    ''' it reaches the end of the normal path; a failed request or any runtime error returns False
-    ''' with the reason in pOutReason.
+    ''' none is given and lowers the running totals. It then adds a receive-payment line (RP), whose
+    ''' result goes back in ItFnd, or an optional credit-memo line; off the RP path it sends the
+    ''' pending request to create the credit memo, and links the resulting credit to the invoice
+    ''' through PostCreditToInvoice. It returns True only when it reaches the end of the normal
+    ''' path; a failed request or any runtime error returns False with the reason in pOutReason.
     ''' </summary>
     Function DoThisPayment4Line(pFrom As String, ByRef pOutiTrnLeft As Integer, ByRef pOutInPayThisAmt As Double,
-                                ThisTxnNdx As Integer, MyTermsDiscountAmtDbl As Double, ItFnd As Boolean, AddSubRetOKBol As Boolean, TxnIDDoneCon As String,
+                                ThisTxnNdx As Integer, MyTermsDiscountAmtDbl As Double, ByRef ItFnd As Boolean, AddSubRetOKBol As Boolean, TxnIDDoneCon As String,
                                 ThisTrnNdx As Short, Optional pDoInvoiceLink As Boolean = True, Optional pDoCMCreate As Boolean = True,
                                 Optional pCMTxnID As String = "", Optional pForceDoAddLine As Boolean = False,
                                 Optional ByRef pOutTxnID As String = "", Optional ByRef pOutReason As String = "") As Boolean
@@ -83,6 +83,7 @@ Partial Module aIIFImporterM
                 ' The payment amount goes in negated, against the TxnID at ThisTxnNdx. There is no
                 ' bounds check here, so an index of -1 raises an error that ends in Err_Renamed.
                 AddSubRetOKBol = ReceivePaymentLineAddSubIIF(-pOutInPayThisAmt, TrnsIDAR(ThisTxnNdx), "", False, "", True, "")
+                ItFnd = AddSubRetOKBol
                 If AddSubRetOKBol Then
                     ' Response was cleared just before the call, so a non-Nothing value here came
                     ' from this add, and its TxnID is handed back through pOutTxnID.
@@ -110,10 +111,10 @@ Partial Module aIIFImporterM
             N2 = N2
         End If
         ThisTxnID = ""
-        ' Sends the request built so far and reads the result as a credit memo. Its TxnID becomes
-        ' both the credit to apply and pOutTxnID, and its TotalAmount in D becomes the amount
-        ' applied to the invoice. A failed send returns False before any invoice is touched.
-        If pDoCMCreate AndAlso AddSubRetOKBol <> False Then
+        ' Off the RP path, sends the request built so far and reads the result as a credit memo.
+        ' Its TxnID becomes both the credit to apply and pOutTxnID, and its TotalAmount in D becomes
+        ' the amount applied to the invoice. A failed send returns False before any invoice is touched.
+        If pDoCMCreate AndAlso pFrom <> FromRPCon AndAlso AddSubRetOKBol <> False Then
             'MUST DEAL WITH errors i.e. Nothing to Add or It is Closed! 
             CMDoing = ""
             RetOKBol = qbDoRequest("Do This Payment " + pFrom, False, Nothing, Nothing, True, True, Nothing, False, False, False, "", "", "", True, "", pOutReason)

@@ -33,6 +33,33 @@ Public Class PaymentsTests
         Assert.Equal(0.0, Val(CStr(Inv.Element("BalanceRemaining"))))
     End Sub
 
+    ''' <summary>"By Amount": a PAYMENT of 100 with no invoice number pays the customer's open invoices of 80 and 20.</summary>
+    <Fact>
+    Public Sub PaymentByAmountPaysTheCustomersOpenInvoices()
+        Dim S As String = Now.ToString("HHmmssfff")
+        Dim FM As frmMain = ProgramStart.Started()
+        FM.optRPApplyByAmt.Checked = True
+        Try
+            Import(FM, "Amt" & S, Lists(S) &
+                Trns("INVOICE", "01/15/2024", "Accounts Receivable", "Pay Cust " & S, "80.00", "A" & S, "") &
+                Spl("INVOICE", "01/15/2024", "Pay Sales " & S, "Pay Cust " & S, "-80.00", "A" & S, "", "Pay Item " & S & vbTab & "80" & vbTab & "-1") & "ENDTRNS" & vbCrLf &
+                Trns("INVOICE", "01/16/2024", "Accounts Receivable", "Pay Cust " & S, "20.00", "B" & S, "") &
+                Spl("INVOICE", "01/16/2024", "Pay Sales " & S, "Pay Cust " & S, "-20.00", "B" & S, "", "Pay Item " & S & vbTab & "20" & vbTab & "-1") & "ENDTRNS" & vbCrLf &
+                Trns("PAYMENT", "01/20/2024", "Undeposited Funds", "Pay Cust " & S, "100.00", "C" & S, "") &
+                Spl("PAYMENT", "01/20/2024", "Accounts Receivable", "Pay Cust " & S, "-100.00", "C" & S, "", "") & "ENDTRNS" & vbCrLf)
+        Finally
+            FM.optRPApplyAuto.Checked = True
+        End Try
+        Dim Co As XElement = ProgramStart.Company()
+        Dim Pay As XElement = Rec(Co, "ReceivePaymentRet", "C" & S)
+        Assert.NotNull(Pay)
+        For Each Inv As XElement In {Rec(Co, "InvoiceRet", "A" & S), Rec(Co, "InvoiceRet", "B" & S)}
+            Assert.True(Applies(Pay, CStr(Inv.Element("TxnID"))), Pay.ToString())
+            Assert.Equal(0.0, Val(CStr(Inv.Element("BalanceRemaining"))))
+        Next
+        Assert.DoesNotContain(ProgramStart.Asked, Function(q) q.Contains("Do This Payment"))
+    End Sub
+
     ''' <summary>A CREDIT MEMO whose split memo names an invoice is added and set as a credit on it.</summary>
     <Fact>
     Public Sub CreditMemoIsAppliedToItsInvoice()
