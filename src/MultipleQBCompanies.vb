@@ -516,9 +516,18 @@ Continue_:
             bStop = False
             GoTo Exit_
         End If
-        ' The new row goes into the slot that follows the loaded rows.
+        ' The new row goes into the slot that follows the loaded rows, and the index moves past it
+        ' as the loader's does. After an earlier add answered Yes straight away, that slot is not
+        ' there yet, and the arrays grow to it.
+        If CompaniesNdx > CompaniesIIFFnAR.Length - 1 Then
+            ReDim Preserve CompaniesIIFFolderAR(CompaniesNdx)
+            ReDim Preserve CompaniesQBFFNAR(CompaniesNdx)
+            ReDim Preserve CompaniesQBCodeAR(CompaniesNdx)
+            ReDim Preserve CompaniesIIFFnAR(CompaniesNdx)
+        End If
         CompaniesQBFFNAR(CompaniesNdx) = QBCompanyFileNameCurr
         CompaniesQBCodeAR(CompaniesNdx) = QBCompanyName
+        CompaniesNdx = CompaniesNdx + 1
         FormMain.cboCompanyCurr.Items.Add(QBCompanyName & CompaniesSepStr & QBCompanyFileNameCurr)
         MainComplete = False
         FormMain.cboCompanyCurr.SelectedIndex = FormMain.cboCompanyCurr.Items.Count - 1
