@@ -470,15 +470,6 @@ OpenOther_:
             BarS = ""
             QBClose(BarS)
         End If
-        ' All four arrays grow by one slot when slot CompaniesNdx is the last one. For example,
-        ' CompaniesNdx 3 with Length 4 grows them to Length 5.
-        If CompaniesNdx >= CompaniesIIFFnAR.Length - 1 Then
-            BarI = CompaniesNdx + 1
-            ReDim Preserve CompaniesIIFFolderAR(BarI)
-            ReDim Preserve CompaniesQBFFNAR(BarI)
-            ReDim Preserve CompaniesQBCodeAR(BarI)
-            ReDim Preserve CompaniesIIFFnAR(BarI)
-        End If
         retB = MsgBox("Open the new QuickBooks Company File now, use user Admin if it has not been authorized. YES after it is completely opened. No to cancel ", MsgBoxStyle.YesNo)
         If retB = MsgBoxResult.No Then
 
@@ -517,13 +508,14 @@ Continue_:
             GoTo Exit_
         End If
         ' The new row goes into the slot that follows the loaded rows, and the index moves past it
-        ' as the loader's does. After an earlier add answered Yes straight away, that slot is not
-        ' there yet, and the arrays grow to it.
+        ' as the loader's does. After an earlier add that slot is not there yet: all four arrays
+        ' grow to it, and no empty slot is left to be written as an empty row.
         If CompaniesNdx > CompaniesIIFFnAR.Length - 1 Then
-            ReDim Preserve CompaniesIIFFolderAR(CompaniesNdx)
-            ReDim Preserve CompaniesQBFFNAR(CompaniesNdx)
-            ReDim Preserve CompaniesQBCodeAR(CompaniesNdx)
-            ReDim Preserve CompaniesIIFFnAR(CompaniesNdx)
+            BarI = CompaniesNdx
+            ReDim Preserve CompaniesIIFFolderAR(BarI)
+            ReDim Preserve CompaniesQBFFNAR(BarI)
+            ReDim Preserve CompaniesQBCodeAR(BarI)
+            ReDim Preserve CompaniesIIFFnAR(BarI)
         End If
         CompaniesQBFFNAR(CompaniesNdx) = QBCompanyFileNameCurr
         CompaniesQBCodeAR(CompaniesNdx) = QBCompanyName
