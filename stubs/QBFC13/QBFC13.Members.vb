@@ -1592,6 +1592,10 @@ End Sub
 Public Sub SetValue(v As Object, Optional asDateOnly As Boolean = False)
 SetVal(v, asDateOnly)
 End Sub
+''' <summary>A duration, kept as qbXML writes it: -PT1H30M0S.</summary>
+Public Sub SetValue(hour As Object, minute As Object, second As Object, isNegative As Boolean)
+SetVal(If(isNegative, "-", "") & "PT" & CInt(hour) & "H" & CInt(minute) & "M" & CInt(second) & "S", False)
+End Sub
 Public Function [ShipAddress]() As Object Implements IInvoiceAdd.ShipAddress, ICreditMemoAdd.ShipAddress, IPurchaseOrderAdd.ShipAddress, ISalesOrderAdd.ShipAddress, ISalesReceiptAdd.ShipAddress, IVendorAdd.ShipAddress
 Return Kid("ShipAddress")
 End Function
