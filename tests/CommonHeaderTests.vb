@@ -72,6 +72,10 @@ Public Class CommonHeaderTests
         Dim sReason As String = ""
         Dim oItem As Object = Nothing
         Assert.True(qbCommon.QBOpen("", "", ENOpenMode.omDontCare, ENConnectionType.ctLocalQBD, True, sReason), sReason)
+        ' The item's income account, from an !ACCNT record before it.
+        Assert.True(ReadHeader("!ACCNT" & vbTab & "NAME" & vbTab & "ACCNTTYPE"))
+        SetRecord("ACCNT" & vbTab & "Sales" & vbTab & "INC")
+        Assert.True(aIIFImporterM.AccountAddSubIIF(CommonHeaderM.sNdxAR, "Sales", "INC", "", sReason), sReason)
         Assert.True(ReadHeader("!INVITEM" & vbTab & "NAME" & vbTab & "INVITEMTYPE" & vbTab & "DESC" & vbTab & "ACCNT" & vbTab & "PRICE" & vbTab & "HIDDEN"))
         SetRecord("INVITEM" & vbTab & "Window Cleaning" & vbTab & "SERV" & vbTab & "Cleaning per pane" & vbTab & "Sales" & vbTab & "4.50" & vbTab & "N")
         f.optItemsAll.Checked = True

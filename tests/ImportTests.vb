@@ -11,11 +11,12 @@ Public Class ImportTests
         ProgramStart.Import("inv.iif",
             "!CUST|NAME|BADDR1|PHONE1" & vbCrLf & "CUST|Harbor Cafe|1 Pier St|555-0111" & vbCrLf &
             "!VEND|NAME|COMPANYNAME|PHONE1" & vbCrLf & "VEND|Bean Supplier|Bean Supplier Co|555-0122" & vbCrLf &
-            "!INVITEM|NAME|INVITEMTYPE|DESC|ACCNT|PRICE" & vbCrLf & "INVITEM|Espresso Beans|SERV|Beans per kg|Sales|20.00" & vbCrLf &
+            "!ACCNT|NAME|ACCNTTYPE" & vbCrLf & "ACCNT|Cafe Sales|INC" & vbCrLf &
+            "!INVITEM|NAME|INVITEMTYPE|DESC|ACCNT|PRICE" & vbCrLf & "INVITEM|Espresso Beans|SERV|Beans per kg|Cafe Sales|20.00" & vbCrLf &
             "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf &
             "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM|INVITEM|QNTY|PRICE" & vbCrLf & "!ENDTRNS" & vbCrLf &
             "TRNS|INVOICE|7/1/2024|Accounts Receivable|Harbor Cafe|60.00|5001" & vbCrLf &
-            "SPL|INVOICE|7/1/2024|Sales||-60.00|5001|Espresso Beans|-3|20.00" & vbCrLf & "ENDTRNS" & vbCrLf)
+            "SPL|INVOICE|7/1/2024|Cafe Sales||-60.00|5001|Espresso Beans|-3|20.00" & vbCrLf & "ENDTRNS" & vbCrLf)
         Dim Co As XElement = ProgramStart.Company()
         Assert.Contains(Co.Elements("CustomerRet"), Function(c) c.Element("Name").Value = "Harbor Cafe")
         Assert.Contains(Co.Elements("CustomerRet"), Function(c) c.Element("Name").Value = "Harbor Cafe" AndAlso c.Element("Phone").Value = "555-0111")

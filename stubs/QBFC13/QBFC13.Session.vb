@@ -15,6 +15,8 @@ Namespace Interop.QBFC13
         Private mFile As String, mRecs As List(Of QBNode), mNext As Integer
         Private ReadOnly mIters As New Dictionary(Of String, List(Of QBNode))
         Private Shared ReadOnly ListRe As New Regex("^(Account|Class|Customer(Msg|Type)?|Employee|InventorySite|Item(?!Receipt)\w+|OtherName|PaymentMethod|PriceLevel|SalesRep|SalesTaxCode|ShipMethod|\w*Terms|UnitOfMeasureSet|Vendor(Type)?|Template)$")
+        ''' <summary>The list a reference names: AccountRef, ARAccountRef -> Account; PayeeEntityRef -> Entity; ItemServiceRef -> ItemService.</summary>
+        Private Shared ReadOnly RefRe As New Regex("(Account|Class|Customer(Msg|Type)?|Entity|InventorySite|Item(Service|Inventory|Group|SalesTax)?|PaymentMethod|PriceLevel|SalesRep|SalesTaxCode|ShipMethod|Template|Terms|Vendor(Type)?)Ref$")
 
         ''' <summary>The company file used when BeginSession is given "".</summary>
         Public Shared Function DefaultCompanyFile() As String
@@ -183,9 +185,28 @@ Namespace Interop.QBFC13
             Return full
         End Function
 
+        ''' <summary>Each reference in t is made the record it names (by ListID or FullName, in that ref's list;
+        ''' ParentRef in list b), with both; a reference that names none fails the request with 3140.</summary>
+        Private Function Refs(t As QBNode, b As String, a As QBNode) As Boolean
+            For Each k In t.Below().Where(Function(x) x.QName.EndsWith("Ref")).ToList()
+                Dim l = If(k.QName = "ParentRef", b, RefRe.Match(k.QName).Groups(1).Value), id = k.ValOf("ListID"), nm = k.ValOf("FullName")
+                If l = "" OrElse id & nm = "" Then Continue For
+                Dim x = mRecs.Find(Function(y) (Base(y) = l OrElse Family(Base(y)) = l) AndAlso y.KidOf("ListID") IsNot Nothing AndAlso
+                                       If(id <> "", y.ValOf("ListID") = id, String.Equals(FullNameOf(y), nm, StringComparison.OrdinalIgnoreCase)))
+                If x Is Nothing Then
+                    Dim kind = If(k.QName = "EntityRef", "Entity", Regex.Replace(Regex.Replace(k.QName, "(Entity)?Ref$", ""), "(?<=[a-z])(?=[A-Z])|(?<=[A-Z])(?=[A-Z][a-z])", " "))
+                    Fail(a, 3140, "There is an invalid reference to QuickBooks " & kind & " """ & If(nm <> "", nm, id) & """ in the " & b & ". QuickBooks error message: Invalid argument.  The specified record does not exist in the list.")
+                    Return False
+                End If
+                k.Put("ListID", x.ValOf("ListID")) : k.Put("FullName", FullNameOf(x))
+            Next
+            Return True
+        End Function
+
         Private Sub Add(r As QBNode, a As QBNode)
             Dim b = Base(r), t = Retd(r, b & "Ret")
             t.Put("TimeCreated", Date.Now) : t.Put("TimeModified", Date.Now)
+            If Not Refs(t, b, a) Then Return
             If ListRe.IsMatch(b) Then
                 Dim full = Named(t)
                 If mRecs.Exists(Function(x) Family(Base(x)) = Family(b) AndAlso x.KidOf("ListID") IsNot Nothing AndAlso String.Equals(FullNameOf(x), full, StringComparison.OrdinalIgnoreCase)) Then
@@ -213,8 +234,10 @@ Namespace Interop.QBFC13
         Private Sub Modify(r As QBNode, a As QBNode)
             Dim x = Find(r, a)
             If x Is Nothing Then Return
+            Dim m = Retd(r, x.QName)
+            If Not Refs(m, Base(x), a) Then Return
             Apply(x, -1)
-            Merge(x, Retd(r, x.QName))
+            Merge(x, m)
             mNext += 1 : x.Put("EditSequence", CStr(mNext)) : x.Put("TimeModified", Date.Now)
             If x.KidOf("ListID") IsNot Nothing Then Named(x) Else Lines(x) : Totals(x, Base(x)) : Apply(x, 1)
             a.QDetail = x.Copy()
