@@ -209,6 +209,7 @@ Namespace Interop.QBFC13
             If Not Refs(t, b, a) Then Return
             If ListRe.IsMatch(b) Then
                 Dim full = Named(t)
+                If t.ValOf("Name") = "" Then Fail(a, 3180, "There was an error when saving a " & b & " list element. QuickBooks error message: The name is missing; a name is required.") : Return
                 If mRecs.Exists(Function(x) Family(Base(x)) = Family(b) AndAlso x.KidOf("ListID") IsNot Nothing AndAlso String.Equals(FullNameOf(x), full, StringComparison.OrdinalIgnoreCase)) Then
                     Fail(a, 3100, "The name """ & full & """ of the list element is already in use.") : Return
                 End If
