@@ -235,8 +235,10 @@ Namespace Interop.QBFC13
         Private Sub Modify(r As QBNode, a As QBNode)
             Dim x = Find(r, a)
             If x Is Nothing Then Return
-            Dim m = Retd(r, x.QName)
+            Dim m = Retd(r, x.QName), c = x.KidOf("SetCreditList")
             If Not Refs(m, Base(x), a) Then Return
+            ' Credits set by a change are applied besides those set before.
+            If c IsNot Nothing AndAlso m.KidOf("SetCreditList") IsNot Nothing Then m.KidOf("SetCreditList").QItems.InsertRange(0, c.QItems)
             Apply(x, -1)
             Merge(x, m)
             mNext += 1 : x.Put("EditSequence", CStr(mNext)) : x.Put("TimeModified", Date.Now)
@@ -299,15 +301,24 @@ Namespace Interop.QBFC13
             End Select
         End Sub
 
-        ''' <summary>A payment's applications (pSign 1) lower what the invoices or bills it pays still
-        ''' owe; pSign -1 takes them back before a change, void or delete.</summary>
+        ''' <summary>A payment's applications and the credits set on an invoice (pSign 1) lower what the
+        ''' invoices or bills still owe and the credit memos' CreditRemaining; pSign -1 takes them back
+        ''' before a change, void or delete.</summary>
         Private Sub Apply(t As QBNode, pSign As Integer)
+            Dim owes = Sub(x As QBNode, v As Double)
+                           If x Is Nothing Then Return
+                           Dim f = If(x.KidOf("BalanceRemaining") IsNot Nothing, "BalanceRemaining", "OpenAmount"), left = Val(x.ValOf(f)) - pSign * v
+                           x.Put(f, left) : x.Put("IsPaid", left <= 0)
+                       End Sub
             For Each ap In t.Below().Where(Function(x) x.QName = "AppliedToTxnRet").ToList()
                 If ap.KidOf("Amount") Is Nothing Then ap.Put("Amount", Val(ap.ValOf("PaymentAmount")))
-                Dim x = mRecs.Find(Function(y) y IsNot t AndAlso y.ValOf("TxnID") = ap.ValOf("TxnID"))
-                If x Is Nothing Then Continue For
-                Dim f = If(x.KidOf("BalanceRemaining") IsNot Nothing, "BalanceRemaining", "OpenAmount"), left = Val(x.ValOf(f)) - pSign * Val(ap.ValOf("Amount"))
-                x.Put(f, left) : x.Put("IsPaid", left <= 0)
+                owes(mRecs.Find(Function(y) y IsNot t AndAlso y.ValOf("TxnID") = ap.ValOf("TxnID")), Val(ap.ValOf("Amount")))
+            Next
+            For Each sc In t.Below().Where(Function(x) x.QName = "SetCredit").ToList()
+                Dim ap = t.Below().FirstOrDefault(Function(x) x.QName = "AppliedToTxnRet" AndAlso x.Below().Contains(sc))
+                owes(If(ap Is Nothing, t, mRecs.Find(Function(y) y IsNot t AndAlso y.ValOf("TxnID") = ap.ValOf("TxnID"))), Val(sc.ValOf("AppliedAmount")))
+                Dim cm = mRecs.Find(Function(y) y.ValOf("TxnID") = sc.ValOf("CreditTxnID") AndAlso y.KidOf("CreditRemaining") IsNot Nothing)
+                If cm IsNot Nothing Then cm.Put("CreditRemaining", Val(cm.ValOf("CreditRemaining")) - pSign * Val(sc.ValOf("AppliedAmount")))
             Next
         End Sub
 
