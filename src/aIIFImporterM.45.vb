@@ -62,7 +62,7 @@ Partial Module aIIFImporterM
                 ph = ph + Len("There is an invalid reference to QuickBooks ")
                 pk = InStr(ph, pMsg, Chr(34))
                 If pk > 0 Then
-                    pk = pk + Len(Chr(34))
+                    pk = pk + 1
                     pe = InStr(pk, pMsg, Chr(34))
                     If pe > 0 Then
                         pName = Trim(Mid(pMsg, pk, pe - pk))
