@@ -42,4 +42,50 @@ Public Class ImportTests
         Dim Co As XElement = ProgramStart.Company()
         Assert.DoesNotContain(Co.Elements("InvoiceRet"), Function(i) i.Element("RefNumber").Value = "5002")
     End Sub
+
+    ''' <summary>A !TIMEACT record lands with its duration.</summary>
+    <Fact>
+    Public Sub TimeRecordLandsWithItsDuration()
+        Dim FM As frmMain = ProgramStart.Started()
+        FM.chkDoAllLists.Checked = True
+        FM.chkDoAllTrans.Checked = True
+        ProgramStart.Import("time.iif", "!ACCNT|NAME|ACCNTTYPE" & vbCrLf & "ACCNT|Labor Income|INC" & vbCrLf &
+            "!VEND|NAME" & vbCrLf & "VEND|Dana Painter" & vbCrLf & "!CUST|NAME" & vbCrLf & "CUST|Lake House" & vbCrLf &
+            "!INVITEM|NAME|INVITEMTYPE|ACCNT" & vbCrLf & "INVITEM|Painting|SERV|Labor Income" & vbCrLf &
+            "!TIMEACT|DATE|JOB|EMP|ITEM|DURATION|NOTE" & vbCrLf & "TIMEACT|7/3/2024|Lake House|Dana Painter|Painting|1:30|Deck" & vbCrLf)
+        Dim T As XElement = ProgramStart.Company().Elements("TimeTrackingRet").Single(Function(x) CStr(x.Element("Notes")) = "Deck")
+        Assert.Equal("PT1H30M0S", CStr(T.Element("Duration")))
+        Assert.Equal("Dana Painter", CStr(T.Element("EntityRef").Element("FullName")))
+    End Sub
+
+    ''' <summary>A CHECK from an account QuickBooks doesn't have is reported; with IIF simulation and
+    ''' an add-if-error choice the program adds the account and the check is stored.</summary>
+    <Fact>
+    Public Sub CheckFromAnUnknownAccountIsReportedOrAddedBySimulation()
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim Check As String = "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &
+            "TRNS|CHECK|7/4/2024|Harbor Checking|Fix-It Co|-25.00|301" & vbCrLf & "SPL|CHECK|7/4/2024|Repairs|Fix-It Co|25.00|301" & vbCrLf & "ENDTRNS" & vbCrLf
+        Dim WasSim As Boolean = FM.chkQBIIFSimulation.Checked, WasAccnts As Boolean = FM.chkDynaAddAccnts.Checked
+        FM.chkDoAllLists.Checked = True
+        FM.chkDoAllTrans.Checked = True
+        FM.chkQBIIFSimulation.Checked = False
+        ProgramStart.Answers("invalid reference") = "No"
+        Try
+            ProgramStart.Import("chk1.iif", "!ACCNT|NAME|ACCNTTYPE" & vbCrLf & "ACCNT|Repairs|EXP" & vbCrLf & "!VEND|NAME" & vbCrLf & "VEND|Fix-It Co" & vbCrLf & Check)
+            CommonM.CloseErrLog()
+            Assert.Contains("3140 There is an invalid reference to QuickBooks Account ""Harbor Checking""", File.ReadAllText(CommonM.TheErrFFN.Replace("\", "/")))
+            Assert.DoesNotContain(ProgramStart.Company().Elements("CheckRet"), Function(c) CStr(c.Element("RefNumber")) = "301")
+            ' Ticked as a click does it (its CheckStateChanged turns on adding accounts and the rest).
+            FM.chkQBIIFSimulation.CheckState = Windows.Forms.CheckState.Checked
+            FM.optAddIfErrOther.Checked = True
+            ProgramStart.Import("chk2.iif", Check)
+        Finally
+            ProgramStart.Answers.Remove("invalid reference")
+            FM.chkQBIIFSimulation.Checked = WasSim
+            FM.chkDynaAddAccnts.Checked = WasAccnts
+        End Try
+        Dim Co As XElement = ProgramStart.Company()
+        Assert.Contains(Co.Elements("AccountRet"), Function(a) CStr(a.Element("Name")) = "Harbor Checking")
+        Assert.Equal("Harbor Checking", CStr(Co.Elements("CheckRet").Single(Function(c) CStr(c.Element("RefNumber")) = "301").Element("AccountRef").Element("FullName")))
+    End Sub
 End Class

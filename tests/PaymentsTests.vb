@@ -55,6 +55,36 @@ Public Class PaymentsTests
         Assert.NotNull(CM)
         Dim CMTxnID As String = CStr(CM.Element("TxnID"))
         Assert.True(Inv.Descendants().Any(Function(e) Not e.HasElements AndAlso e.Name.LocalName.EndsWith("TxnID") AndAlso e.Value = CMTxnID), Inv.ToString())
+        Assert.Equal(60.0, Val(CStr(Inv.Element("BalanceRemaining"))))
+    End Sub
+
+    ''' <summary>The credit memo scan applies a credit memo left open to its customer's invoice, and
+    ''' a second scan finds no credit left to apply again.</summary>
+    <Fact>
+    Public Sub CreditMemoScanAppliesAnOpenCreditOnce()
+        Dim S As String = Now.ToString("HHmmssfff")
+        Dim FM As frmMain = ProgramStart.Started()
+        FM.optCMApplyDont.Checked = True
+        FM.dtpScanCM.Value = Now.AddMinutes(-1)
+        Import(FM, "Scan" & S, Lists(S) &
+            Trns("INVOICE", "01/15/2024", "Accounts Receivable", "Pay Cust " & S, "100.00", "K" & S, "") &
+            Spl("INVOICE", "01/15/2024", "Pay Sales " & S, "Pay Cust " & S, "-100.00", "K" & S, "", "Pay Item " & S & vbTab & "100" & vbTab & "-1") & "ENDTRNS" & vbCrLf &
+            Trns("CREDIT MEMO", "01/18/2024", "Accounts Receivable", "Pay Cust " & S, "-40.00", "N" & S, "") &
+            Spl("CREDIT MEMO", "01/18/2024", "Pay Sales " & S, "Pay Cust " & S, "40.00", "N" & S, "", "Pay Item " & S & vbTab & "40" & vbTab & "1") & "ENDTRNS" & vbCrLf)
+        Assert.Equal(100.0, Val(CStr(Rec(ProgramStart.Company(), "InvoiceRet", "K" & S).Element("BalanceRemaining"))))
+        ' The scan's button and "Scan Credit Memos Not Invoices" are shown in the maker's testing mode
+        ' only: the button's Click handler is run as a click would, twice.
+        Dim Click = GetType(frmMain).GetMethod("cmdScanCMs_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        FM.chkCMScanCMs.Checked = True
+        Try
+            Click.Invoke(FM, {FM.cmdCMScanInvoices, EventArgs.Empty})
+            Click.Invoke(FM, {FM.cmdCMScanInvoices, EventArgs.Empty})
+        Finally
+            FM.chkCMScanCMs.Checked = False
+        End Try
+        Dim Co As XElement = ProgramStart.Company()
+        Assert.Equal(60.0, Val(CStr(Rec(Co, "InvoiceRet", "K" & S).Element("BalanceRemaining"))))
+        Assert.Equal(0.0, Val(CStr(Rec(Co, "CreditMemoRet", "N" & S).Element("CreditRemaining"))))
     End Sub
 
     ''' <summary>A BILLPMT with the bill's reference number pays that bill by check.</summary>
