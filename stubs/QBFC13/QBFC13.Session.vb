@@ -15,6 +15,8 @@ Namespace Interop.QBFC13
         Private mFile As String, mRecs As List(Of QBNode), mNext As Integer
         Private ReadOnly mIters As New Dictionary(Of String, List(Of QBNode))
         Private Shared ReadOnly ListRe As New Regex("^(Account|Class|Customer(Msg|Type)?|Employee|InventorySite|Item(?!Receipt)\w+|OtherName|PaymentMethod|PriceLevel|SalesRep|SalesTaxCode|ShipMethod|\w*Terms|UnitOfMeasureSet|Vendor(Type)?|Template)$")
+        ''' <summary>The list a reference names: AccountRef, ARAccountRef -> Account; PayeeEntityRef -> Entity; ItemServiceRef -> ItemService.</summary>
+        Private Shared ReadOnly RefRe As New Regex("(Account|Class|Customer(Msg|Type)?|Entity|InventorySite|Item(Service|Inventory|Group|SalesTax)?|PaymentMethod|PriceLevel|SalesRep|SalesTaxCode|ShipMethod|Template|Terms|Vendor(Type)?)Ref$")
 
         ''' <summary>The company file used when BeginSession is given "".</summary>
         Public Shared Function DefaultCompanyFile() As String
@@ -183,11 +185,31 @@ Namespace Interop.QBFC13
             Return full
         End Function
 
+        ''' <summary>Each reference in t is made the record it names (by ListID or FullName, in that ref's list;
+        ''' ParentRef in list b), with both; a reference that names none fails the request with 3140.</summary>
+        Private Function Refs(t As QBNode, b As String, a As QBNode) As Boolean
+            For Each k In t.Below().Where(Function(x) x.QName.EndsWith("Ref")).ToList()
+                Dim l = If(k.QName = "ParentRef", b, RefRe.Match(k.QName).Groups(1).Value), id = k.ValOf("ListID"), nm = k.ValOf("FullName")
+                If l = "" OrElse id & nm = "" Then Continue For
+                Dim x = mRecs.Find(Function(y) (Base(y) = l OrElse Family(Base(y)) = l) AndAlso y.KidOf("ListID") IsNot Nothing AndAlso
+                                       If(id <> "", y.ValOf("ListID") = id, String.Equals(FullNameOf(y), nm, StringComparison.OrdinalIgnoreCase)))
+                If x Is Nothing Then
+                    Dim kind = If(k.QName = "EntityRef", "Entity", Regex.Replace(Regex.Replace(k.QName, "(Entity)?Ref$", ""), "(?<=[a-z])(?=[A-Z])|(?<=[A-Z])(?=[A-Z][a-z])", " "))
+                    Fail(a, 3140, "There is an invalid reference to QuickBooks " & kind & " """ & If(nm <> "", nm, id) & """ in the " & b & ". QuickBooks error message: Invalid argument.  The specified record does not exist in the list.")
+                    Return False
+                End If
+                k.Put("ListID", x.ValOf("ListID")) : k.Put("FullName", FullNameOf(x))
+            Next
+            Return True
+        End Function
+
         Private Sub Add(r As QBNode, a As QBNode)
             Dim b = Base(r), t = Retd(r, b & "Ret")
             t.Put("TimeCreated", Date.Now) : t.Put("TimeModified", Date.Now)
+            If Not Refs(t, b, a) Then Return
             If ListRe.IsMatch(b) Then
                 Dim full = Named(t)
+                If t.ValOf("Name") = "" Then Fail(a, 3180, "There was an error when saving a " & b & " list element. QuickBooks error message: The name is missing; a name is required.") : Return
                 If mRecs.Exists(Function(x) Family(Base(x)) = Family(b) AndAlso x.KidOf("ListID") IsNot Nothing AndAlso String.Equals(FullNameOf(x), full, StringComparison.OrdinalIgnoreCase)) Then
                     Fail(a, 3100, "The name """ & full & """ of the list element is already in use.") : Return
                 End If
@@ -213,8 +235,12 @@ Namespace Interop.QBFC13
         Private Sub Modify(r As QBNode, a As QBNode)
             Dim x = Find(r, a)
             If x Is Nothing Then Return
+            Dim m = Retd(r, x.QName), c = x.KidOf("SetCreditList")
+            If Not Refs(m, Base(x), a) Then Return
+            ' Credits set by a change are applied besides those set before.
+            If c IsNot Nothing AndAlso m.KidOf("SetCreditList") IsNot Nothing Then m.KidOf("SetCreditList").QItems.InsertRange(0, c.QItems)
             Apply(x, -1)
-            Merge(x, Retd(r, x.QName))
+            Merge(x, m)
             mNext += 1 : x.Put("EditSequence", CStr(mNext)) : x.Put("TimeModified", Date.Now)
             If x.KidOf("ListID") IsNot Nothing Then Named(x) Else Lines(x) : Totals(x, Base(x)) : Apply(x, 1)
             a.QDetail = x.Copy()
@@ -275,15 +301,24 @@ Namespace Interop.QBFC13
             End Select
         End Sub
 
-        ''' <summary>A payment's applications (pSign 1) lower what the invoices or bills it pays still
-        ''' owe; pSign -1 takes them back before a change, void or delete.</summary>
+        ''' <summary>A payment's applications and the credits set on an invoice (pSign 1) lower what the
+        ''' invoices or bills still owe and the credit memos' CreditRemaining; pSign -1 takes them back
+        ''' before a change, void or delete.</summary>
         Private Sub Apply(t As QBNode, pSign As Integer)
+            Dim owes = Sub(x As QBNode, v As Double)
+                           If x Is Nothing Then Return
+                           Dim f = If(x.KidOf("BalanceRemaining") IsNot Nothing, "BalanceRemaining", "OpenAmount"), left = Val(x.ValOf(f)) - pSign * v
+                           x.Put(f, left) : x.Put("IsPaid", left <= 0)
+                       End Sub
             For Each ap In t.Below().Where(Function(x) x.QName = "AppliedToTxnRet").ToList()
                 If ap.KidOf("Amount") Is Nothing Then ap.Put("Amount", Val(ap.ValOf("PaymentAmount")))
-                Dim x = mRecs.Find(Function(y) y IsNot t AndAlso y.ValOf("TxnID") = ap.ValOf("TxnID"))
-                If x Is Nothing Then Continue For
-                Dim f = If(x.KidOf("BalanceRemaining") IsNot Nothing, "BalanceRemaining", "OpenAmount"), left = Val(x.ValOf(f)) - pSign * Val(ap.ValOf("Amount"))
-                x.Put(f, left) : x.Put("IsPaid", left <= 0)
+                owes(mRecs.Find(Function(y) y IsNot t AndAlso y.ValOf("TxnID") = ap.ValOf("TxnID")), Val(ap.ValOf("Amount")))
+            Next
+            For Each sc In t.Below().Where(Function(x) x.QName = "SetCredit").ToList()
+                Dim ap = t.Below().FirstOrDefault(Function(x) x.QName = "AppliedToTxnRet" AndAlso x.Below().Contains(sc))
+                owes(If(ap Is Nothing, t, mRecs.Find(Function(y) y IsNot t AndAlso y.ValOf("TxnID") = ap.ValOf("TxnID"))), Val(sc.ValOf("AppliedAmount")))
+                Dim cm = mRecs.Find(Function(y) y.ValOf("TxnID") = sc.ValOf("CreditTxnID") AndAlso y.KidOf("CreditRemaining") IsNot Nothing)
+                If cm IsNot Nothing Then cm.Put("CreditRemaining", Val(cm.ValOf("CreditRemaining")) - pSign * Val(sc.ValOf("AppliedAmount")))
             Next
         End Sub
 
