@@ -110,7 +110,7 @@ Partial Module aIIFImporterM
 
 
         '6/12/2013 - remove no-char (special apostrophe) which QBFC and xml don't like
-        MyCommand = Replace(Replace(MyCommand, " ", "'"), " ", "'")
+        MyCommand = Replace(Replace(MyCommand, ChrW(8216), "'"), ChrW(8217), "'")
         ' Runs of three and two spaces are removed first, then single spaces, and the result is
         ' split on "/"; for example "/a /b" becomes "/a/b", which gives ArgAR = {"", "a", "b"} and
         ' ArgCnt = 2.
