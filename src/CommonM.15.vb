@@ -242,7 +242,7 @@ DoErr1:
 
     End Sub
     ''' <summary>
-    ''' Works in one of two modes. If MyCommand has no "/", it is a file path; otherwise every entry
+    ''' Works in one of two modes. If MyCommand has no "/" and is no Import= command, it is a file path; otherwise every entry
     ''' of ArgAR is a switch. With pDoNow True the FTP switch runs the download and import at once
     ''' and then closes the program; otherwise it only sets DoFTPImport.
     ''' </summary>
@@ -257,7 +257,7 @@ DoErr1:
         Dim Match4ItWise As Integer
 
         Match4ItWise = InStr(MyCommand, "/")
-        If Match4ItWise = 0 Then
+        If Match4ItWise = 0 AndAlso UCase(Left(MyCommand, Len(CommandImport))) <> UCase(CommandImport) Then
             'params here
             FileToImport = MyCommand
             If FormMain.chkCommandLineNoMessages.Checked Then
