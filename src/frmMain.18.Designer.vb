@@ -622,6 +622,7 @@ Partial Class frmMain
         Me.filIIF.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
         Me.filIIF.Size = New System.Drawing.Size(280, 186)
         Me.filIIF.TabIndex = 1
+        Me.filIIF.Tag = "filIIF"
         Me.ToolTip1.SetToolTip(Me.filIIF, "Select the files to import (double click imports the file)")
         '
         '_Frame3_1
