@@ -511,7 +511,7 @@ Partial Module CommonM
 
     Public saveNdx As Short
     Public iErrLvl As Short
-    Public saveAR() As String
+    Public saveAR() As String = {}
     Public Saves As String
 
     Public gblChkDontAskAgain As Boolean
