@@ -7,8 +7,8 @@ Imports System.Linq
 ''' <summary>Jobs 3, 4 and 16: drag and drop, folder monitoring and the command line.</summary>
 Public Class JobTests
 
-    Private Shared Function NewFile(ByVal pCustomer As String) As String
-        Dim Dir As String = Path.Combine(ProgramStart.Root, "job-" & Now.Ticks)
+    Private Shared Function NewFile(ByVal pCustomer As String, Optional ByVal pDir As String = "") As String
+        Dim Dir As String = If(pDir <> "", pDir, Path.Combine(ProgramStart.Root, "job-" & Now.Ticks))
         Directory.CreateDirectory(Dir)
         Dim Fn As String = Path.Combine(Dir, pCustomer.Replace(" ", "") & ".iif")
         File.WriteAllText(Fn, "!CUST" & vbTab & "NAME" & vbCrLf & "CUST" & vbTab & pCustomer & vbCrLf)
@@ -55,6 +55,59 @@ Public Class JobTests
         Finally
             CommonM.MyCommand = Was : CommonM.RunSilent = False : aIIFImporterM.ImportAllBol = False
             CommonM.ArgAR = Split("", "/") : CommonM.ArgCnt = 0
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' At the next start, switches written apart import the folder saved before, and
+    ''' Import=folder\pattern imports the files of its folder that fit.
+    ''' </summary>
+    <Fact>
+    Public Sub CommandLineAtTheNextStartImportsTheSavedFolderAndAnImportPattern()
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim Saved As String = Path.GetDirectoryName(NewFile("Saved Folder Shop"))
+        Dim Pattern As String = Path.GetDirectoryName(NewFile("Pattern Pub"))
+        NewFile("Pattern Pantry", Pattern)
+        Try
+            ' Batch importing wants the files moved or renamed once done.
+            FM.optDispRenameFileDone.Checked = True
+            FM.filIIF.Path = Saved
+            CommonM.SaveSettings()
+            ' Until it reads the INI, a new start's list is elsewhere.
+            FM.filIIF.Path = ProgramStart.Root
+            StartWith("/IMPORT_ALL /SILENT")
+            Assert.True(InCompany("Saved Folder Shop"))
+            StartWith("Import=" & Pattern.Replace("/", "\") & "\*.iif")
+            Assert.True(InCompany("Pattern Pub"))
+            Assert.True(InCompany("Pattern Pantry"))
+            Assert.DoesNotContain(ProgramStart.Asked, Function(q) q.Contains("line command") OrElse q.Contains("Not Found"))
+        Finally
+            FM.optDispRenameFileDont.Checked = True
+            CommonM.RunSilent = False
+            CommonM.SaveSettings()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The program's next start with pCommand on its command line: frmMain's Load runs again and,
+    ''' the data folder not yet known, calls Main, which reads the command. CloseEnd would end the
+    ''' test run (End), so it finds its own "closing already" flag set and returns.
+    ''' </summary>
+    Private Shared Sub StartWith(ByVal pCommand As String)
+        Dim Closing = GetType(CommonM).GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).First(Function(f) f.Name.EndsWith("InCloseEnd"))
+        Dim Was As String = CommonM.MyCommand
+        CommonM.MyCommand = pCommand
+        OSCommon.ProdPath = ""
+        ' What a new process has: the INI not yet read, no trial end date, and nothing in the
+        ' arrays that Main sizes.
+        CommonM.iniNdx = 0 : CommonM.MyDate = ""
+        aIIFImporterM.AccntOverridesTrnsTypeAR = Nothing : aIIFImporterM.AccntOverridesAccntIfItsAR = Nothing
+        Closing.SetValue(Nothing, True)
+        Try
+            GetType(Form).GetMethod("OnLoad", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(aIIFImporterM.FormMain, {EventArgs.Empty})
+        Finally
+            Closing.SetValue(Nothing, False)
+            CommonM.MyCommand = Was
         End Try
     End Sub
 
