@@ -168,9 +168,9 @@ DoAdd:
             qbCommon.StatusMessage = qbCommon.response.StatusMessage
             qbCommon.StatusCode = qbCommon.response.StatusCode
 
-            ' pType is a string compared with a number. For type 10, any nonzero status is logged
-            ' as INFO, cleared and treated as success.
-            If qbCommon.StatusCode <> 0 AndAlso pType = 10 Then
+            ' For a non-posting account (type 10, atNonPosting), any nonzero status is logged as
+            ' INFO, cleared and treated as success.
+            If qbCommon.StatusCode <> 0 AndAlso UCase(pType) = "NONPOSTING" Then
                 pOutReason = "Bypassing account add for non-porting error. " & Msg
                 WriteLog("INFO" & vbTab & InCntWorkingOn & vbTab & pName & vbTab & pOutReason)
                 qbCommon.StatusCode = 0

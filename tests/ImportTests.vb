@@ -30,6 +30,16 @@ Public Class ImportTests
         Assert.DoesNotContain(ProgramStart.Asked, Function(q) q.Contains("Err="))
     End Sub
 
+    ''' <summary>An account already in QuickBooks is changed, not refused, when a file adds it again.</summary>
+    <Fact>
+    Public Sub AccountImportedAgainIsChanged()
+        Dim Text As String = "!ACCNT|NAME|ACCNTTYPE|DESC" & vbCrLf & "ACCNT|Pier Savings|BANK|"
+        ProgramStart.Import("acct1.iif", Text & "First" & vbCrLf)
+        ProgramStart.Import("acct2.iif", Text & "Second" & vbCrLf)
+        Dim Acct As XElement = ProgramStart.Company().Elements("AccountRet").Single(Function(a) CStr(a.Element("Name")) = "Pier Savings")
+        Assert.Equal("Second", CStr(Acct.Element("Desc")))
+    End Sub
+
     ''' <summary>Job 7: File > Delete transactions, given the file that added them, deletes them.</summary>
     <Fact>
     Public Sub TransactionsOfAnIifFileAreDeleted()
