@@ -26,9 +26,9 @@ Partial Module aIIFImporterM
         retB = 0 : pOutReason = "" : V = Nothing
         fnDebug("Do Customer Add Mod Common IIF Enter ")
 
-        ' The copies of sNdxAR and Flds are made only while either copy is still Nothing, so later
-        ' calls reuse the first copies.
-        If tNdxAR Is Nothing OrElse TrnsFlds Is Nothing Then tNdxAR = VB6CopyArray(sNdxAR) : TrnsFlds = VB6CopyArray(Flds)
+        ' The billing address is read through tNdxAR and TrnsFlds, so a list record copies itself
+        ' there; a customer added from a TRNS line passes TrnsFlds and keeps that line's address.
+        If pFlds IsNot TrnsFlds Then tNdxAR = VB6CopyArray(pNdxAR) : TrnsFlds = VB6CopyArray(pFlds)
 
         bObjectModTaxableUSed = False
         bSetBlanks = False : V = pObj.Type.GetValue()

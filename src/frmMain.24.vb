@@ -26,7 +26,7 @@ Partial Friend Class frmMain
         Dim VCStr As String
         Dim MyRequestset As IMsgSetRequest
         Dim RefNUml As Integer
-        Dim retries As Short
+        Dim retries As Short, ErrsBefore As Integer
         Dim TotSplAmt, TotalSplAmtSplword, TotAmtDbl As Double
         Dim FoundStr, SubStr, FoundLines As String
         Dim strs() As String
@@ -70,7 +70,7 @@ Partial Friend Class frmMain
         bk = False
         ax = False
         aIIFImporterM.CMDoing = ""
-        retries = 0
+        retries = 0 : ErrsBefore = CommonM.TheCountsAR(0)
 
         ' CC receives the TRNS document number. An empty number skips the duplicate check
         ' entirely.
@@ -1152,11 +1152,12 @@ Jump2:
                 End If
             Else
                 ' A success after one to nine failures is logged as CORRECTED and takes one
-                ' off TheCountsAR(0), which the status line shows as errs.
+                ' off TheCountsAR(0), which the status line shows as errs, when this record
+                ' counted an error.
                 If retries > 0 Then
                     If retries < 10 Then
                         CommonM.WriteErr("INFO" & Chr(9) & CommonM.InCnt & Chr(9) & "CORRECTED", False, False)
-                        CommonM.TheCountsAR(0) = CommonM.TheCountsAR(0) - 1
+                        If CommonM.TheCountsAR(0) > ErrsBefore Then CommonM.TheCountsAR(0) = CommonM.TheCountsAR(0) - 1
                     End If
 
                 End If

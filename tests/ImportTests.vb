@@ -97,5 +97,20 @@ Public Class ImportTests
         Dim Co As XElement = ProgramStart.Company()
         Assert.Contains(Co.Elements("AccountRet"), Function(a) CStr(a.Element("Name")) = "Harbor Checking")
         Assert.Equal("Harbor Checking", CStr(Co.Elements("CheckRet").Single(Function(c) CStr(c.Element("RefNumber")) = "301").Element("AccountRef").Element("FullName")))
+        ' The account was added quietly, so the corrected check leaves no error counted.
+        Assert.Equal(0, CommonM.TheCountsAR(0))
+    End Sub
+
+    ''' <summary>Customers get the bill address of their own CUST record, also after a transaction,
+    ''' and a customer added from a TRNS line gets that line's.</summary>
+    <Fact>
+    Public Sub CustomersTakeTheBillAddressOfTheirOwnRecord()
+        ProgramStart.Import("inv3.iif", "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM|BADDR1" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &
+            "TRNS|INVOICE|7/5/2024|Accounts Receivable|Gull Deli|12.00|5003|3 Wharf Rd" & vbCrLf & "SPL|INVOICE|7/5/2024|Sales||-12.00|5003" & vbCrLf & "ENDTRNS" & vbCrLf)
+        ProgramStart.Import("cust.iif", "!CUST|NAME|BADDR1|BADDR2" & vbCrLf & "CUST|Dune Books|9 Sand Rd|" & vbCrLf & "CUST|Kelp Market|4 Tide Ln|" & vbCrLf)
+        Dim Addr1 = Function(n As String) CStr(ProgramStart.Company().Elements("CustomerRet").Single(Function(c) CStr(c.Element("Name")) = n).Element("BillAddress").Element("Addr1"))
+        Assert.Equal("3 Wharf Rd", Addr1("Gull Deli"))
+        Assert.Equal("9 Sand Rd", Addr1("Dune Books"))
+        Assert.Equal("4 Tide Ln", Addr1("Kelp Market"))
     End Sub
 End Class
