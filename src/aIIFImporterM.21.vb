@@ -27,8 +27,8 @@ Partial Module aIIFImporterM
         fnDebug("Do Customer Add Mod Common IIF Enter ")
 
         ' The billing address is read through tNdxAR and TrnsFlds, so a list record copies itself
-        ' there; a customer added from a TRNS line passes TrnsFlds and keeps that line's address.
-        If pFlds IsNot TrnsFlds Then tNdxAR = VB6CopyArray(pNdxAR) : TrnsFlds = VB6CopyArray(pFlds)
+        ' there; a customer added from a TRNS line passes tNdxAR and keeps that line's address.
+        If pNdxAR IsNot tNdxAR Then tNdxAR = VB6CopyArray(pNdxAR) : TrnsFlds = VB6CopyArray(pFlds)
 
         bObjectModTaxableUSed = False
         bSetBlanks = False : V = pObj.Type.GetValue()
