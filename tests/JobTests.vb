@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports System.Xml.Linq
 Imports System.Linq
 
-''' <summary>Jobs 3, 4 and 16: drag and drop, folder monitoring and the command line.</summary>
+''' <summary>Jobs 3, 4 and 16: drag and drop, a click in the list, folder monitoring and the command line.</summary>
 Public Class JobTests
 
     Private Shared Function NewFile(ByVal pCustomer As String, Optional ByVal pDir As String = "") As String
@@ -29,6 +29,19 @@ Public Class JobTests
         ' The form raises DragDrop as Windows does when a file is let go over it.
         GetType(Form).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(FM, {e})
         Assert.True(InCompany("Dropped Deli"))
+    End Sub
+
+    <Fact>
+    Public Sub FileClickedInTheListIsImported()
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim Fn As String = NewFile("Clicked Corner")
+        FM.filIIF.Path = Path.GetDirectoryName(Fn)
+        FM.filIIF.ClearSelected()
+        FM.filIIF.SetSelected(FM.filIIF.Items.IndexOf(Path.GetFileName(Fn)), True)
+        ' The list raises Click as Windows does when a name in it is clicked.
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(FM.filIIF, {EventArgs.Empty})
+        FM.cmdGO.PerformClick()
+        Assert.True(InCompany("Clicked Corner"))
     End Sub
 
     <Fact>

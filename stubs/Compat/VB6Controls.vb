@@ -11,8 +11,9 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
     ''' <summary>
     ''' A ListBox whose Items are the names of the files in Path that match Pattern, sorted by name.
     ''' Pattern may hold several wildcard patterns separated by ";" ("*.iif;*.csv"), matched without
-    ''' regard to case; hidden and system files are left out. Setting Path or Pattern, or calling
-    ''' Refresh, reads the folder again. Path starts empty and nothing is read until it is set
+    ''' regard to case; hidden and system files are left out. Setting Path to another folder, or
+    ''' Pattern, or calling Refresh, reads the folder again; setting the Path it has keeps the list and
+    ''' its selection. Path starts empty and nothing is read until it is set
     ''' (frmMain's Load gives an empty Path the IIF folder).
     ''' </summary>
     Public Class FileListBox
@@ -28,8 +29,9 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
             End Get
             Set(ByVal value As String)
                 Dim t As String = value.TrimEnd("\"c, "/"c)
+                Dim Was As String = m_Path
                 m_Path = If(t = "" OrElse t.EndsWith(":"), value, t)
-                Refresh()
+                If Not m_Path.Equals(Was) Then Refresh()
             End Set
         End Property
 
