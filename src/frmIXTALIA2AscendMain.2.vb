@@ -62,7 +62,7 @@ Partial Public Class frmIXTALIA2AscendMain
             ' Outside testing, tabs whose caption starts with "Tab ", "Internal", "TabPage" or
             ' "Not Used" are removed; a caption such as "Internal Tools" matches because its first
             ' 8 characters are "Internal".
-            For Each TabPage In SSTab1.TabPages
+            For Each TabPage In New ArrayList(SSTab1.TabPages)
 
                 s = TabPage.Text
 

@@ -242,7 +242,7 @@ Partial Public Class frmIXTALIA2AscendMain
                                 ' With no following row, the next-row fields become a blank array
                                 ' the size of the current row, so a row with a non-blank field 0
                                 ' or 1 always closes its group.
-                                ReDim CommonM.nxtFlds(UBound(CommonM.Flds))
+                                ReDim CommonM.nxtFlds(UBound(Split(ln, aIXTALIA2Ascend.TheDLMin)))
                                 Cnt1 = UBound(CommonM.nxtFlds)
                             Else
                                 CommonM.nxtFlds = Split(NxtLn, aIXTALIA2Ascend.TheDLMin)

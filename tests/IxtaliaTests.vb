@@ -39,6 +39,25 @@ Public Class IxtaliaTests
     End Sub
 
     ''' <summary>
+    ''' Job 19, AP: a one-row file converted first after start-up, when no row has been split yet,
+    ''' writes its voucher's header and line.
+    ''' </summary>
+    <Fact>
+    Public Sub ConvertOneRowAPFileFirstAfterStart_WritesItsVoucher()
+        ProgramStart.Started()
+        Dim Dir As String = NewDir("ap1")
+        File.WriteAllText(Dir & "IxCoAP1.csv", "V500,INV5,6600,a,b,c,d,e,f,g,4.50" & vbCrLf)
+        CommonM.Flds = Nothing
+
+        Assert.Equal("", Convert(Dir, "AP", "IxCoAP1.csv"))
+
+        Dim Hdr() As String = File.ReadAllLines(Directory.GetFiles(Dir, "IxCoAP1HDR_*.txt").Single())
+        Assert.Equal(Hdr(1).Split(CChar(vbTab))(0) & T & "V500" & T & "IX01" & T & "4.50", Hdr(1))
+        Assert.Equal({"Account" & T & "Amount" & T & T, "6600" & T & "4.50"},
+                     File.ReadAllLines(Directory.GetFiles(Dir, "IxCoAP1Line_*.txt").Single()))
+    End Sub
+
+    ''' <summary>
     ''' Job 19, one run of an AP file whose last row has no line break and two GL files: the AP
     ''' file's last voucher is written too. Each GL file takes one voucher number from the month
     ''' counter in CTL\&lt;Co&gt;GLCtl.csv and writes the counter back, so the next one continues
@@ -133,6 +152,18 @@ Public Class IxtaliaTests
             File.WriteAllText(Ini, OldIni)
             If OldBak IsNot Nothing Then File.WriteAllText(Ini & ".bak", OldBak)
         End Try
+    End Sub
+
+    ''' <summary>The form's Load removes every testing tab, however they follow each other.</summary>
+    <Fact>
+    Public Sub Load_RemovesEveryTestingTab()
+        ProgramStart.Started()
+        Using F As New frmIXTALIA2AscendMain
+            F.Show()
+            ' Its Load registered it in FormsAR; the slot is freed for the form the other tests use.
+            CommonM.FormsAR(Array.IndexOf(CommonM.FormsAR, F)) = Nothing
+            Assert.Equal({"General", "Settings", "FTP Credentials"}, F.SSTab1.TabPages.Cast(Of TabPage)().Select(Function(p) p.Text))
+        End Using
     End Sub
 
     ''' <summary>
