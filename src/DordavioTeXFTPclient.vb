@@ -26,18 +26,19 @@ Namespace DordavioTeXFTPclient
         ''' <summary>
         ''' Downloads each named file (Nothing and "" entries are skipped) from pRemoteFolder under
         ''' the URL (Nothing: the URL's own folder) into pLocalFolder. Without pOverwrite a local file
-        ''' of the same name is kept and that name skipped. Stops at the first failure with False;
-        ''' pOutCount counts the files downloaded.
+        ''' of the same name is kept and that name skipped and set to Nothing in pFileNames. Stops at
+        ''' the first failure with False; pOutCount counts the files downloaded.
         ''' </summary>
         Public Function DownloadFiles(ByVal pFileNames() As String, ByVal pRemoteFolder As String, ByVal pLocalFolder As String, Optional ByVal pOverwrite As Boolean = True, Optional ByRef pOutCount As Integer = 0, Optional ByRef pOutReason As String = "") As Boolean
             Dim Fn As String
             Dim LocalFFn As String
             pOutCount = 0
             pOutReason = ""
-            For Each Fn In pFileNames
+            For I As Integer = 0 To UBound(pFileNames)
+                Fn = pFileNames(I)
                 If Fn = "" Then Continue For
                 LocalFFn = SlashAdd(pLocalFolder) & Fn
-                If Not pOverwrite AndAlso System.IO.File.Exists(LocalFFn) Then Continue For
+                If Not pOverwrite AndAlso System.IO.File.Exists(LocalFFn) Then pFileNames(I) = Nothing : Continue For
                 If Not FTP.Download(slashAddBack(pRemoteFolder & "", "/") & Fn, LocalFFn, pOutReason, False, Not Binary) Then Return False
                 pOutCount += 1
             Next

@@ -117,7 +117,8 @@ Public Class FtpTests
     ''' Jobs 18-19: IXTALIA2Ascend lists the company folders under AP on the server, selecting a
     ''' company lists its remote files, and "Download files for company" fetches them into the
     ''' output folder and, with "Delete File from FTP AFTER: Download", deletes them from the
-    ''' company's remote folder, all through frmIXTALIA2AscendMain's own routines.
+    ''' company's remote folder, all through frmIXTALIA2AscendMain's own routines. Issue 21: without
+    ''' overwrite, a re-sent file whose local copy exists is neither downloaded nor deleted.
     ''' </summary>
     <Fact>
     Public Sub IXTALIA_ListsACompanysRemoteFolderDownloadsItsFilesAndDeletesThem()
@@ -158,6 +159,15 @@ Public Class FtpTests
                 Assert.False(IO.File.Exists(OutDir & "OtherAP1.csv"))
                 Assert.Empty(Directory.GetFileSystemEntries(Path.Combine(Srv.Root, "AP", "FtpCo")))
                 Assert.True(IO.File.Exists(Path.Combine(Srv.Root, "AP", "OtherCo", "OtherAP1.csv")))
+
+                ' Without overwrite a re-sent file whose name is in the output folder stays on the
+                ' server and is not listed as downloaded.
+                Srv.Put("AP/FtpCo/FtpCoAP1.csv", "new" & vbCrLf)
+                F.chkFTPOverwrite.Checked = False
+                Assert.True(CallFormRoutine(F, "GetFilesInFolderByPatttern", New Object() {True, ""}))
+                Assert.True(CallFormRoutine(F, "DocmdDownloadFilesForCompany", Args), CStr(Args(2)))
+                Assert.True(IO.File.Exists(Path.Combine(Srv.Root, "AP", "FtpCo", "FtpCoAP1.csv")))
+                Assert.Empty(F.lstFilesDownloaded.Items)
             Finally
                 F.optFTPDeleteNever.Checked = True
                 OSCommon.DataPath = OldDataPath
