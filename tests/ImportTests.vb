@@ -8,6 +8,7 @@ Public Class ImportTests
 
     <Fact>
     Public Sub CustomerVendorItemAndInvoiceReachTheCompany()
+        Dim Before As Integer = ProgramStart.Asked.Count
         ProgramStart.Import("inv.iif",
             "!CUST|NAME|BADDR1|PHONE1" & vbCrLf & "CUST|Harbor Cafe|1 Pier St|555-0111" & vbCrLf &
             "!VEND|NAME|COMPANYNAME|PHONE1" & vbCrLf & "VEND|Bean Supplier|Bean Supplier Co|555-0122" & vbCrLf &
@@ -27,7 +28,7 @@ Public Class ImportTests
         Assert.Equal("Espresso Beans", Inv.Descendants("ItemRef").First().Element("FullName").Value)
         Assert.Equal(3.0, Val(Inv.Descendants("Quantity").First().Value))
         Assert.Equal(60.0, Val(Inv.Element("Subtotal").Value))
-        Assert.DoesNotContain(ProgramStart.Asked, Function(q) q.Contains("Err="))
+        Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("Err="))
     End Sub
 
     ''' <summary>An account already in QuickBooks is changed, not refused, when a file adds it again.</summary>
