@@ -190,7 +190,7 @@ Label6:
 
     ''' <summary>
     ''' Replaces the item at 1-based position pIndex with pObj. The old item is removed, then pObj
-    ''' is inserted before position L. Example: with Cnt 5 and pIndex 2, item 2 is removed and pObj
+    ''' is placed at position L. Example: with Cnt 5 and pIndex 2, item 2 is removed and pObj
     ''' goes before the item that moved into slot 2, ending at position 2. An index above the count
     ''' is reported with pID and returns False.
     ''' </summary>
@@ -209,12 +209,12 @@ Label6:
         Else
             pCol.Remove(pIndex)
             If pIndex = Cnt Then
-                L = pCol.Count
+                L = Cnt
             Else
                 L = pIndex
             End If
         End If
-        pCol.Add(pObj, Before:=L)
+        If L > pCol.Count Then pCol.Add(pObj) Else pCol.Add(pObj, Before:=L)
         Return True
 
 ' Errors are only logged here, with no dialog, and the result is False.
@@ -325,7 +325,7 @@ Label6:
     Public Function GetINIFFN(Optional ByRef pWhere As String = "", Optional ByRef pDoCopy As Boolean = False) As String
         Dim RetS As String = ""
         On Error GoTo Label0
-        Dim DataFolder As String
+        Dim DataFolder As String = LorveTorProductProgramFiles
         Dim UcCompany As String
 
         iniFFnInPgmfiles = iniFFn
