@@ -177,8 +177,8 @@ errHand:
         Bl = pS
         If pHowManyPtr > -1 Then SL = pHowManyPtr
         ' Depth zero, or a negative depth left by a failure, marks a top-level call, which resets
-        ' the counters and reallocates both outputs. Nested calls only widen the flat list when
-        ' fewer than six slots remain.
+        ' the counters and reallocates both outputs. Nested calls, and the scan below, widen the
+        ' flat list when fewer than six slots remain.
         If Lv <= 0 Then
             Lv = 0
             Well = 0
@@ -206,6 +206,7 @@ errHand:
             Do Until Bb = 0 Or Bb >= Len(Bl)
                 MyLoop = MyLoop + 1
                 If MyLoop > 50000 Then Msg = "Parse PHP Array max loop -500" : fnDebug(Msg, 5, False, True, True) : Lv = -500 : Exit Function
+                If Well + 5 >= UBound(pOutSimpleAR) Then ReDim Preserve pOutSimpleAR(Well + 20)
                 Bi = Mid(Bl, Bb, 1)
                 Select Case Bi
                     Case "a"
@@ -238,15 +239,15 @@ errHand:
                         BPtr = BPtr
                     Case "s"
                         ' After skipping "s:", the declared length is read, then the text up to
-                        ' the next semicolon is taken and one pair of surrounding double quotes is
-                        ' stripped. The cut is made at the semicolon, not by the declared length.
+                        ' the first semicolon past the declared length is taken and one pair of
+                        ' surrounding double quotes is stripped.
                         Bb = Bb + 2
                         BPtr = InStr(Bb, Bl, ":")
                         If BPtr = 0 Then Lv = -5 : fnDebug("Parse PHP ARRAY Failed -5", 5, False, True, True) : Exit Function
                         Bd = Mid(Bl, Bb, BPtr - Bb)
                         SqBrCnt = Val(Bd)
                         Bb = BPtr + 1
-                        BPtr = InStr(Bb, Bl, ";")
+                        BPtr = InStr(Bb + SqBrCnt, Bl, ";")
                         Bk = Mid(Bl, Bb, BPtr - Bb)
                         If Right(Bk, 1) = Chr(34) AndAlso Left(Bk, 1) = Chr(34) Then Bk = Mid(Bk, 2, Len(Bk) - 2)
                         Bb = BPtr + 1
@@ -269,6 +270,8 @@ errHand:
                     Case Else
                         BPtr = BPtr
                         If MyTesting = True Then Exit For
+                        Bb = InStr(Bb, Bl, ";")
+                        If Bb > 0 Then Bb = Bb + 1
                 End Select
             Loop
         Next
