@@ -489,7 +489,7 @@ GotIt:
                                             If KeyVal = "" Or Val(KeyVal) > 1 Then
                                                 Cfound += 1
                                                 If Cfound < 20 Then
-                                                    ErrMsg &= KeyVal & ", on form [" & FLEName & "] #" & Indx & " " & Mid(CBO.Text, 4) & hdl & " rec#=" & InCnt & NL
+                                                    ErrMsg &= KeyVal & ", on form [" & FLEName & "] #" & Indx & " " & Mid(CHK.Text, 4) & hdl & " rec#=" & InCnt & NL
                                                 End If
                                                 GoTo EndProcessGroup
                                             End If
@@ -590,6 +590,7 @@ GotIt:
                                                     ' unmatched value as a new selected item.
                                                     CBO.Items.Add(KeyVal)
                                                     CBO.SelectedIndex = CBO.Items.Count - 1
+                                                    GoTo EndProcessGroup
                                                 Else
                                                     ' A DropDownList cannot hold unknown text here, so
                                                     ' the unmatched value is reported in ErrMsg instead.
@@ -663,7 +664,7 @@ FillCombo:
                                             Else
                                                 ' A missing folder is reported in ErrMsg, and KYWD
                                                 ' is cleared so the Path is not set again.
-                                                ErrMsg = ErrMsg & "Path not found (" & KYWD & ") using (" & ProdPath & "), on form [" & FLEName & "] Record#=" & Indx & " " & Mid(CBO.Text, 4) & hdl & " rec#=" & InCnt & NL
+                                                ErrMsg = ErrMsg & "Path not found (" & KYWD & ") using (" & ProdPath & "), on form [" & FLEName & "] Record#=" & Indx & " " & Mid(FIL.Text, 4) & hdl & " rec#=" & InCnt & NL
 
                                                 KYWD = ""
                                             End If
@@ -678,15 +679,15 @@ FillCombo:
 
                                             ' A text subscript finds the item whose trimmed
                                             ' caption matches it case-insensitively and sets that
-                                            ' item's check state from KeyVal. With no subscript,
-                                            ' the index comes from Val and any failure is logged
-                                            ' rather than raised.
+                                            ' item's check state from KeyVal. With a numeric
+                                            ' subscript, the index comes from Val and any failure
+                                            ' is logged rather than raised.
                                             CLST = CTL
                                             kywdtst = CLST.Name
 
                                             If KeyVal = "" Then GoTo EndProcessGroup
 
-                                            If kEyControlArrayNo <> "" Then
+                                            If kEyControlArrayNo <> "" AndAlso Not IsNumeric(kEyControlArrayNo) Then
                                                 If Not IsNumeric(kEyControlArrayNo) Then
                                                     ArrNmU = UCase(kEyControlArrayNo)
                                                     For J = 0 To CLST.Items.Count - 1
@@ -701,7 +702,7 @@ FillCombo:
                                                         End If
                                                     Next
                                                 End If
-                                            Else
+                                            ElseIf kEyControlArrayNo <> "" Then
                                                 J = Val(kEyControlArrayNo)
                                                 On Error Resume Next
                                                 CLST.SetItemChecked((J), KeyVal)
@@ -725,7 +726,7 @@ FillCombo:
                                             ' boxes accept the key without change.
                                             If LST.SelectionMode = SelectionMode.MultiExtended Then
 
-                                                If kEyControlArrayNo <> "" Then
+                                                If kEyControlArrayNo <> "" AndAlso Not IsNumeric(kEyControlArrayNo) Then
                                                     If Not IsNumeric(kEyControlArrayNo) Then
                                                         ' A text subscript that matches an existing item
                                                         ' sets that item's selection from KeyVal and
@@ -738,9 +739,12 @@ FillCombo:
                                                             End If
                                                         Next
                                                     End If
-                                                Else
+                                                ElseIf kEyControlArrayNo <> "" Then
                                                     J = Val(kEyControlArrayNo)
-                                                    If LST.Items.Count > J Then LST.SetSelected(J, True)
+                                                    If LST.Items.Count > J Then LST.SetSelected(J, KeyVal)
+                                                    GoTo EndProcessGroup
+                                                Else
+                                                    J = LST.Items.Count
                                                 End If
 
                                                 ' When no item matched, J has run to Items.Count.
@@ -872,10 +876,10 @@ EndOfFN:
 
             If BadKw <> "" Then
                 Msg = "Config Settings (Read Ini): The Following values were not found  " & NL & NL & BadKw
-                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
                 If Cfound >= 20 Then
                     Msg &= NL & "Only the first " & CStr(Cfound) & " were shown"
                 End If
+                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
             End If
 
         Else
