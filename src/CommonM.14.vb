@@ -198,7 +198,7 @@ Partial Module CommonM
                                 qbCommon.JournalEntryRet = RetObj
 
                                 n = ""
-                            Case "BILLPAYMENTCHECK", "BILLPAYMENT"
+                            Case "BILLPAYMENTCHECK", "BILLPAYMENT", "(BILLPAYMENTCHECK)", "(BILLPAYMENT)"
                                 qbCommon.BillPaymentCheckRet = RetObj
                                 QBGetVal(qbCommon.BillPaymentCheckRet.Amount, n)
 
