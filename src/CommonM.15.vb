@@ -143,7 +143,7 @@ DoErr1:
 
         'does comma sep lines but the rest used to clear a csv file
         Dim retStat9 As Boolean
-        retStat9 = ParseCSV(pS, pFlds, pDLM, pOkToRedim, 90, True, pStartNo, 0)
+        retStat9 = ParseCSV(pS, pFlds, pDLM, pOkToRedim, 90, pTrim, pStartNo, 0)
 DoExit:
         Return retStat9
 DoErr:
@@ -169,7 +169,7 @@ DoErr:
                     , Optional ByRef pOutIsDefined As Boolean = False _
                     , Optional ByVal pConvertPC As Boolean = True _
                     ) As Boolean
-        Return GetIfThere(pTo, sNdxAR, pNdx, Flds, pUCase, 0, pOutIsDefined, True, True, True, True)
+        Return GetIfThere(pTo, sNdxAR, pNdx, Flds, pUCase, 0, pOutIsDefined, True, True, True, pConvertPC)
 
     End Function
     Public Function GetFldTrnsNdxIfThere(ByRef pTo As String _
@@ -274,7 +274,7 @@ DoErr1:
                     FormMain.filIIF.Path = Join(sAR, "\")
                     FormMain.filIIF.Pattern = WhatFn
                     FormMain.filIIF.Text = WhatFn
-                    If FormMain.filIIF.SelectedIndices.Count = 1 Then
+                    If FormMain.filIIF.Items.Count = 1 Then
                         FormMain.filIIF.SetSelected(0, True)
                     End If
                     i = i
@@ -287,8 +287,8 @@ DoErr1:
                 KeyVal = ""
 
                 ' KEY=VALUE form. Both sides are trimmed and upper-cased, so file = c:\x.iif gives
-                ' FILE and C:\X.IIF. FILE is the only keyword acted on; any other keyword is
-                ' ignored without a message.
+                ' FILE and C:\X.IIF. FILE and COMPANIESFILE are the only keywords acted on; any
+                ' other keyword is ignored without a message.
                 Match4ItWise = InStr(ArgAR(w), "=")
                 If Match4ItWise > 0 Then
                     KeyWord = UCase(Trim(Left(ArgAR(w), Match4ItWise - 1)))
@@ -297,6 +297,14 @@ DoErr1:
                     Select Case KeyWord
                         Case "FILE"
                             FileToImport = KeyVal
+                        Case "COMPANIESFILE"
+                            If thisPV < 9 Then
+                                Msg = pvLevelsAR(9) & " Edition requred for Companies file "
+                            End If
+                            If KeyVal <> "" Then
+                                FormMain.txtFileMappingFFn.Text = Trim(Mid(ArgAR(w), Match4ItWise + 1))
+                            End If
+                            BatchCompaniesFileBol = True
                     End Select
                 ElseIf UCase(ArgAR(w)) = "CLOSE" Then
                     CloseDownWhenDoneBol = True
@@ -472,7 +480,7 @@ DoErr1:
         End If
         ctlCDOpen.FilterIndex = pFilterIndex
 
-        ctlCDOpen.ShowDialog()
+        If ctlCDOpen.ShowDialog() <> DialogResult.OK Then Exit Function
         fnDebug("cmdCD_Click showopen returned  " & v, 5, False, True, True)
 
         If InStr(ctlCDOpen.FileName, "*") > 0 Then Exit Function 'never true
