@@ -487,6 +487,7 @@ ErrorHandler:
         Msg = "Do Save Settings Err=" & Ern & " " & Erd & " form=" & frm
         If MyTesting = True Then Stop : Resume
         fnDebug(Msg, 5, False, True, True)
+        SetCtls(True, Nothing)
         Resume ExitProc
 
     End Sub
