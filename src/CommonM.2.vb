@@ -25,7 +25,7 @@ Partial Module CommonM
     Public Function fnDebug(ByRef pID As String, Optional ByRef pLevel As Short = 5,
                      Optional ByRef pJustData As Boolean = False, Optional ByRef pOpen As Boolean = True,
                      Optional ByRef pClose As Boolean = True) As Boolean
-        Dim Occ%
+        Static Occ%
 
         ' These statics live for the whole run. DebugOpened chooses between truncating and
         ' appending, DidErr disables logging permanently, and DbgT holds the Timer value of the
@@ -104,11 +104,12 @@ Partial Module CommonM
         ' DbgT moves forward only after a successful write, so DiffT is always measured from the
         ' last line actually logged.
         DbgT = TopT
+        Occ = 0
         Return True
 derrorHandler:
         Ern = Err.Number : Erd = Err.Description
         Msg = "fnDebug Err=" & Err.Number & " " & Erd & " The Debug FFN=" & TheDebugFFN
-        ' Occ is a local, so retry and abort counts start again at zero on every call.
+        ' Occ is static, so retry and abort counts start again at zero only after a successful write.
         Occ += 1
         ' Under MyTesting the code breaks into the debugger and then retries the failing
         ' statement.
@@ -307,7 +308,7 @@ derror:
             RealFn = pFn
         End If
 
-        ShortFN = PrefixFn & ShortFN & RealFn & TodayLogErr & ".LOG"
+        ShortFN = PrefixFn & "Err" & RealFn & TodayLogErr & ".Log"
         ' Both reopen kinds close file 122 and clear the flag, so the open block below runs again.
         ' Plain REOPEN can only arrive here under MyTesting.
         If OpenReqestType = "REOPEN" Then
@@ -321,7 +322,7 @@ derror:
         ' or when the request is not APPEND and no log is open. A repeat APPEND keeps the existing
         ' name.
         If TheErrFn = "" OrElse UCase(OpenReqestType) <> "APPEND" AndAlso Not ErrLogOpened Then
-            TheErrFn = "Err" & TodayLogErr & ".Log"
+            TheErrFn = ShortFN
             TheErrFFN = FFN & TheErrFn
         End If
         fnDebug("OpenErrLog Entered " & TheErrFFN & "," & pFn)
@@ -421,7 +422,7 @@ derror:
     ''' <summary>
     ''' This appends the record number and name to the shared Msg. It then builds a tab line of
     ''' code, record, name, reference and message, and passes that line as the error code to
-    ''' DoErrorsNoReturnStd, which builds its own line around it.
+    ''' DoErrorsNoReturn.
     ''' </summary>
     Public Function DoErrorsNoReturnStdFix(ByRef pMsg As String, ByRef pErrCode As String,
                                     Optional ByRef pMsgYesNo As String = "YES to Fix, NO to Skip, Cancel to STOP Import",
@@ -430,7 +431,7 @@ derror:
         Dim TempMsg$
         Msg &= vbNewLine & "Rec#=" & InCntWorkingOn & ", Name=" & TheName & " "
         TempMsg = pErrCode & t & InCntWorkingOn & t & TheName & t & TheRefNo & t & pMsg
-        Return DoErrorsNoReturnStd(pMsg, TempMsg, pMsgYesNo, pVbYesNo, pTermOn, pForce, pUseMyBox, True, 1, pSetSkip)
+        Return DoErrorsNoReturn(pMsg, TempMsg, pMsgYesNo, pVbYesNo, pTermOn, pForce, pUseMyBox, True, pSetSkip)
     End Function
 
     ''' <summary>
