@@ -396,6 +396,15 @@ ErrHand:
             Resume ErrTryAgain
         End If
 
+        ' In the call that closes the file, releases the temp file and puts the previous settings
+        ' file back if it was moved aside.
+        If pClose Then
+            FileClose(IniFileNo)
+            If Not My.Computer.FileSystem.FileExists(iniFFn) AndAlso My.Computer.FileSystem.FileExists(iniFFn & ".bak") Then
+                My.Computer.FileSystem.MoveFile(iniFFn & ".bak", iniFFn)
+            End If
+        End If
+
         ' In testing mode, execution breaks into the debugger instead of reporting the error.
         If MyTesting Then
             Stop : Exit Sub
