@@ -118,26 +118,26 @@ Partial Module CommonM
                         If Not aIIFImporterM.FormImportResults.DoViewAddTrans(TheEntryItems(0), MethodName, MethodRefNumber, MethodAmt, MethodDate, MethodDoingTrns, t & t & t & t & t & pMsg) Then pp = pp
                     Case 1
                         'customer
-                        If Not aIIFImporterM.FormImportResults.DoViewAddCustomers(TheEntryItems(0), MethodName, aIIFImporterM.TheRefNo, aIIFImporterM.TheAmt, aIIFImporterM.TheDateStrOurFormat, aIIFImporterM.FormImportResults.SSTab1.TabPages(Subscr).Text, t & t & t & t & t & pMsg) Then pp = pp
+                        If Not aIIFImporterM.FormImportResults.DoViewAddCustomers(TheEntryItems(0), MethodName, MethodRefNumber, MethodAmt, MethodDate, aIIFImporterM.FormImportResults.SSTab1.TabPages(Subscr).Text, t & t & t & t & t & pMsg) Then pp = pp
                     Case 4
                         'vendor
-                        If Not aIIFImporterM.FormImportResults.DoViewAddVendors(TheEntryItems(0), MethodName, aIIFImporterM.TheRefNo, aIIFImporterM.TheAmt, aIIFImporterM.TheDateStrOurFormat, aIIFImporterM.FormImportResults.SSTab1.TabPages(Subscr).Text, t & t & t & t & t & pMsg) Then pp = pp
+                        If Not aIIFImporterM.FormImportResults.DoViewAddVendors(TheEntryItems(0), MethodName, MethodRefNumber, MethodAmt, MethodDate, aIIFImporterM.FormImportResults.SSTab1.TabPages(Subscr).Text, t & t & t & t & t & pMsg) Then pp = pp
                     Case 2
                         'items
-                        If Not aIIFImporterM.FormImportResults.DoViewAddItems(TheEntryItems(0), MethodName, aIIFImporterM.TheRefNo, aIIFImporterM.TheAmt, aIIFImporterM.TheDateStrOurFormat, aIIFImporterM.FormImportResults.SSTab1.TabPages(Subscr).Text, t & t & t & t & t & pMsg) Then pp = pp
+                        If Not aIIFImporterM.FormImportResults.DoViewAddItems(TheEntryItems(0), MethodName, MethodRefNumber, MethodAmt, MethodDate, aIIFImporterM.FormImportResults.SSTab1.TabPages(Subscr).Text, t & t & t & t & t & pMsg) Then pp = pp
                     Case 3
                         'other
                         TheMethod = aIIFImporterM.FormImportResults.SSTab1.TabPages(Subscr).Text
                         ' Messages with five or more fields use the fifth as the category instead
                         ' of the tab caption.
                         If UBound(TheEntryItems) > 3 Then TheMethod = TheEntryItems(4)
-                        If Not aIIFImporterM.FormImportResults.DoViewAddOther(TheEntryItems(0), MethodName, aIIFImporterM.TheRefNo, aIIFImporterM.TheAmt, aIIFImporterM.TheDateStrOurFormat, TheMethod, t & t & t & t & t & pMsg) Then pp = pp
+                        If Not aIIFImporterM.FormImportResults.DoViewAddOther(TheEntryItems(0), MethodName, MethodRefNumber, MethodAmt, MethodDate, TheMethod, t & t & t & t & t & pMsg) Then pp = pp
                     Case 6
                         'employees
-                        If Not aIIFImporterM.FormImportResults.DoViewAddEmployees(TheEntryItems(0), MethodName, aIIFImporterM.TheRefNo, aIIFImporterM.TheAmt, aIIFImporterM.TheDateStrOurFormat, aIIFImporterM.FormImportResults.SSTab1.TabPages(Subscr).Text, t & t & t & t & t & pMsg) Then pp = pp
+                        If Not aIIFImporterM.FormImportResults.DoViewAddEmployees(TheEntryItems(0), MethodName, MethodRefNumber, MethodAmt, MethodDate, aIIFImporterM.FormImportResults.SSTab1.TabPages(Subscr).Text, t & t & t & t & t & pMsg) Then pp = pp
                     Case 5
                         'other names
-                        If Not aIIFImporterM.FormImportResults.DoViewAddOtherNames(TheEntryItems(0), MethodName, aIIFImporterM.TheRefNo, aIIFImporterM.TheAmt, aIIFImporterM.TheDateStrOurFormat, aIIFImporterM.FormImportResults.SSTab1.TabPages(Subscr).Text, t & t & t & t & t & pMsg) Then pp = pp
+                        If Not aIIFImporterM.FormImportResults.DoViewAddOtherNames(TheEntryItems(0), MethodName, MethodRefNumber, MethodAmt, MethodDate, aIIFImporterM.FormImportResults.SSTab1.TabPages(Subscr).Text, t & t & t & t & t & pMsg) Then pp = pp
                     Case 7
                         'accounts
                         If Not aIIFImporterM.FormImportResults.DoViewAddAccounts(TheEntryItems(0), MethodName, aIIFImporterM.TheRefNo, aIIFImporterM.TheAmt, aIIFImporterM.TheDateStrOurFormat, aIIFImporterM.FormImportResults.SSTab1.TabPages(Subscr).Text, t & t & t & t & t & pMsg) Then pp = pp
@@ -350,7 +350,7 @@ ErrorHandler:
             ElseIf Not RunSilent Then
                 retB = MsgBox(Msg2user, Vb, "IIFImporter2 " & LNU)
             Else
-                WriteErr(Msg)
+                WriteErr(Msg2user)
             End If
 8:
         End With
