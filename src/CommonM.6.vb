@@ -118,18 +118,18 @@ Partial Module CommonM
                      'Find start of next closing quote
                      MyI = InStr(I, pS, pDLM)
                      If MyI > 0 Then
-                        MyI = MyI - 2
+                        MyI = MyI - 1
                         If MyI > 0 Then
                            'skip to the next closing quote
                            If Mid(pS, MyI, 2) = """" & pDLM Then
                               InField = False
-                              I = I + 1
+                              I = MyI + 1
                               GoTo ProcNextFld
                            Else
                               'remove non quoted superfluous
                               NextFld = NextFld - 1
                               I = startX 'was just blew past the end of the line
-                              J = InStr(MyI + 2, pS, pDLM)
+                              J = InStr(MyI + 1, pS, pDLM)
                               InField = False
                               GoTo SkipR
                            End If
@@ -193,6 +193,7 @@ SkipR:
          End If
 ProcNextFld:
       Next I
+      If InField Then Exit Function
       iFlds = NextFld - 1
       pOutIFlds = NextFld - 1
       ParseCSV = True
@@ -291,19 +292,39 @@ L0:
    Function MySendKeys(ByRef pMsg, Optional ByRef pTrueFalse = True, Optional ByRef pTime = 50)
       'Throttles sendkeys
       Dim I As Int32
+      Dim J As Int32
       ' Empty input sends nothing, and one character goes in a single call. Longer text is sent
-      ' one character per SendKeys call, with Sleep(pTime) after each, so multi-character codes
-      ' such as {ENTER} are split across calls.
+      ' one key per SendKeys call, with Sleep(pTime) after each; braced codes such as {ENTER} and
+      ' modifiers are kept with their key.
       Select Case Len(pMsg)
          Case 0
          Case 1
             Compatibility.VB6.Support.SendKeys(CStr(pMsg), CBool(pTrueFalse))    'basically why sendkeys ; apx 1 sec is permissable for 1 character
          Case Else
             For I = 1 To Len(pMsg)
-               Compatibility.VB6.Support.SendKeys(Mid(CStr(pMsg), I, 1), CBool(pTrueFalse))
+               J = SendKeyTokenLen(CStr(pMsg), I)
+               Compatibility.VB6.Support.SendKeys(Mid(CStr(pMsg), I, J), CBool(pTrueFalse))
                Sleep(CInt(pTime))
+               I = I + J - 1
             Next I
       End Select
+   End Function
+   Private Function SendKeyTokenLen(ByVal pS As String, ByVal pI As Int32) As Int32
+      Dim K As Int32 = pI
+      Dim E As Int32
+      Do While K < Len(pS) AndAlso InStr("+^%", Mid(pS, K, 1)) > 0
+         K = K + 1
+      Loop
+      Select Case Mid(pS, K, 1)
+         Case "{"
+            E = InStr(K + 2, pS, "}")
+         Case "("
+            E = InStr(K + 1, pS, ")")
+         Case Else
+            E = K
+      End Select
+      If E = 0 Then E = Len(pS)
+      Return E - pI + 1
    End Function
    ''' <summary>
    ''' Splits a full name on backslashes. With no backslash it takes the part after the last dot as
