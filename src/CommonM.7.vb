@@ -78,8 +78,8 @@ Partial Module CommonM
             'been as 04/22/03 now as 04/22/2003
             sAR = Split(OrigDate, "/")
             sarCnt = UBound(sAR)
-            ' All three branches build the same year-first text from the parts in their original
-            ' order and differ only in the debug label. For example, "04/22/03" becomes
+            ' All three branches build the same year-first text and differ in which part holds the
+            ' day, month and year. For example, with a month-first format "04/22/03" becomes
             ' "2003-04-22", because a two-digit year takes the first two digits of the current
             ' year.
             If OSCommon.RegistryDateFormat.ToUpper().StartsWith("D") AndAlso sarCnt >= 2 Then
@@ -91,15 +91,15 @@ Partial Module CommonM
                     If Len(y) = 2 Then
                         y = Left(Today.Year.ToString(), 2) & y
                     End If
-                    OrigDate = y + "-" + d1 + "-" + d2
+                    OrigDate = y + "-" + d2 + "-" + d1
                 End If
                 fnDebug("Fix Date Rev 1 " & sarCnt & " " & OrigDate & " was " & dd2, 5, False, True, True)
             ElseIf OSCommon.RegistryDateFormat.ToUpper().StartsWith("Y") AndAlso sarCnt >= 2 Then
                 dd2 = OrigDate
                 If sarCnt >= 2 Then
-                    d1 = sAR(0)
-                    d2 = sAR(1)
-                    y = sAR(2)
+                    d1 = sAR(1)
+                    d2 = sAR(2)
+                    y = sAR(0)
                     If Len(y) = 2 Then
                         y = Left(Today.Year.ToString(), 2) & y
                     End If
@@ -138,7 +138,7 @@ Partial Module CommonM
                 Dim myDate As DateTime = OrigDate
                 y = Format(DateAndTime.Year(myDate), "##00")
                 If Len(y) < 4 Then
-                    y = New String("0", (4 - Len(y)))
+                    y = New String("0", (4 - Len(y))) & y
                 End If
                 d1 = Format(DateAndTime.Month(myDate), "00")
                 d2 = Format(myDate.Day, "00")
@@ -168,7 +168,7 @@ Partial Module CommonM
                     pTo = Trim(Left(pTo, x - 1))
                     x = InStr(OrigDate, "-")
                     If x > 0 Then
-                        If x = 5 Then
+                        If x = 5 AndAlso UBound(Split(OrigDate, "-")) >= 2 Then
                             'yyyy-mm
                             sAR = Split(OrigDate, "-")
                             y1 = UBound(sAR)
