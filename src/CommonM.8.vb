@@ -138,6 +138,7 @@ Partial Module CommonM
                 Pos3 = InStr(Pos2, CtlText, " ")
                 If Pos3 = 0 Then
                     Pos3 = InStr(Pos2, CtlText, ")")
+                    If Pos3 = 0 Then GoTo SKIP
                 End If
                 MyEditOrVersion = UCase(Trim(Mid(CtlText, Pos2, Pos3 - Pos2)))
                 If MyEditOrVersion <> "EDITION" AndAlso MyEditOrVersion <> "VERSION" Then GoTo SKIP
@@ -239,10 +240,9 @@ SKIP:  ' usere for testing and iNTERNAL used SO ALWAYS check
                                 CHK = CTL
                                 CHK.Checked = False
                             End If
-                            ' Exit For leaves the whole control loop, so controls after the first
-                            ' desktop-only one are not processed in this call, and the menu pass
-                            ' runs next.
-                            Exit For
+                            ' Continue For moves on to the next control, so controls after a
+                            ' desktop-only one are still processed in this call.
+                            Continue For
                         End If
                     End If
                 End If
@@ -262,7 +262,7 @@ SKIP:  ' usere for testing and iNTERNAL used SO ALWAYS check
                     Field = MenuItem.Name
                     If Not MenuItem.ToolTipText Is Nothing Then
                         Field = LCase(MenuItem.ToolTipText)
-                        If InStr(Field, LCase(pTesting)) > 0 Or InStr(Field, LCase(pInternal)) > 0 Then
+                        If (Len(pTesting) > 0 AndAlso InStr(Field, LCase(pTesting)) > 0) Or (Len(pInternal) > 0 AndAlso InStr(Field, LCase(pInternal)) > 0) Then
                             MenuItem.Visible = MyTesting
                         End If
                     End If
@@ -271,12 +271,14 @@ SKIP:  ' usere for testing and iNTERNAL used SO ALWAYS check
                             ToolTipText = mSubMenu.Name
                             ' Submenu items follow the same phrase rule, compared in lower case.
                             Field = LCase(mSubMenu.ToolTipText)
-                            If InStr(Field, LCase(pTesting)) > 0 Or InStr(Field, LCase(pInternal)) > 0 Then
+                            If (Len(pTesting) > 0 AndAlso InStr(Field, LCase(pTesting)) > 0) Or (Len(pInternal) > 0 AndAlso InStr(Field, LCase(pInternal)) > 0) Then
                                 mSubMenu.Visible = MyTesting
                             End If
                             If Not mSubMenu.ToolTipText Is Nothing Then
                                 Pos = Pos
                                 CtlText = mSubMenu.ToolTipText.ToString
+                                pvLevel = ""
+                                thisCtlPV = -2
                                 ' The tooltip is parsed exactly as a control's text, and the same
                                 ' example traces apply. Any mode found here is not acted on for
                                 ' menu items.
@@ -288,6 +290,7 @@ SKIP:  ' usere for testing and iNTERNAL used SO ALWAYS check
                                     Pos3 = InStr(Pos2, CtlText, " ")
                                     If Pos3 = 0 Then
                                         Pos3 = InStr(Pos2, CtlText, ")")
+                                        If Pos3 = 0 Then GoTo SKIP_1
                                     End If
                                     MyEditOrVersion = UCase(Trim(Mid(CtlText, Pos2, Pos3 - Pos2)))
                                     If MyEditOrVersion <> "EDITION" AndAlso MyEditOrVersion <> "VERSION" Then GoTo SKIP_1
