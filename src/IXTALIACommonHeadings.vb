@@ -119,6 +119,8 @@ Module IXTALIACommonHeadings
 
         If My.Computer.FileSystem.FileExists(aFFN) Then
             FMapName = aFFN
+            sMapOrderNoName = ""
+            sMapORderDateName = ""
         Else
             If pMapName <> "" Then
                 aFFN = pMapName
@@ -181,7 +183,7 @@ ChkMap:
             ' GetMapName writes back into FMapName by reference: the store's map path on success,
             ' which the read below then uses, or an empty string on failure.
             If GetMapName(FMapName) = False Then
-                Msg = "Required Install file MapName " & FMapName & " not found"
+                Msg = "Required Install file MapName " & Name1 & " not found"
 
                 DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "Hit Yes to Return, No to Terminate", MsgBoxStyle.YesNo, 7, False, False, True, False)
                 GoTo exitRtn
@@ -271,9 +273,9 @@ DoMap:
                 MapKeyValAR(MapKeyMax) = UCase(Trim(Mid$(w1(0), X + 1)))
                 If Left(MapKeyValAR(MapKeyMax), 1) = Chr(34) Then MapKeyValAR(MapKeyMax) = Mid(MapKeyValAR(MapKeyMax), 2)
                 If Right(MapKeyValAR(MapKeyMax), 1) = Chr(34) Then MapKeyValAR(MapKeyMax) = Left(MapKeyValAR(MapKeyMax), Len(MapKeyValAR(MapKeyMax)) - 1)
-                If Len(MapKeyValAR(MapKeyMax)) = 0 Then MapKeyValAR(MapKeyMax) = Trim(w1(1))
+                If Len(MapKeyValAR(MapKeyMax)) = 0 And iFlds > 0 Then MapKeyValAR(MapKeyMax) = Trim(w1(1))
                 MapKeyMax += 1
-                If MiscCnt > UBound(MapFilesNdxAR) Then ReDim Preserve MapFilesNdxAR(MiscCnt + 1)
+                If MiscCnt >= UBound(MapFilesNdxAR) Then ReDim Preserve MapFilesNdxAR(MiscCnt + 1)
                 MapFilesNdxAR(MiscCnt) = MapMax + 1 : MiscCnt += 1
                 ' A keyword line also takes a PgmMapNmAR slot holding its whole first field.
                 PgmMapNmAR(MapMax) = Trim(w1(0))
@@ -347,7 +349,7 @@ EndIt:
     End Function
 
     ''' <summary>
-    ''' Returns True and sets pOutMapName to the first existing candidate. Paths are joined with no
+    ''' Returns True and sets pOutMapName to the first existing candidate. Store text is joined with no
     ''' separator added, so store text "Shop1\" gives MapPath &amp; "Shop1\IIFImporter2.Map".
     ''' </summary>
     Public Function GetMapName(ByRef pOutMapName As String) As Boolean
@@ -369,7 +371,7 @@ EndIt:
             If My.Computer.FileSystem.FileExists(TheFFN) Then
                 useMapName = TheFFN
             Else
-                TheFFN = OSCommon.MapPath & "CustomCart" & FullPthAndName & "IIFImporter2.Map"
+                TheFFN = OSCommon.MapPath & "CustomCart\" & FullPthAndName & "IIFImporter2.Map"
                 If My.Computer.FileSystem.FileExists(TheFFN) Then
                     useMapName = TheFFN
                 Else
