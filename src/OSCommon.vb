@@ -193,7 +193,7 @@ Module OSCommon
         ' HomeDrive "C:" and HomePath "\Users\bob" give "C:\Users\bob\".
         HomePath = HomeDrive & HomePathNoDrive & BackSlash
         RootDrive = Environ("SystemDrive")
-        EnvironVarsAR(EnvironVarsNdx) = "SystemDrive=SystemDrive"
+        EnvironVarsAR(EnvironVarsNdx) = "SystemDrive=" & RootDrive
         EnvironVarsNdx += 1
         OS = Environ("OS")
         EnvironVarsAR(EnvironVarsNdx) = "OS=" & OS
@@ -305,7 +305,7 @@ Module OSCommon
                     Else
                         'win8.1 - this folder is hidden and uac requires and admin to look
                         GoBack = sAR(0) & BackSlash & sAR(1) & BackSlash & "Default" & BackSlash
-                        If My.Computer.FileSystem.FileExists(GoBack) Then
+                        If My.Computer.FileSystem.DirectoryExists(GoBack) Then
                             SafePath = GoBack
                         End If
                     End If
@@ -765,6 +765,7 @@ EarlyExit:
 
         retb = MsgBox(Msg & " " & TheFFN & " " & WhereAT & vbCrLf & vbCrLf & "Yes to continue, No to terminate", MsgBoxStyle.YesNo)
         If retb = MsgBoxResult.No Then End
+        If ts IsNot Nothing Then ts.Close()
         ' Resuming at ExitPoint skips the True assignment, so after a continued error the function
         ' returns False with whatever paths had been set.
         Resume ExitPoint
@@ -1000,6 +1001,7 @@ EarlyExit:
 
         retb = MsgBox(Msg & " " & TheFFN & " " & WhereAT & vbCrLf & vbCrLf & "Yes to continue, No to terminate", MsgBoxStyle.YesNo)
         If retb = MsgBoxResult.No Then End
+        If ts IsNot Nothing Then ts.Close()
         Resume ExitPoint
 
     End Function
