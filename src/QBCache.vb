@@ -165,7 +165,7 @@ Module QBCache
 #Region "Module Variables"
 
     ''' <summary>
-    ''' Set while the reader is between a GRP or ASSEMBLY line and its ENDGRP line; DoItemBuildIIF
+    ''' Set while the reader is between a GRP or ASSEMBLY line and its ENDGRP or ENDASSEMBLY line; DoItemBuildIIF
     ''' checks it to limit which component rows are stored.
     ''' </summary>
     Private InGroupBol As Boolean
@@ -429,10 +429,12 @@ Module QBCache
                     ' and sets the status to disabled-now. Yes falls through and reading
                     ' continues.
                     If retB = vbCancel Then
+                        FileClose(tFn)
                         Return False
                     ElseIf retB <> vbYes Then
                         frmSettingsBase.chkCacheEnabled.CheckState = CheckState.Unchecked
                         CacheStatusOrigStr = StatusDisabledNowCon
+                        FileClose(tFn)
                         Return False
                     End If
                 End If
@@ -461,6 +463,7 @@ Module QBCache
                 ' DoItemBuildIIF stores.
                 If Flds(0) = "ENDASSEMBLY" Then
                     InAssembleBol = False
+                    InGroupBol = False
 
                 ElseIf Flds(0) = "ENDGRP" Then
                     InGroupBol = False
@@ -515,6 +518,8 @@ LocalErr:
             Stop
             Resume
         End If
+
+        If tFn > 0 Then FileClose(tFn)
 
         Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
 
@@ -868,7 +873,7 @@ LocalErr:
                         ' The numeric type is turned back into its IIF type word; for example, the
                         ' inventory type gives "INVENTORY", and a negative value gives an empty
                         ' column.
-                        Fld2 = GetIIFInvTypeFromOrir(ItemXTypeStrAR(I))
+                        Fld2 = GetIIFInvTypeFromOrir(ItemXTypeOrirAR(I))
 
                         PrintLine(Fileoutnum, "INVITEM" & vbTab & ItemXFNAR(I) & vbTab & ItemXListIDAR(I) & vbTab & Fld2 & vbTab & ItemXPriceAR(I) & vbTab & ItemXCostAR(I) & vbTab & ItemXTaxCodeAR(I) & vbTab & ItemXPrefVendorAR(I))
                     End If
@@ -921,6 +926,7 @@ LocalErr:
             If MyTesting Then
                 Stop
             End If
+            If Fileoutnum > 0 Then FileClose(Fileoutnum)
             Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, True, False, True, True)
 
         End If
@@ -1307,7 +1313,7 @@ LocalErr:
 
                     End If
 
-                    CustomerCollection.Add(CustomerDeltaRet, Nothing, Nothing, Nothing)
+                    If StatStr = "N" Then CustomerCollection.Add(CustomerDeltaRet, Nothing, Nothing, Nothing)
 
                     If Not IsNothing(pOutIndAR) Then pOutIndAR(OutNdx) = StatStr
 
@@ -1558,7 +1564,7 @@ exitSub:
                     End If
 
 
-                    VendorCollection.Add(VendorDeltaRet, Nothing, Nothing, Nothing)
+                    If StatStr = "N" Then VendorCollection.Add(VendorDeltaRet, Nothing, Nothing, Nothing)
 
                     If Not IsNothing(pOutIndAR) Then pOutIndAR(OutNdx) = StatStr
 
@@ -1607,7 +1613,7 @@ exitSub:
     ''' Runs the customer, item and vendor delta merges in that order, but only when both the cache
     ''' checkbox and the delta-query checkbox are checked; otherwise it returns False without
     ''' querying. Once all three have run it returns True, whatever each one returned. The order
-    ''' matters: CacheAddDeltaItems sets the settings date to Now after its query, and the vendor
+    ''' matters: CacheAddDeltaItems sets the settings date to Now after a successful query, and the vendor
     ''' merge then resets it from CacheFileDateMod when a cache file was read.
     ''' </summary>
     Public Function CacheAddDelta(Optional ByRef pOutIndAR = Nothing) As Boolean
@@ -1620,14 +1626,31 @@ exitSub:
                 Exit Function
             End If
 
-            If Not CacheAddDeltaCustomers(pOutIndAR) AndAlso .chkCacheCustomers.CheckState = CheckState.Checked Then
+            Dim CustStatAR As Object = Nothing
+            Dim ItemStatAR As Object = Nothing
+            Dim VendStatAR As Object = Nothing
+
+            If Not IsNothing(pOutIndAR) Then
+                CustStatAR = New String(0) {}
+                ItemStatAR = New String(0) {}
+                VendStatAR = New String(0) {}
+            End If
+
+            If Not CacheAddDeltaCustomers(CustStatAR) AndAlso .chkCacheCustomers.CheckState = CheckState.Checked Then
             End If
 
 
-            If Not CacheAddDeltaItems(pOutIndAR) AndAlso .chkCacheItems.CheckState = CheckState.Checked Then
+            If Not CacheAddDeltaItems(ItemStatAR) AndAlso .chkCacheItems.CheckState = CheckState.Checked Then
             End If
 
-            If Not CacheAddDeltaVendors(pOutIndAR) AndAlso .chkCacheVendors.CheckState = CheckState.Checked Then
+            If Not CacheAddDeltaVendors(VendStatAR) AndAlso .chkCacheVendors.CheckState = CheckState.Checked Then
+            End If
+
+            If Not IsNothing(pOutIndAR) Then
+                ReDim pOutIndAR(0)
+                AppendDeltaStats(pOutIndAR, CustStatAR)
+                AppendDeltaStats(pOutIndAR, ItemStatAR)
+                AppendDeltaStats(pOutIndAR, VendStatAR)
             End If
 
         End With
@@ -1652,6 +1675,16 @@ LocalErr:
         Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
 
     End Function
+
+    Private Sub AppendDeltaStats(ByRef pOutIndAR As Object, ByVal pPartAR As Object)
+        Dim I As Integer, Base As Integer
+        If IsNothing(pPartAR) Then Exit Sub
+        Base = UBound(pOutIndAR)
+        ReDim Preserve pOutIndAR(Base + UBound(pPartAR))
+        For I = 0 To UBound(pPartAR) - 1
+            pOutIndAR(Base + I) = pPartAR(I)
+        Next
+    End Sub
 
     ''' <summary>
     ''' Merges items changed since the last cache query into the ItemX arrays and ItemCollection.
@@ -1753,12 +1786,12 @@ LocalErr:
 
                 If Not ItemQuerySubNew("", Interop.QBFC13.ENActiveStatus.asAll, InStrX, Today, "", "", "", "", "", False, Val(frmSettingsBase.txtIterationMax.Text) > 0, frmSettingsBase.txtIterationMax.Text, Nothing, Nothing, -11, False, HdrdtStr, TimeOfDay, ItemDeltaCollection, False, "", "", "", True, "", "", "", "") Then
                     HdrAbsNdx = HdrAbsNdx
+                Else
+                    ' The settings date moves to Now right after a successful query, so it becomes the start of
+                    ' the next delta query and the date that WriteQBCacheFromAR writes into the
+                    ' header.
+                    .dtpCacheLastQDateNew.Value = Now()
                 End If
-
-                ' The settings date moves to Now right after the query, so it becomes the start of
-                ' the next delta query and the date that WriteQBCacheFromAR writes into the
-                ' header.
-                .dtpCacheLastQDateNew.Value = Now()
 
                 ICtr = 0
                 I = 0
@@ -1962,11 +1995,11 @@ addIt:
                     ItemXndx = ItemXndx + 1
                     StatStr = "N"
 
-' Both paths end here: the wrapper is appended to ItemCollection and the record's status is stored
-' at OutNdx.
+' Both paths end here: the wrapper is appended to ItemCollection only when no entry holds its
+' position yet, and the record's status is stored at OutNdx.
 loopback:
 
-                    ItemCollection.Add(ORItemDeltaRet, Nothing, Nothing, Nothing)
+                    If ItemCollection.Count < ThisCacheItemNdx + 1 Then ItemCollection.Add(ORItemDeltaRet, Nothing, Nothing, Nothing)
 
                     If Not IsNothing(pOutIndAR) Then pOutIndAR(OutNdx) = StatStr
 
