@@ -20,8 +20,8 @@ Module QBCacheTrans
     Public CacheTransRptAR(,) As String
     ''' <summary>
     ''' Holds the tab-separated fields of the cache file's first line; its last field is read back
-    ''' as a row count, and CacheTransRptFileWrite writes these fields again ahead of its own header
-    ''' fields.
+    ''' as a row count, and CacheTransRptFileWrite writes these fields, less the last five, ahead of
+    ''' its own header fields.
     ''' </summary>
     Public CacheTransRptColDescAR() As String 'this array name should hold the column positions for the AR
     ''' <summary>
@@ -130,6 +130,7 @@ L_ERR:
             Stop
             Resume
         End If
+        If fFF <> 0 Then FileClose(fFF)
 
         Msg = "Internal problem with Cache Transactions - Being Disabled" & vbCrLf & vbCrLf & Msg
         DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg)
@@ -177,7 +178,7 @@ L_ERR:
         ' Write out the header line which has a list of column names
         '*******************************************************************
         strLine = ""
-        For wNdx = 0 To UBound(CacheTransRptColDescAR)
+        For wNdx = 0 To UBound(CacheTransRptColDescAR) - 5
             strLine = strLine & CacheTransRptColDescAR(wNdx) & vbTab
         Next
         PrintLine(fFF, strLine & strHeader)
@@ -225,6 +226,7 @@ L_ERR:
             Stop
             Resume
         End If
+        If fFF <> 0 Then FileClose(fFF)
 
         Msg = "Internal problem with Cache Transactions - Being Disabled" & vbCrLf & vbCrLf & Msg
         DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg)
@@ -344,6 +346,8 @@ L_ERR:
         CacheTransRptAR(CacheTransRptNdx, CacheTransRptNameCol) = pName
         CacheTransRptAR(CacheTransRptNdx, CacheTransRptDateCol) = pDate
         CacheTransRptAR(CacheTransRptNdx, CacheTransRptAmtCol) = pAmt
+        CacheTransRptNdx = CacheTransRptNdx + 1
+        retval = True
         CacheTransAddTo = retval
         Exit Function
 
@@ -489,7 +493,7 @@ L_ERR:
                 ' manual copy through s2AR. For example, an index of 2000 with upper bound 2000
                 ' and an increment of 1000 gives ReDim(3000, 20).
                 s2AR = CacheTransRptAR 'copy down current array
-                ReDim CacheTransRptAR(lNdx, maxIx2)  'set new size
+                ReDim CacheTransRptAR(lNdx, Math.Max(maxIx2, UBound(s2AR, 2)))  'set new size
 
                 For i1 = 0 To UBound(s2AR)
                     For i2 = 0 To UBound(s2AR, 2)
