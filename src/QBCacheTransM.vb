@@ -99,6 +99,7 @@ Module QBCacheTransM
         ElseIf pRedim Then
             ' Only Mods if you are truly Full
             If InvoicePtr >= OldLimit Then
+                InvoicePtr = 0
                 NewLimit = pInitVal
                 ReDim InvoiceRefNoAR(NewLimit)
                 ReDim InvoiceTxnIDAR(NewLimit)
