@@ -92,12 +92,13 @@ Partial Module qbCommon
             lTruncLeft = frmSettingsBase.chkTruncLeft.Checked
         End If
 
-        ' Val keeps only the leading numeric part, so "12.5abc" is formatted as 12.5. Price
+        ' Numeric text with a comma is read with the current culture's separators. Other text goes
+        ' through Val, which keeps only the leading numeric part, so "12.5abc" is formatted as 12.5. Price
         ' formatting wins when both flags are set.
         If pFormatPrice Then
-            lpDat = Format(Val(lpDat), FormatPrice)
+            lpDat = Format(If(InStr(lpDat, ",") > 0 AndAlso IsNumeric(lpDat), CDbl(lpDat), Val(lpDat)), FormatPrice)
         ElseIf pFormatAmt Then
-            lpDat = Format(Val(lpDat), FormatAmt)
+            lpDat = Format(If(InStr(lpDat, ",") > 0 AndAlso IsNumeric(lpDat), CDbl(lpDat), Val(lpDat)), FormatAmt)
         End If
 
         ' For "US" or an unlisted country, lEd keeps its default enum value. The QBOE flag
