@@ -201,10 +201,9 @@ Module ReceivePaymentsModule
                 ' The amount applied is the smaller of the remaining balance and the payment's
                 ' unused amount. Balance 150 with unused 100 applies 100 and leaves 50. Balance 80
                 ' with unused 100 applies 80, reaches 0 and jumps to Line1. Here the balance is
-                ' reduced before the apply call, whatever its result.
+                ' reduced only after the apply call succeeds.
                 pTransAmt = RunningPaymentAmtDbl
                 If RunningPaymentAmtDbl > D Then pTransAmt = D
-                RunningPaymentAmtDbl -= pTransAmt
                 If Not DoInvoiceAutoApplyInvoice(ReceivePaymentRet, pInvoiceRet, pTransAmt, True, True, False, pOutReason) Then
                     pEnd = pEnd
                     ' After a failed apply, retB 2 means cancel and ends the run. Any other
@@ -213,12 +212,14 @@ Module ReceivePaymentsModule
                         Case 2
                             GoTo DoExit
                     End Select
+                Else
+                    RunningPaymentAmtDbl -= pTransAmt
+                    TrnsBalAmtAR(pSaveField) -= pTransAmt
+                    ' Marking the entry done keeps the general pass below from applying the same
+                    ' payment again.
+                    TrnsIDAR(pSaveField) = TxnIDDoneCon & TrnsIDAR(pSaveField)
                 End If
                 If RunningPaymentAmtDbl <= 0 Then GoTo Line1
-                TrnsBalAmtAR(pSaveField) -= pTransAmt
-                ' Marking the entry done keeps the general pass below from applying the same
-                ' payment again.
-                TrnsIDAR(pSaveField) = TxnIDDoneCon & TrnsIDAR(pSaveField)
             Else
                 ' When the ref is not found, the error option is checked first and exits after
                 ' reporting. The leave option exits after logging. With neither option set, the
@@ -240,22 +241,28 @@ Module ReceivePaymentsModule
             End If
         End If
         ' In "exact" mode a search is made for a payment whose unused amount equals the remaining
-        ' balance. A setting that contains " ONLY" stops after that search, without reaching
-        ' Line1.
+        ' balance; a payment found is applied in full and ends at Line1. Otherwise a setting that
+        ' contains " ONLY" stops after that search, without reaching Line1.
         If FormMain.cboInvoiceAutoApply.Text.ToLower.Contains("exact") Then
-            Dim pExactPaymentCollection As New Collection
-            If Not DoInvoicesAutoApplyFindExact(pExactPaymentCollection, RunningPaymentAmtDbl, pSortNdxAR, pReceivePaymentRet, "", pSortPtr, pEnd, pOutReason) Then
+            If Not DoInvoicesAutoApplyFindExact(pPaymentCollection, RunningPaymentAmtDbl, pSortNdxAR, pReceivePaymentRet, "", pSortPtr, pEnd, pOutReason) Then
                 If retB = 2 Then GoTo DoExit
+            ElseIf DoInvoiceAutoApplyInvoice(pReceivePaymentRet, pInvoiceRet, RunningPaymentAmtDbl, True, True, False, pOutReason) Then
+                TrnsBalAmtAR(pSortPtr) -= RunningPaymentAmtDbl
+                TrnsIDAR(pSortPtr) = TxnIDDoneCon & TrnsIDAR(pSortPtr)
+                RunningPaymentAmtDbl = 0
+                GoTo Line1
+            ElseIf retB = 2 Then
+                GoTo DoExit
             End If
             If FormMain.cboInvoiceAutoApply.Text.Contains(" ONLY") Then
                 GoTo DoExit
             End If
         End If
 
-        ' The payment's collection position is taken from the tab-separated tail of each cboSort
-        ' item. pSaveField = ii indexes the Trns*AR arrays by the same loop position.
+        ' The payment's collection position is taken from each pSortNdxAR entry, in the order
+        ' SortFirst copied from cboSort. pSaveField = ii indexes the Trns*AR arrays by the same loop position.
         For ii = 0 To pSortNdxAR.Length - 1
-            pSortNdx = Val(Split(FormMain.cboSort.Items.Item(ii).ToString, vbTab).Last)
+            pSortNdx = Val(Split(pSortNdxAR(ii), vbTab).Last)
             pSaveField = ii
             ' Payments already applied, or with no unused amount left, are skipped.
             If TrnsBalAmtAR(pSaveField) > 0 AndAlso Not TrnsIDAR(pSaveField).StartsWith(TxnIDDoneCon) Then
@@ -271,7 +278,7 @@ Module ReceivePaymentsModule
                             GoTo DoExit
                     End Select
                 Else
-                    ' Unlike the reference path, the balance is reduced and the payment marked
+                    ' As in the reference path, the balance is reduced and the payment marked
                     ' done only after the apply succeeded.
                     RunningPaymentAmtDbl -= pTransAmt
                     TrnsBalAmtAR(pSaveField) -= pTransAmt
@@ -406,10 +413,10 @@ ErrorHandler:
 
     ''' <summary>
     ''' Looks through the sorted positions for a payment whose unused amount equals pAmtDbl exactly,
-    ''' comparing Double values with no tolerance. A match sets the out payment and the out indices,
-    ''' then jumps to DoExit. The function's result is never set True here.
+    ''' comparing Double values with no tolerance, among the payments not yet marked done. A match
+    ''' sets the out payment and the out indices and returns True.
     ''' </summary>
-    Private Function DoInvoicesAutoApplyFindExact(ByRef pPaymentCollection As Collection, pAmtDbl As Double, ByRef pSortNdxAR() As Integer, ByRef pOutReceivePaymentRet As IReceivePaymentRet, Optional pFunction As String = "", Optional pOutSortPtr As Integer = -4, Optional pOutSortNdx As Integer = -4, Optional ByRef pOutReason As String = "") As Boolean
+    Private Function DoInvoicesAutoApplyFindExact(ByRef pPaymentCollection As Collection, pAmtDbl As Double, ByRef pSortNdxAR() As Integer, ByRef pOutReceivePaymentRet As IReceivePaymentRet, Optional pFunction As String = "", Optional ByRef pOutSortPtr As Integer = -4, Optional pOutSortNdx As Integer = -4, Optional ByRef pOutReason As String = "") As Boolean
         On Error GoTo ErrorHandler
         Dim ii As Integer
         Dim jj As Integer
@@ -424,12 +431,13 @@ ErrorHandler:
         ' Clearing cboSort removes the sort entries that SortFirst put there.
         FormMain.cboSort.Items.Clear()
         ii = 0
-        For jj = 0 To CInt(pSortNdxAR.Length = 1)
+        For jj = 0 To pSortNdxAR.Length - 1
             pSortNdx = Val(Split(pSortNdxAR(jj), vbTab).Last)
             pOutReceivePaymentRet = pPaymentCollection.Item(pSortNdx + 1)
-            If pAmtDbl = ReceivePaymentRet.UnusedPayment.GetValue Then
+            If pAmtDbl = pOutReceivePaymentRet.UnusedPayment.GetValue AndAlso Not TrnsIDAR(jj).StartsWith(TxnIDDoneCon) Then
                 pOutSortNdx = pSortNdx
                 pOutSortPtr = jj
+                DoInvoicesAutoApplyFindExact = True
                 GoTo DoExit
             End If
         Next

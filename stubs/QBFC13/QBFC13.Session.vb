@@ -303,7 +303,7 @@ Namespace Interop.QBFC13
 
         ''' <summary>A payment's applications and the credits set on an invoice (pSign 1) lower what the
         ''' invoices or bills still owe and the credit memos' CreditRemaining; pSign -1 takes them back
-        ''' before a change, void or delete.</summary>
+        ''' before a change, void or delete. A payment's UnusedPayment is what its applications leave.</summary>
         Private Sub Apply(t As QBNode, pSign As Integer)
             Dim owes = Sub(x As QBNode, v As Double)
                            If x Is Nothing Then Return
@@ -314,6 +314,7 @@ Namespace Interop.QBFC13
                 If ap.KidOf("Amount") Is Nothing Then ap.Put("Amount", Val(ap.ValOf("PaymentAmount")))
                 owes(mRecs.Find(Function(y) y IsNot t AndAlso y.ValOf("TxnID") = ap.ValOf("TxnID")), Val(ap.ValOf("Amount")))
             Next
+            If t.QName = "ReceivePaymentRet" Then t.Put("UnusedPayment", Val(t.ValOf("TotalAmount")) - t.Below().Where(Function(x) x.QName = "AppliedToTxnRet").Sum(Function(x) Val(x.ValOf("Amount"))))
             For Each sc In t.Below().Where(Function(x) x.QName = "SetCredit").ToList()
                 Dim ap = t.Below().FirstOrDefault(Function(x) x.QName = "AppliedToTxnRet" AndAlso x.Below().Contains(sc))
                 owes(If(ap Is Nothing, t, mRecs.Find(Function(y) y IsNot t AndAlso y.ValOf("TxnID") = ap.ValOf("TxnID"))), Val(sc.ValOf("AppliedAmount")))
