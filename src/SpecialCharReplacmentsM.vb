@@ -110,7 +110,10 @@ Module SpecialCharReplacmentsM
             ' Same pairs read in reverse, character first, so each plain symbol found is written
             ' back as its entity.
             For I = 0 To SpecCharNdx Step 2
-                Wrk = Replace(Wrk, SpecCharRepAR(I + 1), SpecCharRepAR(I))
+                If SpecCharRepAR(I + 1) = "&" Then Wrk = Replace(Wrk, SpecCharRepAR(I + 1), SpecCharRepAR(I))
+            Next I
+            For I = 0 To SpecCharNdx Step 2
+                If SpecCharRepAR(I + 1) <> "&" Then Wrk = Replace(Wrk, SpecCharRepAR(I + 1), SpecCharRepAR(I))
             Next I
         End If 'pConverTo = "A"
         ReS = Wrk
@@ -207,11 +210,12 @@ Err_Trap:
             P2 = Len("&#")
             D2 = 0
             HexF = False
+            PLen = 4
             P = InStr(Wrk, "&#")
             If P > 0 Then
                 P = P + Len("&#")
-                ' Searches from the start of the string, not from P, for the end of the entity.
-                I = InStr(Wrk, ";")
+                ' Searches from P for the end of the entity.
+                I = InStr(P, Wrk, ";")
                 If I > 0 Then
                     TotLen = I - P
                     ' Example "&#x41;": P moves from 3 to 4, TotLen drops from 3 to 2 and P2
@@ -243,15 +247,16 @@ Err_Trap:
                                     TC = TC + D2
                                 End If 'HexDig >= "0" And HexDig <= "9"
                             Next y 'y = Len(WS) To 1 Step -1
-                            ' A value above 256 stops all further decoding and returns the text as
+                            ' A value above 255 stops all further decoding and returns the text as
                             ' decoded so far.
-                            If TC > 256 Then
+                            If TC > 255 Then
                                 Exit While
-                            End If 'TC > 256
+                            End If 'TC > 255
                             RC = Chr(TC)
                         Else
                             ' Decimal digits go through the string-to-number conversion inside
                             ' Chr.
+                            If CInt(WS) > 255 Then Exit While
                             RC = Chr(WS)
                         End If 'HexF = True
                         WS = Left(Wrk, P - P2 - 1) & RC & Mid(Wrk, I)
@@ -287,7 +292,7 @@ Err_Trap:
 
         ReS = pS
         Dim Wrk As String = pS
-        If pS = "" Then Exit Function
+        If pS = "" Then Return ReS
         ' Each character code, read in the system ANSI code page, maps to a plain letter, space or
         ' spaced fraction.
         If pDoEach Then 'Allow this to be seperated from replace all
