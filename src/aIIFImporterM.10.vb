@@ -41,11 +41,11 @@ Partial Module aIIFImporterM
         If Len(pName) > 0 Then mName = Trim(pName)
         Dim NewName As String = mName
         ' Example: "Parts:Sub:Widget" splits into three parts, so iFlds is 2 and ChildName becomes
-        ' "Widget". An upper bound below zero is treated as a blank row.
+        ' "Widget". An upper bound below zero or an empty name is treated as a blank row.
         Dim ANDArray() As String = Split(NewName, ":")
         iFlds = UBound(ANDArray)
 
-        If iFlds < 0 Then
+        If iFlds < 0 OrElse Len(NewName) = 0 Then
             Msg = "Blank row # " & InCnt
             DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
         Else ' Not blank line that cause error
@@ -65,6 +65,7 @@ Partial Module aIIFImporterM
                 ' ChildName.
                 QBSetValFlds(.Name, pNdxAR(pgmFName), False, pFlds, False, False, False)
                 QBSetValFlds(.SalesDesc, pNdxAR(fDESC), False, pFlds, False, False, False)
+                If Len(pSalesDesc) > 0 Then QBSetVal(.SalesDesc, pSalesDesc, False, False, False, "", False, False, "")
                 QBSetValFlds(.PurchaseDesc, pNdxAR(fPURCHASEDESC), False, pFlds, False, False, False)
                 QBSetValFlds(.SalesPrice, pNdxAR(pgmfPRICE), False, pFlds, False, False, False)
                 QBSetValFlds(.SalesPrice, pNdxAR(pgmfPRICE), False, pFlds, False, False, False)
@@ -196,7 +197,7 @@ ErrTrap:
             End If
         End If
         If pDoNow Then
-            PErrNum = qbDoRequest("Item InventoryAssembly Mod Sub iif", False, RequestMsgSetI, ResponseMsgSetI, False, True, Nothing, False, False, False, "", "", "", True, "", "")
+            PErrNum = qbDoRequest("Item InventoryAssembly Mod Sub iif", False, RequestMsgSetI, ResponseMsgSetI, False, True, Nothing, False, False, False, "", "", "", True, "", pOutReason)
         Else
             PErrNum = True
         End If
