@@ -58,9 +58,9 @@ Partial Module aIIFImporterM
         ' the leaf "Red" is kept in mName.
         termsAR = Split(terms, ":")
         iFlds = UBound(termsAR)
-        ' If the split yields no elements, the row is reported as blank and the function returns
-        ' False without building any request.
-        If iFlds < 0 Then
+        ' If the split yields no elements or the name is empty, the row is reported as blank and the
+        ' function returns False without building any request.
+        If iFlds < 0 OrElse Len(Trim(terms)) = 0 Then
             Msg = "Blank row # " & CStr(InCnt)
             DoErrorsNoReturn(Msg, "WARNING" & vbTab & CStr(InCnt) & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
             Return False
@@ -84,7 +84,7 @@ Partial Module aIIFImporterM
         ' before.
         GetIfThere(terms, pNdxAR, pgmFToPrint, pFlds, True, -1, False, True, True, True, True)
         If terms = "N" Then
-            toPrint = True
+            toPrint = False
         End If
         qbCommon.QBSetVal(qbCommon.ItemGroupAdd.IsPrintItemsInGroup, toPrint, False, False, False, "", False, False, "")
 
