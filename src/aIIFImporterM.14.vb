@@ -122,6 +122,7 @@ Partial Module aIIFImporterM
                 If Response.StatusCode = 3100 Then
                     If frmMain.chkAddAndReplaceLists.Checked Then
                         ' get the item and its edit sequence
+                        MatchItemSt = pFlds(sNdxAR(pgmFName))
                         locRetB = GetItemFromAR(MatchItemSt, ItemObj, ThisItemNdx, False, True, True, "")
                         If Not locRetB Then
                             Msg = ModName & " Item Not found " & MatchItemSt
@@ -267,11 +268,9 @@ Err_:
         ItemNotThere = False
 
 
-        ResponseMsgSetI = QBSessionManager.DoRequests(RequestMsgSetI)
-
         On Error GoTo 0
 
-        Response = ResponseMsgSet.ResponseList.GetAt(0)
+        Response = ResponseMsgSetI.ResponseList.GetAt(0)
 
         ' Do we have an error
         Msg = "Status: Code = " & Response.StatusCode & ", Message = " & Response.StatusMessage & ", Severity = " & Response.StatusSeverity & vbNewLine
