@@ -129,6 +129,7 @@ Partial Module aIIFImporterM
                     'if so, then modify existing to include all new fields
                     If frmMain.chkAddAndReplaceLists.Checked Then
                         'found already existing item, change to a modify request
+                        ExistingItemName = pFlds(sNdxAR(pgmFName))
                         If Not qbCommon.GetItemFromAR(ExistingItemName, qbCommon.ItemObj, qbCommon.ThisItemNdx, False, True, True, "") Then
                             Msg = ModName & " Item Not found " & ExistingItemName
                             DoErrorsNoReturn(Msg, "CRITICAL" & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
@@ -295,14 +296,14 @@ ERROR_ROUTINE:
                 ' flat list of all fields from all lines.
                 CountriesRec = CountriesRec & CountryRec & vbTab
                 CountryAR(CountryNdx) = Flds(0)
-                CountriesOfficialCodesAR(CountryNdx) = Flds(1)
+                If iFlds > 0 Then CountriesOfficialCodesAR(CountryNdx) = Flds(1)
                 N = 0
-                ' T is rebuilt per line. Aliases sit at the same indexes they had in Flds,
-                ' starting at 2, and are joined with commas.
-                ReDim T(10)
+                ' T is rebuilt per line. Aliases are copied from Flds index 2 onward into T
+                ' starting at 0, and are joined with commas.
+                ReDim T(Math.Max(iFlds - 2, 0))
                 If iFlds > 1 Then
                     For MaxU = 2 To iFlds
-                        T(MaxU) = Flds(MaxU)
+                        T(MaxU - 2) = Flds(MaxU)
                     Next
                     CountriesAliasAR(CountryNdx) = Trim(Join(T, ","))
                 End If
@@ -327,9 +328,12 @@ ERROR_ROUTINE:
             Next
 
         End If
-        ' CountryAR is replaced by the flattened list, and CountryNdx becomes its element count.
-        CountryAR = CountriesAndCodesAR
-        CountryNdx = MaxU + 1
+        ' When no countries were read from the file, CountryAR is replaced by the flattened list,
+        ' and CountryNdx becomes its element count.
+        If CountryNdx = 0 Then
+            CountryAR = CountriesAndCodesAR
+            CountryNdx = MaxU + 1
+        End If
         Exit Sub
 
 ERROR_ROUTINE:
@@ -430,7 +434,7 @@ ERROR_ROUTINE:
         ' Caller-supplied message sets replace the shared ones, so the adjustment can be added to
         ' a batch the caller is building.
         If Not IsNothing(pRequestMsgSet) Then If Not pRequestMsgSet Is Nothing Then RequestMsgSet1 = pRequestMsgSet
-        If Not IsNothing(pResponseMsgSet) Then If Not pRequestMsgSet Is Nothing Then ResponseMsgSet1 = pResponseMsgSet
+        If Not IsNothing(pResponseMsgSet) Then If Not pResponseMsgSet Is Nothing Then ResponseMsgSet1 = pResponseMsgSet
 
         QBOpen("", "", ENOpenMode.omDontCare, ENConnectionType.ctLocalQBD, True, "")
 
