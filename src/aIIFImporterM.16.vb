@@ -2,8 +2,8 @@ Imports Interop.QBFC13
 Partial Module aIIFImporterM
     Private d As Short
     ''' <summary>
-    ''' Recursion depth: raised on every entry and lowered only after the response loop finishes
-    ''' normally.
+    ''' Recursion depth: raised on every entry that reaches the name split and lowered again on
+    ''' every exit from that entry.
     ''' </summary>
     Private ReStarted As Short
     Private ReStarts As Short
@@ -26,6 +26,8 @@ Partial Module aIIFImporterM
         Dim AccountCnt As Short
 
         Dim tReason As String
+        Dim Counted As Boolean
+        Dim Reconnected As Boolean
 
         ModName = "account add sub iif"
         ' Errors jump to the handler, which can resume at the next statement, retry from DoAdd, or
@@ -62,6 +64,7 @@ Partial Module aIIFImporterM
             ReStarts = sAR.Length
         End If
         ReStarted = ReStarted + 1
+        Counted = True
 
         ' With the box unchecked, no parent lookup or creation happens, and Parent stays empty.
         If FormMain.chkAddParents.Checked = False Then
@@ -109,9 +112,9 @@ FallThru:
         Dim ParentsParents As String
         ParentsParents = ""
 
-        ' Splits at the first colon. The example gives ParentsParents = "Utilities" and mName =
-        ' "Gas:PG&E".
-        ModCnt = InStr(pName, ":")
+        ' Splits at the last colon. The example gives ParentsParents = "Utilities:Gas" and mName =
+        ' "PG&E".
+        ModCnt = InStrRev(pName, ":")
         If ModCnt > 0 Then
 
             ParentsParents = Left(pName, ModCnt - 1)
@@ -142,13 +145,14 @@ DoAdd:
         ' missing:accttype
         If Len(ParentsParents) > 0 Then qbCommon.AccountAdd.ParentRef.FullName.SetValue(ParentsParents)
 
-        ' Parent is empty when the name has no colon or the checkbox is unchecked, so the result
-        ' then starts with a colon.
-        ReturnedFullName = Parent & ":" & mName
+        ' The result is the parent path and the leaf, or the leaf alone when the name has no
+        ' colon.
+        If Len(ParentsParents) > 0 Then ReturnedFullName = ParentsParents & ":" & mName Else ReturnedFullName = mName
 
         Dim GetOut As Boolean
-        ' GetOut is True only when the depth equals the segment count of the outermost name.
-        GetOut = ReStarted = ReStarts
+        ' GetOut is True for a parent added on the way (depth above 1), so only the record's own
+        ' account takes its number.
+        GetOut = ReStarted > 1
         ' DoAccountCommonIIF fills in the rest of the request. Only a cancel (retB = 2) stops the
         ' send; any other failure still sends the request.
         If DoAccountCommonIIF(qbCommon.AccountAdd, pNdxAR, pName, pType, pAccNum, GetOut) = False Then
@@ -246,6 +250,7 @@ lblNoAdd:
                 DoErrorsNoReturn(Msg, AccountListID & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
                 If retB = 2 Then
                     My.Forms.frmMain.lblMsg.Text = "Operation Aborted (AASI20)"
+                    ReStarted = ReStarted - 1
                     Exit Function
                 End If
             ElseIf qbCommon.response.StatusCode = 3180 Then
@@ -258,6 +263,7 @@ lblNoAdd:
                 DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7)
                 If retB = 2 Then
                     FormMain.lblMsg.Text = "Operation Aborted (AASI21)"
+                    ReStarted = ReStarted - 1
                     Exit Function
                 Else
                     ' go on to next account
@@ -272,6 +278,7 @@ lblNoAdd:
                 DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7)
                 If retB = 2 Then
                     My.Forms.frmMain.lblMsg.Text = "Operation Aborted (AASI23)"
+                    ReStarted = ReStarted - 1
                     Exit Function
                 Else
                     ' go on to next account
@@ -280,9 +287,9 @@ lblNoAdd:
             Exit For
         Next ResponseNdx
 
-        ' The depth is lowered only on this path. Paths that jump to ExitFunction leave it raised.
-        ReStarted = ReStarted - 1
+        ' The depth is lowered at ExitFunction, which every path that raised it passes through.
 ExitFunction:
+        If Counted Then ReStarted = ReStarted - 1
         ' On failure, the request and response XML are written at debug level 5 to help trace the
         ' rejected add.
         If AccountAddSubIIF = False Then
@@ -315,15 +322,16 @@ ErrorHandler:
             Stop
             Resume ExitFunction
         End If
-        ' When the session runs online, this error with this message text causes a reconnect and a
-        ' full rebuild of the request from DoAdd. If the reconnect fails, execution falls through
-        ' to logging.
-        If qbCommon.DoingQBOE Then
+        ' When the session runs online, this error with this message text causes one reconnect per
+        ' call and a full rebuild of the request from DoAdd. If the reconnect fails, execution falls
+        ' through to logging.
+        If qbCommon.DoingQBOE AndAlso Not Reconnected Then
             If Ern = -2147220735 Then
                 If InStr(Erd, "QBXMLRoot: unexpected") > 0 Then
                     qbCommon.QBClose("")
                     qbCommon.QBOpen("")
                     If qbCommon.QBOpened Then
+                        Reconnected = True
                         Resume DoAdd
                     End If
                 End If
