@@ -26,6 +26,7 @@ Partial Module aIIFImporterM
         Dim AccountMod As IAccountMod
         Dim acctFullName As String, IsSubAcct As Short
         Dim TheFullName As String, TheName As String
+        Dim depthAdded As Boolean
 
         Dim word As String = ""
         Dim Name As String = ""
@@ -54,7 +55,7 @@ Partial Module aIIFImporterM
         ' Only when j is 0 is p recorded as the level count, e.g. 3 for "A:B:C"; deeper calls keep
         ' that first value.
         If j = 0 Then p = sAR.Length   'first time here? get the outline level number
-        j += 1
+        j += 1 : depthAdded = True
 
         If Not FormMain.chkAddParents.Checked Then
             ' nothing here, cause we will send the whole FullName later (when we do Account.ParentRef.FullName later)
@@ -65,13 +66,13 @@ Partial Module aIIFImporterM
         mName = TheName
 
         sp = ""
-        ' InStr returns the 1-based position of the first colon, or 0 when there is none, so a
+        ' InStrRev returns the 1-based position of the last colon, or 0 when there is none, so a
         ' plain name leaves sp empty and sends no parent.
-        IsSubAcct = InStr(pName, ":")
+        IsSubAcct = InStrRev(pName, ":")
         If IsSubAcct > 0 Then
             sp = Microsoft.VisualBasic.Left(pName, IsSubAcct - 1)  'pick up the first part:  A in A:B for this case of getting the proper PARENT:
-            ' For "A:B:C" the colon is at 2, so sp = "A" and mName = "B:C"; only the top level
-            ' becomes the parent reference and the rest stays in the name.
+            ' For "A:B:C" the last colon is at 4, so sp = "A:B" and mName = "C"; the whole parent
+            ' path becomes the parent reference and only the last level stays in the name.
             mName = Trim(Mid(pName, IsSubAcct + 1))                 'and add the rest so mName=B at this point
         End If
 	L0:
@@ -94,9 +95,9 @@ Partial Module aIIFImporterM
         AccountMod.EditSequence.SetValue(pEditSequence)
         Dim LastOne As Boolean
 
-        ' LastOne is True when the depth counter equals the level count, e.g. j = 3 and p = 3 for
-        ' "A:B:C".
-        LastOne = (j = p)
+        ' LastOne is True when the depth counter equals the level count of a sub-account name, e.g.
+        ' j = 3 and p = 3 for "A:B:C".
+        LastOne = (j = p) AndAlso p > 1
         ' LastOne is passed as pDontSetAccntNum, so on that level the account and bank numbers are
         ' left out; a failed common step with retB = 2 skips sending and returns False.
         If Not DoAccountCommonIIF(AccountMod, pNdxAR, pName, pType, pAccNum, LastOne, pOutReason) Then
@@ -135,6 +136,7 @@ Partial Module aIIFImporterM
                 ' and returns False.
                 If retB = 2 Then
                     frmMain.lblMsg.Text = "Operation Aborted (AASI20)"
+                    j -= 1
                     Return False
                 End If
             ElseIf Response.StatusCode = 3180 Then
@@ -145,6 +147,7 @@ Partial Module aIIFImporterM
                 DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
                 If retB = 2 Then
                     frmMain.lblMsg.Text = "Operation Aborted (AASI21)"
+                    j -= 1
                     Return False
                 End If
             Else
@@ -155,13 +158,14 @@ Partial Module aIIFImporterM
                 DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
                 If retB = 2 Then
                     frmMain.lblMsg.Text = "Operation Aborted (AASI23)"
+                    j -= 1
                     Return False
                 End If
             End If  'resp stat code
         Next   'for each response
 
-        ' The depth counter is decremented only on this normal path; the cancel and error exits
-        ' leave j as it was.
+        ' The depth counter is decremented here on the normal path; the cancel and error exits
+        ' decrement it where they leave.
         j -= 1
 
         ' This is the only place the result is set to True; reaching L2 any other way returns
@@ -169,6 +173,7 @@ Partial Module aIIFImporterM
         AccountModSubIIF = True
 L2:
         ' SkipSPLs is cleared on every exit, including after errors.
+        If depthAdded AndAlso Not AccountModSubIIF Then j -= 1
         SkipSPLs = False : Exit Function       'use this as a flag not SPL if possible
 
 L3:
