@@ -59,6 +59,7 @@ Partial Module aIIFImporterM
         Dim PI2 As Integer
         Dim NEwLtype As String
         Dim InfoMsg As String
+        Dim bCustomerDone As Boolean
 
         ' Clears the shared answer code so later checks of retB only see answers given during this
         ' call.
@@ -139,14 +140,16 @@ Partial Module aIIFImporterM
                                 '**** CALL PARENT LEVEL
                                 '***** USING SAME pgmFName FOR 2 levels
                                 If CustomerAddSubIIF(pNdxAR, sParentList, "", False) = True Then
-                                ElseIf retB = 6 Or retB = 2 Then
+                                ElseIf retB = 6 Then
                                     'skip set bY THE OTEHR LEVEL sINCE THIS ONE CALLEED THE OTHER
                                 Else
                                     ' Any other failure of the parent add ends this call without
                                     ' adding the child.
                                     GoTo xitiit  'cancel out of it
                                 End If
-                                mName = Trim(FldNAmeWAsUsed(CustomerAddSubIIF_Level - 1))  'child names name without parent
+                                If CustomerAddSubIIF_Level > 0 Then
+                                    mName = Trim(FldNAmeWAsUsed(CustomerAddSubIIF_Level - 1))  'child names name without parent
+                                End If
                             End If
                         End If
                     ElseIf iFlds = 0 Then   'top level name of this parent:child
@@ -385,7 +388,7 @@ tryagain:
 
                             CustomerAddSubIIF_Level = -1
                             GoTo xitiit
-                        ElseIf retB = 6 Then
+                        ElseIf retB = 6 And Styl <> MsgBoxStyle.YesNo Then
                             SkipSPLs = False
                             GoTo tryagain
                         End If
@@ -411,6 +414,7 @@ skipit:
 aftercollection:
 
                     WhereAT = "After Customer Collection"
+                    bCustomerDone = True
                     ' ListID is empty only after a plain add, so the new record's ID and
                     ' EditSequence are used; the modify path has already set both.
                     If Len(ListID) = 0 Then
@@ -431,20 +435,20 @@ xitiit:
         fnDebug("CUstomer Add Sub IIF Exit " & CustomerAddSubIIF & " " & pOutReason)
 
         CustomerAddSubIIF_Level = CustomerAddSubIIF_Level - 1
-        If CustomerAddSubIIF Then
+        If CustomerAddSubIIF And bCustomerDone Then
             ' Errors are ignored here so a response without customer detail cannot stop the
-            ' logging step. InfoMsg says Moded or Added depending on bCustomerMod.
+            ' logging step. The log says Changed or Added depending on bCustomerMod.
             On Error Resume Next
             TempCustomerRet2 = Response.Detail
-            b = TempCustomerRet2.ListID.GetValue
+            b = ListID
             If bCustomerMod = True Then
-                NewName = " Moded "
+                NewName = " Changed "
             Else
                 NewName = " Added "
             End If
             InfoMsg = "INFO" & vbTab & InCntWorkingOn & vbTab & mName & vbTab & "Customer" & mName & NewName & _
                 "via ref=" & TheRefNo & " Rec#=" & InCntWorkingOn
-            DoWriteLog(mName, "", "", "", "Customer", b, TempCustomerRet2, "Added")
+            DoWriteLog(mName, "", "", "", "Customer", b, TempCustomerRet2, Trim(NewName))
         End If
         Exit Function
 ErrHandler:
