@@ -12,7 +12,7 @@ Partial Module aIIFImporterM
     Private a As Boolean
     ''' <summary>
     ''' Shared nesting depth for the recursive calls below: raised once per call after the name is
-    ''' split, lowered on every exit through NoAddExit, and forced to 0 when an add fails.
+    ''' split, lowered (not below 0) on every exit through NoAddExit, and forced to 0 when an add fails.
     ''' </summary>
     Private k As Short                    ' Level for recursion
 
@@ -27,6 +27,7 @@ Partial Module aIIFImporterM
                                        Optional ByRef pOutReason As String = "") As Boolean
 
         On Error GoTo DoErr1
+        Dim kIn As Short = k
         pOutReason = ""
         ModName = "Customer Add Sub IIF Trns"
 
@@ -95,7 +96,7 @@ Partial Module aIIFImporterM
                         GoTo NoAddExit
                     End If
                 End If
-                mName = Trim(V(k - 1))
+                If k > 0 Then mName = Trim(V(k - 1))
                 iR = iR
             End If
         ElseIf iFlds = 0 Then        'MAIN or first level (NO Parent)
@@ -142,7 +143,7 @@ NoAddExit:
 
 
         fnDebug("Customer Add Sub IIF Trns Exit " & CustomerAddSubIIFTrns & " " & pOutReason & " level=" & k, 5, False, True, True)
-        k = k - 1 ' getting out
+        If k > 0 Then k = k - 1 ' getting out
         If Not CustomerAddSubIIFTrns Then GoTo DoWrites
         On Error Resume Next
         ' Logging errors are ignored from here on, so they cannot change the returned result.
@@ -180,6 +181,7 @@ DoErr1:
         DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, " & _
              "NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, _
              False, True, True)
+        k = kIn
         ' True only when retB is 6 (MsgBoxResult.Yes), meaning the user chose to continue.
         Return (retB = 6)
 
