@@ -395,7 +395,7 @@ ErrExit:
                 OSCDrive = SysFileObj.GetDriveName(DordavioTeXEXEPath) 'update if not found correctly
                 IIFDrive = SysFileObj.GetDriveName(AppPath)
                 If OSCDrive <> IIFDrive Then
-                    DordavioTeXEXEPath = IIFDrive & Mid(DordavioTeXEXEPath, Len(IIFDrive) + 1)
+                    DordavioTeXEXEPath = IIFDrive & Mid(DordavioTeXEXEPath, Len(OSCDrive) + 1)
                 End If
             End If
         End If
@@ -596,9 +596,10 @@ ErrExit:
 
 
 
-' Outside testing, the module-level Msg goes into pOutReason and DoErrors. Resume Next then
-' carries on with the statement after the one that failed.
+' Outside testing, the error is written into the module-level Msg, which goes into pOutReason and
+' DoErrors. The function then returns False.
 ErrExit:
+        Msg = "TxnDelSub Err=" & Err.Number & " " & Err.Description
         If MyTesting Then
             Stop
             Resume
@@ -607,7 +608,8 @@ ErrExit:
         pOutReason = Msg
         DoErrors("ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, Msg, "YES to continue, NO to terminate")
 
-        Resume Next
+        TxnDelSub = False
+        Exit Function
 
 
     End Function
