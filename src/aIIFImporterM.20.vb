@@ -52,7 +52,7 @@ Partial Module aIIFImporterM
             fnDebug("Vendor Add Sub IIF Trans Vendor names contains colons " & pName, 5, False, True, True)
         End If
 
-        Dim s1 As String = pName
+        Dim s1 As String = mName
         mName = s1
 
         '
