@@ -87,9 +87,9 @@ Partial Module aIIFImporterM
 
             For z = pgmFCustFld1 To pgmFCustFld15
 
-                ' A record with fewer fields than custom slots stops early and the remaining slots
-                ' are ignored.
-                If z > UBound(pFlds) Then Exit For
+                ' A column map with fewer entries than custom slots stops early and the remaining
+                ' slots are ignored.
+                If z > UBound(pNdxAR) Then Exit For
 
                 ' A map index of -1 means the column is absent from the file's header, so the slot
                 ' is skipped.
