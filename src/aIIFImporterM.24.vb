@@ -156,7 +156,7 @@ L1:         Ern = Err.Number : Erd = Err.Description
                 If Mid(ln, ComPos, 1) <> " " Then Exit For
             Next
             If ComPos = 0 Then Return Reply
-            s = Trim(Mid(ln, ComPos - 1, ZipPos - ComPos + 1))
+            s = Trim(Mid(ln, InStrRev(ln, " ", ComPos) + 1, ComPos - InStrRev(ln, " ", ComPos)))
             If Len(s) <> 2 Then Return Reply
             ' The city is everything before the space that precedes the state: "Springfield".
             For ComPos = ComPos To 1 Step -1
