@@ -123,7 +123,7 @@ Partial Module aIIFImporterM
                     WasFnd = False
                     GetFldSNdxIfThere(ItemRaw, AmndxF, Fnd, WasFnd)
                     TaxableTrnsAmtDbl = TaxableTrnsAmtDbl - FixVal(ItemRaw)
-                ElseIf Flds(sNdxAR(pgmfTAXABLE)) = "N" Then 'this line aint taxable
+                ElseIf Taxable = "N" Then 'this line aint taxable
                     If TaxCode = "" Then  'but no local tax code default
                         TaxCode = DefaultNonTaxableSalesTaxCode
                     End If
@@ -219,6 +219,8 @@ DoLineTaxError:
         DoTrnsAddr(EstimateAdd.BillAddress, _
             pgmfADDR1, pgmfADDR2, pgmfADDR3, pgmfADDR4, pgmfADDR5)
 
+        EstimateAddSubIIF = True
+
 EstimateAddSubIIFEx:
         fnDebug("Estimate Add Sub IIF exit " & EstimateAddSubIIF & " " & pOutReason)
         Exit Function
@@ -250,9 +252,11 @@ EstimateAddSubIIFErrorExit:
         Dim NdxRegItem As Short
 
         fnDebug("Estimate Line AddSub iif Entered " & ThisItemNdx, 5, , , True)
-        ' The header call is made without pOutReason, so any reason that call returns is not
-        ' passed back to this method's caller.
-        If Doing <> "L" Then Call EstimateAddSubIIF(pCFAR)
+        ' The header call is made with pOutReason, so any reason that call returns is passed back
+        ' to this method's caller.
+        If Doing <> "L" Then
+            If Not EstimateAddSubIIF(pCFAR, pOutReason) Then Exit Function
+        End If
 
         With EstimateLineAdd
 
