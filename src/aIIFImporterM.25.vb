@@ -242,7 +242,7 @@ EstimateAddSubIIFErrorExit:
     ''' Adds one estimate line from the current Flds. If no estimate has been started, it starts one
     ''' first. When the extra column says AUTOSTAX, or GST/PST for "CA", the line is built by
     ''' DoAutoStax. Otherwise a group line or an item line is appended, the common line fields are
-    ''' filled, and any markup is applied. True is set only on the non-AUTOSTAX path.
+    ''' filled, and any markup is applied. An AUTOSTAX line is True when DoAutoStax succeeds.
     ''' </summary>
     Function EstimateLineAddSubIIF(ByRef pCFAR() As String, _
             Optional ByRef pOutReason As String = "") As Boolean
@@ -277,6 +277,8 @@ EstimateAddSubIIFErrorExit:
                 If Not DoAutoStax(EstimateAdd, orEstimateLineAdd, EstimateLineAdd, _
                         Price, Amt, TrnsFlds(tNdxAR(pgmfAMOUNT)), NdxRegItem, pOutReason) Then
                     NdxRegItem = NdxRegItem 'debug only do nothing
+                Else
+                    EstimateLineAddSubIIF = True
                 End If
 
             Else

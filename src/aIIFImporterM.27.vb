@@ -206,6 +206,7 @@ ErrorHandler:
             If MyRet = False Then
                 If retB = 2 Then GoTo Bail2
             End If
+            SalesOrderLineAddSubIIF = True
         Else
             orSalesOrderLineAdd = SalesOrderAdd.ORSalesOrderLineAddList.Append()
             ' ThisItemNdx of -1 gives a plain line. Item groups get a group line, and LineObj

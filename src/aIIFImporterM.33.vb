@@ -167,7 +167,7 @@ NotBlankItem:
 
 			' "AUTOSTAX", or "GST"/"PST" when QBCountry is "CA", marks a sales tax row. DoAutoStax
 			' gets the price and amount strings plus the transaction amount, and this function
-			' then returns False with reason "AUTOSTAX ---".
+			' then returns its result with reason "AUTOSTAX ---".
 			Dim thingBol As Boolean = (Extra = "AUTOSTAX")
 			If QBCountry = "CA" AndAlso (Extra = "GST" Or Extra = "PST") Then
 				thingBol = True
@@ -179,7 +179,7 @@ NotBlankItem:
 				Call GetIfThere(TotAmtStr, sNdxAR, pgmfPRICE, Flds, False, 0, False, True, True, True, True)
 				Call GetIfThere(oneAmtStr, sNdxAR, pgmfAMOUNT, Flds, False, 0, False, True, True, True, True)
 
-				Call DoAutoStax(SalesReceiptAdd, orSalesReceiptLineAdd, SalesReceiptLineAdd, TotAmtStr, oneAmtStr, FixAmt(TrnsFlds(tNdxAR(pgmfAMOUNT)), False, True, True, ""), ItemExtra, "")
+				SalesReceiptLineAddSubIIF = DoAutoStax(SalesReceiptAdd, orSalesReceiptLineAdd, SalesReceiptLineAdd, TotAmtStr, oneAmtStr, FixAmt(TrnsFlds(tNdxAR(pgmfAMOUNT)), False, True, True, ""), ItemExtra, "")
 				pOutReason = "AUTOSTAX ---"
 				GoTo exit_Renamed
 			End If

@@ -142,7 +142,7 @@ TRYC:
     ''' <summary>
     ''' Adds one invoice line from the current split fields (Flds, sNdxAR) to the module's
     ''' InvoiceAdd. Sales-tax lines go to DoAutoStax. Every other line gets a regular or group line.
-    ''' The result is set True only on the regular-line path.
+    ''' An AUTOSTAX line is True when DoAutoStax succeeds.
     ''' </summary>
     Public Function InvoiceLineAddSubIIF(ByRef pCFAR() As String, Optional ByRef pOutReason As String = "") As Boolean
 
@@ -182,6 +182,8 @@ TRYC:
 
             If DoAutoStax(InvoiceAdd, orInvoiceLineAdd, InvoiceLineAdd, ChargeAmt, StaxAmtExt, FixAmt(TrnsFlds(tNdxAR(pgmfAMOUNT)), False, True, True, ""), ItOrIA, pOutReason) = False Then
                 If retB = 2 Then GoTo ExitFunction
+            Else
+                InvoiceLineAddSubIIF = True
             End If
 
         Else
