@@ -104,9 +104,9 @@ Partial Module aIIFImporterM
                         '4/4/2012 - Mgrs Chg - 1st part
                     Case 0 'No CityIn
                         'Addr5 could be CITY, but, it could also be Country which is what causes the problem
-                        B2 = False ' indicates no change was made to addr 2 with street4
+                        B2 = False ' indicates no change was made to addr 4 with street4
                         ' When both the p5 and p4 fields have text, they are joined as the p4
-                        ' text, a space, then the p5 text, and written to Addr2; for example
+                        ' text, a space, then the p5 text, and written to Addr4; for example
                         ' "Suite 5" and "Boston" give "Suite 5 Boston", and B2 becomes True.
                         GetFldSNdxIfThere(pFldNm, p5, False, B, True)
                         If pFldNm <> "" Then
@@ -116,7 +116,7 @@ Partial Module aIIFImporterM
                                 '4/4/2012 - have to swap order if Is a City because Addr 5 could be the COUNTRY w/o CityIn
                                 pFldNm = pFld4 & " " & pFldNm ' is City
                                 '10/29/2013
-                                QBSetVal(pObj.Addr2, pFldNm, False, pBlanksOK, False, "", False, False, "")
+                                QBSetVal(pObj.Addr4, pFldNm, False, pBlanksOK, False, "", False, False, "")
                                 B2 = True
                             End If
                         End If
