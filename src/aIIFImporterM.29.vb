@@ -320,6 +320,7 @@ ErrHap:
 
         If Len(pItem) = 0 Then
             Item = frmMain.cboDefaultItem.Text
+            lItemUcase = UCase(Item)
         Else
             Item = pItem
         End If
@@ -354,9 +355,8 @@ ErrHap:
                 GoTo ErrExit
             Else
                 For lItemNdx = 0 To ItemXndx - 1
-                    ' The comparison ignores case and uses the uppercase copy of pItem taken
-                    ' before the default substitution. An empty pItem therefore matches only an
-                    ' item whose name is empty.
+                    ' The comparison ignores case and uses the uppercase copy of pItem, or of the
+                    ' default item when pItem is empty.
                     If lItemUcase = UCase(ItemXFNAR(lItemNdx)) Then
                         ' This match is cached in the shared ThisItemNdx, so later calls take the
                         ' resolved-item path above.
