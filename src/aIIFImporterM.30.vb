@@ -417,7 +417,7 @@ SkipItemTax:
 
                         If Ern = -2147220725 Then
                             'we did try to set rate but was blank or == 0
-                            LineItem.ORRate.Rate.RatePercent.SetValue(Flds(sNdxAR(pgmfPRICE)))
+                            LineItem.ORRate.RatePercent.SetValue(LineAmountStr)
                         End If
 
                         PutIfThere("", sNdxAR, pgmfAMOUNT, Flds, False)
@@ -480,7 +480,7 @@ SkipItemTax:
             If sNdxAR(pgmfPRICE) > -1 Then
                 LineRateStr = Flds(sNdxAR(pgmfPRICE))
 
-                If LineRateStr <> "" AndAlso FormSettingsBase.chkDoRounding.Checked AndAlso FormatPrice <> "" Then
+                If LineRateStr <> "" AndAlso FormSettingsBase.chkDoRounding.Checked AndAlso FormatPrice <> "" AndAlso Not LineRateStr.EndsWith("%") Then
                     D = FixVal(LineRateStr, False, True)
                     LineRateStr = Format(D, FormatPrice)
                 End If
