@@ -490,6 +490,7 @@ DoError:             '1/26/13 was just vb err no other tests
             End If
         End If
         qbCommon.SalesReceiptAdd.IsToBeEmailed.SetValue(testb)
+        SalesReceiptAddSubIIF = True
 
 Exit_Renamed:
         fnDebug("Sales Receipt Add Sub IIF Exit " & CStr(SalesReceiptAddSubIIF) & " " & pOutReason, 5, False, True, True)
