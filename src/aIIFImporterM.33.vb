@@ -154,7 +154,7 @@ NotBlankItem:
 
 		Call GetIfThere(Desc, sNdxAR, pgmFMemo, Flds, False, 0, False, True, True, True, True)
 
-		Dim Extra As String = Trim(Item & PriceAsDouble & AmountStr & Desc)
+		Dim Extra As String = Trim(Item & Price & AmountStr & Desc)
 		ItemExtra = -777
 
 		If Len(Extra) = 0 Then
@@ -298,7 +298,7 @@ LOOPBACK:
 		' Example: amount "1234.5" is set as 1234.50. A non-numeric amount shows a dialog and
 		' returns False, leaving the already appended request in the set.
 		If Not DoingCMAppliesBol Then
-			AmtStr = FixAmt(TrnsFlds(tNdxAR(pgmfAMOUNT)), False, True, True, "")
+			AmtStr = PayAmtStr
 			If Not IsNumeric(AmtStr) Then
 				Msg = "Receive Payment Add sub IIF - amount not numeric (" & TrnsFlds(tNdxAR(pgmfAMOUNT)) & " row=" & InCntWorkingOn
 				DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
