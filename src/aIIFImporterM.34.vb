@@ -28,6 +28,7 @@ Partial Module aIIFImporterM
 
         Dim pTrnsPayMethTxt As String
         Dim pTrnsFieldPayMethodTxt As String
+        Dim pTotalAmtTxt As String = ""
 
 
         On Error GoTo ErrRtn
@@ -83,7 +84,7 @@ Partial Module aIIFImporterM
 
             ' Only a nonzero, non-credit-memo amount is sent, formatted to cents, e.g. 12.5
             ' becomes "12.50"; credit-memo applies move only the credit.
-            If TrnsFieldsJustAmountTxt = 0 Then
+            If Val(TrnsFieldsJustAmountTxt) = 0 Then
                 ' no payment amount to set
             ElseIf DoingCMAppliesBol Then
                 ' leave as 0 because we are not applying money to the bill amount
@@ -127,7 +128,8 @@ Partial Module aIIFImporterM
                             DidTheTermsDiscountThisTrans = True
                             ' Reads the request total, then CommonM.D gains the discount, rounded
                             ' to two places away from zero.
-                            QBGetVal(ReceivePaymentAdd.TotalAmount, CStr(CommonM.D))
+                            QBGetVal(ReceivePaymentAdd.TotalAmount, pTotalAmtTxt)
+                            CommonM.D = Val(pTotalAmtTxt)
                             CommonM.D = Math.Round(CommonM.D + TermsDiscountAmtDbl, 2, MidpointRounding.AwayFromZero)
                         End If
                     End If
@@ -388,9 +390,8 @@ ErrRtn:
 
     ''' <summary>
     ''' Builds the credit card form of the bill payment in the same cleared request set and in the
-    ''' same order as the check version. It has no amount override. Its RefNumber comes through
-    ''' QBSetValT from pgmfDOCNUM rather than from the truncated tStr, and the print flag only
-    ''' decides whether RefNumber is sent.
+    ''' same order as the check version. It has no amount override. Its RefNumber is the
+    ''' truncated tStr, and the print flag only decides whether RefNumber is sent.
     ''' </summary>
     Function BillPaymentCreditCardAddSub(Optional ByRef pAutoApply As Boolean = False, Optional ByRef pOutReason As String = "") As Boolean
 
@@ -453,7 +454,7 @@ ErrRtn:
             If ItemName = "Y" Then
             Else
                 ' new 5.1
-                QBSetValT(BillPaymentCreditCardAdd.RefNumber, pgmfDOCNUM)
+                BillPaymentCreditCardAdd.RefNumber.SetValue(tStr)
             End If
 
 
