@@ -167,7 +167,7 @@ Partial Module aIIFImporterM
         ' entirely, leaving the rate to come from the item.
         If PriceIN = "" Then
             QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.ORRatePriceLevel.Rate, PriceIN, False, False, False, "", False, False, "")
-        ElseIf PriceIN <> IgnoreInd Then
+        ElseIf PriceIN <> pIgnoreInd Then
             QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.ORRatePriceLevel.Rate, PriceIN, False, False, False, "", False, False, "")
         End If
 
