@@ -69,8 +69,6 @@ Partial Module aIIFImporterM
             End If
         End If
 LOCATIONTW:
-        'add it
-        ORJournalLine = JournalEntryAdd.ORJournalLineList.Append()
         ' The amount column is found through sNdxAR; FixVal turns the text into a number, so the
         ' sign alone picks credit or debit below.
         sAmount = Flds(sNdxAR(pgmfAMOUNT))
@@ -87,6 +85,8 @@ LOCATIONTW:
           "YES to continue, NO to terminate, Cancel to cancel operation")
         ElseIf lAmount < 0 Then
             'credit
+            'add it
+            ORJournalLine = JournalEntryAdd.ORJournalLineList.Append()
             'amount needs to be positive)
             lAmount = -lAmount
 
@@ -118,6 +118,8 @@ LOCATIONTW:
             bReturn = True
         Else
             'debit
+            'add it
+            ORJournalLine = JournalEntryAdd.ORJournalLineList.Append()
             QBSetValS(ORJournalLine.JournalDebitLine.AccountRef.FullName, pgmFAccnt)
 
             QBSetVal(ORJournalLine.JournalDebitLine.Amount, lAmount, True)
@@ -250,9 +252,9 @@ ERROR_RTN:
             End If
             sRecord = LineInput(7) 'read records until EOF
             InCnt = InCnt + 1
-            ' Any line without a CR is treated as many records joined by LF.
-            instr1 = InStr(sRecord, vbCr)
-            If instr1 = 0 Then
+            ' Any line holding an LF is treated as many records joined by LF.
+            instr1 = InStr(sRecord, vbLf)
+            If instr1 > 0 Then
                 sRecordHasNoCR = True
                 sRecordAR = Split(sRecord, vbLf)
                 iRecMax = UBound(sRecordAR)
@@ -265,7 +267,7 @@ ERROR_RTN:
                 iRecNdx = iRecNdx + 1
                 Msg = "There is no cr (chr(13)) in the record"
                 DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", , , , , , 1)
-                ' The label sits after FileClose, so this leaves both the loop and the sub.
+                ' The label sits before FileClose, so this leaves the loop and closes the file.
                 GoTo GETACCTSCONTINUE
             End If
             ParseIt(sRecord, Flds, vbTab, , , True)
@@ -301,8 +303,8 @@ ERROR_RTN:
 
             End If
         End While
-        FileClose(7)
 GETACCTSCONTINUE:
+        FileClose(7)
     End Sub
 
 End Module
