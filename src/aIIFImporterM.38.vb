@@ -6,7 +6,7 @@ Imports System.Math
 Imports IIFImporter2.qbCommon
 Partial Module aIIFImporterM
     ''' <summary>
-    ''' Recursion depth counter: raised on entry when parents are added and lowered before the add
+    ''' Recursion depth counter: raised on entry and lowered before the add
     ''' function returns, so it persists across the nested calls.
     ''' </summary>
     Private l As Short
@@ -43,10 +43,10 @@ Partial Module aIIFImporterM
 
             FullName = rData
             itmFlds = Split(FullName, ":")
-            ' Split of an empty name yields an empty array, so iFlds is -1 and the row is reported
-            ' as blank.
+            ' Split of an empty name yields a single empty element, so an empty name is checked
+            ' as well and the row is reported as blank.
             iFlds = UBound(itmFlds)
-            If iFlds < 0 Then
+            If iFlds < 0 Or Len(FullName) = 0 Then
                 Msg = "Blank row # " & InCnt
                 DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
                 Exit Function
@@ -54,8 +54,8 @@ Partial Module aIIFImporterM
 
             ' The last colon segment is the item's own name: "Disc:Sub:Item" gives "Item".
             Fld = itmFlds(iFlds)
+            l = l + 1
             If .chkAddParents.Checked Then
-                l = l + 1
                 If iFlds > 0 Then
                     ' Scans back for the last colon. For "Disc:Sub:Item" j ends at 9, so
                     ' ParentName = Left(FullName, 8) = "Disc:Sub".
@@ -74,7 +74,7 @@ Partial Module aIIFImporterM
                         ' recursive call, so the child's ParentRef can resolve. Each level repeats
                         ' this for its own parent.
                         ItemDiscountAddSubIIF(pNdxAR, pFlds, ParentName, "", pDesc, pPrice, pAccnt, "")
-                        rData = Trim(itmFlds(l - 1))
+                        rData = Trim(itmFlds(k))
                         j = j
                     End If
                 ElseIf iFlds = 0 Then
@@ -161,7 +161,7 @@ Partial Module aIIFImporterM
                 bAddedIt = True
                 ItemObj = Response.Detail
                 ItemType = ENORItemRet.orirItemDiscountRet
-                ItemCollection.Add(ORItemRet, , , )
+                ItemCollection.Add(ItemObj, , , )
 
                 ItemDiscountCollection.Add(ItemObj, , , )
 
@@ -311,15 +311,17 @@ L0:
 
         QBSetVal(qbCommon.ItemDiscountMod.AccountRef.FullName, pFlds(pNdxAR(pgmFAccnt)))
 
-        ' Unlike the add path, the rate is always written here, as a percentage when % is present,
-        ' and as the absolute amount otherwise.
+        ' Unlike the add path, the rate is written at any depth, as a percentage when % is present,
+        ' and as the absolute amount otherwise. An empty amount sets no rate.
         GetIfThere(s, pNdxAR, pgmfPRICE, pFlds, False, 0)
         If InStr(s, "%") > 0 Then
             s = FixAmt(s, False, True, True)
             QBSetVal(ItemDiscountMod.ORDiscountRate.DiscountRatePercent, Math.Abs(CDbl(Replace(s, "%", ""))))
         Else
             s = FixAmt(s, False, True, True)
-            QBSetVal(ItemDiscountMod.ORDiscountRate.DiscountRate, Math.Abs(CDbl(s)))
+            If s <> "" Then
+                QBSetVal(ItemDiscountMod.ORDiscountRate.DiscountRate, Math.Abs(CDbl(s)))
+            End If
         End If
         If qbDoRequest("Item Discount Mod Sub IIF", False, qbCommon.RequestMsgSetI, qbCommon.ResponseMsgSetI, False, True) Then fld = True
 
