@@ -20,6 +20,7 @@ Partial Module aIIFImporterM
         On Error GoTo ItemOtherChargeAddSubIIFErrorHandler
 
         Dim bMatch As Boolean
+        Dim bRaised As Boolean
         Dim fName As String
         Dim iPos As Integer
         Dim iNdx As Integer
@@ -60,6 +61,7 @@ Partial Module aIIFImporterM
             If FormMain.chkAddParents.Checked = False Then GoTo SkipParentCheck
 
             b += 1
+            bRaised = True
             If iFlds > 0 Then
                 'Does the parent exist?
                 For iPos = Len(s) To 1 Step -1
@@ -176,7 +178,6 @@ SkipParentCheck:
                                 Msg = ModName & " Item Not found " & fName
                                 DoErrorsNoReturn(Msg, "CRITICAL" & Msg,
                                 "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                                b = -29
                                 retB = 2     'enduser stopped processing
                                 GoTo exitFunction
                             End If
@@ -208,7 +209,7 @@ SkipParentCheck:
 exitFunction:
 
         ' Pairs with the increment made when the parent check ran.
-        b -= 1
+        If bRaised Then b -= 1
         fnDebug("Item Other Chg Add Sub IIF " & b, 5, False, True, True)
         Return ItemOtherChargeAddSubIIF
 
