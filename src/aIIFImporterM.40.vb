@@ -48,11 +48,11 @@ Partial Module aIIFImporterM
 
                     End If
                 End If
-                ' Thousands separators are stripped before conversion, so "1,250.75" gives 1251
+                ' Thousands separators are stripped before conversion, so "1,250.75" gives 1250.75
                 ' here; only whether the amount is nonzero matters, and a zero amount adds no tax
                 ' line.
-                TmpInt = Val(Replace(pAmt, ",", ""))
-                If Math.Abs(TmpInt) > 0 Then
+                TmpVal = Val(Replace(pAmt, ",", ""))
+                If Math.Abs(TmpVal) > 0 Then
                     ' Item is shared state set before this call; a nonzero tax amount without it
                     ' is reported and the record gets no tax line.
                     If Len(Item) = 0 Then
