@@ -60,10 +60,9 @@ Partial Module aIIFImporterM
                 tName = GetItemTypeStringFromOrir(pItemTypeOrir, Nothing)
                 ItemXTypeStrAR(myNdx) = tName
                 ' This runs only when the caller gave no slot. For slot 100, ThisItemNdx becomes
-                ' 100 and myNdx moves on to 101.
+                ' 100 and myNdx stays at 100.
                 If pNdx < 0 Then
-                    myNdx = myNdx + 1
-                    ThisItemNdx = myNdx - 1
+                    ThisItemNdx = myNdx
                 End If
                 If InCntWorkingOn >= 118 Then
                     ix = ix
@@ -124,7 +123,7 @@ Partial Module aIIFImporterM
                         'esoteric but works on the higher level stuff
                         With ItemRet
                             QBGetValFN(.PrefVendorRef, ItemXPrefVendorAR(myNdx), False, False)
-                            If Left(ItemXTypeStrAR(myNdx), 1) <> "S" Then
+                            If sOut <> "S" Then
                                 QBGetVal(.ManufacturerPartNumber, ItemXMPNAR(myNdx), False, False, False, False)
                             End If
                         End With
