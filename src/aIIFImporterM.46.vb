@@ -153,9 +153,8 @@ Partial Module aIIFImporterM
                 ' False. Otherwise it carries on to mark the transaction done.
                 If retB = 2 Then GoTo Routine_Exit
             Else
-                TheCountsAR(16) = TheCountsAR(16) + 1
-                InvoiceRet = DirectCast(Response.Detail, IInvoiceRet)
-                DoWriteLog("", "", "", "", "TRNS", "", InvoiceRet, " Changed ")
+                'PostCreditToInvoice already counts and logs the changed invoice 
+                N2 = N2
             End If
             ' The request set is cleared whether or not the link worked, so the next request
             ' starts empty.
