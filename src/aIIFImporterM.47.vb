@@ -206,7 +206,7 @@ PgmExit:
         End Try
 
 PgmExit:
-        fnDebug("Replaced Unknown Type With Exit " & NewTrnsType & " , Reason= for " & AccntidFull & " Paid=" & xName & " Amt=" & strAmt & " type=" & TrnsType)
+        fnDebug("Replaced Unknown Type With Exit " & NewTrnsType & " , Reason=" & pOutReason & " for " & AccntidFull & " Paid=" & xPaid & " Amt=" & strAmt & " type=" & TrnsType)
 
         ' The result is set only here, so every path, including the disabled option and the Catch,
         ' returns the current NewTrnsType.
