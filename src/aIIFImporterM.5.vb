@@ -56,7 +56,7 @@ Partial Module aIIFImporterM
         iUbound = UBound(NameAR)
         ' A row with no name parts is reported as a warning and the function returns False without
         ' adding anything.
-        If iUbound < 0 Then
+        If iUbound < 0 OrElse Len(LongTransactionParentName) = 0 Then
             Msg = "Blank row # " & CStr(InCnt)
             DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
             Exit Function ' Dont try to add a blank row
