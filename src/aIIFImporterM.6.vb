@@ -90,7 +90,8 @@ Partial Module aIIFImporterM
                 If Not ItemQuerySub(sNewItemPath, "", "", "", "", "", "", "", Nothing, Nothing, Nothing, ORI, MyAddedItemOr, Nothing, True, pOutReason) Then
                     If Not ItemInventoryAddSubIIF(pNdxAR, pFlds, sNewItemPath, "", pDesc, pPrice, pAccnt, pAccntCogs, pAccntAsset, pMPN, "", pOutReason) Then ItemInventoryAddSubIIF = False : GoTo GoBackOK
 
-                    sFullName = Trim(sAR(InCntWorkingOn - 1))
+                    sFullName = Trim(sAR(x))
+                    ItemQuerySub(sNewItemPath, "", "", "", "", "", "", "", Nothing, Nothing, Nothing, ORI, MyAddedItemOr, Nothing, True, pOutReason)
 
                     ' A parent whose queried type is not inventory is reported, the depth counter
                     ' is reset and no request is sent.
@@ -134,7 +135,7 @@ Partial Module aIIFImporterM
 
         ' When the parent query returned an item, its asset, income and COGS account names are
         ' copied onto the new item's request.
-        If Not (MyAddedItemOr Is Nothing) Then ' If it was just added, augment the item with some data.
+        If Not (MyAddedItemOr Is Nothing) AndAlso Not (MyAddedItemOr.ItemInventoryRet Is Nothing) Then ' If it was just added, augment the item with some data.
             ItemInventoryRet = MyAddedItemOr.ItemInventoryRet
 
             ItemInventoryAdd.AssetAccountRef.FullName.SetValue(ItemInventoryRet.AssetAccountRef.FullName.GetValue)
@@ -275,13 +276,11 @@ Partial Module aIIFImporterM
             End If
 
         End If
-        ItemInventoryAddSubIIF = True
 
-' Every path through this label decrements the depth counter and returns True.
+' Every path through this label decrements the depth counter.
 GoBackOK:
         InCntWorkingOn -= 1
         Call CommonM.fnDebug("ItemInventory AddSub Exit ", 5, False, True, True)
-        ItemInventoryAddSubIIF = True
         Exit Function
 oops:
         ' The error number and description are captured before any further call can overwrite Err.
@@ -295,10 +294,9 @@ oops:
             Resume
         End If
 
-        InCntWorkingOn = 0
         Call CommonM.fnDebug("Item Inventory AddSub ErrX " & Ern & " " & Erd, 5, False, True, True)
         ' For this error number, execution continues at the statement after the one that failed.
-        ' InCntWorkingOn has already been set to 0 by then.
+        ' InCntWorkingOn keeps its value.
         If Ern = -2147220725 Then
             Resume Next
         ElseIf Ern = -2147220480 Then

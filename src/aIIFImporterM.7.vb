@@ -74,8 +74,8 @@ Partial Module aIIFImporterM
             End If
             Y = FixAmt(Y, False, True, True, "")
             Call QBSetVal(pObj.PurchaseCost, Y, False)
-            DoItemInventoryCommonIIF = True
         End If
+        DoItemInventoryCommonIIF = True
 
 DoItemInventoryCommonIIF_Xit:
         Call fnDebug("Do Item Inventory Common IIF Exit " & DoItemInventoryCommonIIF & " " & pOutReason)
