@@ -64,15 +64,16 @@ Partial Module aIIFImporterM
             OutputItemDesc = Replace(InputItemName, ":", " - ")
         End If
 
-        ' Reads the row's name column; AccntName is never set before this point, so it always
-        ' takes the row's own name, even in parent calls where pName overrides the item being
-        ' added, and it is later the key for finding an existing item.
+        ' Reads the row's name column; AccntName is never set before this point, so it takes the
+        ' row's own name unless pName overrides the item being added, and it is later the key
+        ' for finding an existing item.
         GetIfThere(OutputItemName, pNdxAR, pgmFName, pFlds, False, 0, False, True, True, True, True)
         If Len(AccntName) = 0 Then
             AccntName = Trim(OutputItemName)
         End If
         If Len(pName) > 0 Then
             OutputItemName = Trim(pName)
+            AccntName = OutputItemName
         End If
 
         FullName = OutputItemName
@@ -324,11 +325,11 @@ ErrorHandler:
             Resume
             Resume Add2
         End If
-        g = 0
         fnDebug("Item InventoryAssembly AddSub ErrX " & Ern & " " & Erd, 5, False, True, True)
 
         ' This COM error is ignored and execution carries on at the next statement.
         If Ern = &H8004030B Then Resume Next
+        g = 0
 
         If Ern = &H80040400 Then 'leave error message in debug log
             Msg = "Unable to import InventoryAssembly item due to missing information - ie account, Rec#" & InCnt & vbCrLf & Msg
