@@ -76,8 +76,8 @@ Partial Module aIIFImporterM
             ' the send column. The flag is written only when DoingQBOE is False.
             ToPrint = False
             If frmMain.chkSetToEmail.Checked = True Then ToPrint = True
-            If tNdxAR(fToSend) > -1 Then
-                If UCase(Flds(tNdxAR(fToSend))) = "Y" Then ToPrint = True
+            If pNdxAR(fToSend) > -1 Then
+                If UCase(pFlds(pNdxAR(fToSend))) = "Y" Then ToPrint = True
             End If
             If DoingQBOE = False Then CObj(ChargeAdd).IsToBeEmailed.SetValue(ToPrint)
 
