@@ -280,7 +280,7 @@ EndRoutine:
                 End If
                 CompanyFndAR(CompanyNdx) = bAr(0)
                 CompanyIDAR(CompanyNdx) = Trim(bAr(1))
-                CompanyMoEndAR(CompanyNdx) = Val(Trim(bAr(3)))
+                CompanyMoEndAR(CompanyNdx) = If(mx > 2, Val(Trim(bAr(3))), 0)
                 CompanyNdx = CompanyNdx + 1
             End If
         Loop
@@ -307,6 +307,8 @@ ErrorHandler:
         Erd = Err.Description
         Msg = "Company Load Err=" & Ern & " " & Erd
         If MyTesting = True Then Stop : Resume
+        On Error Resume Next
+        FileClose(19)
 DoErr:
         DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
     End Function
