@@ -141,7 +141,7 @@ ERP:
                 If FTP.Download(o, OSCommon.DataPath & n, Nothing, Nothing, Nothing) = True Then
                     i = i
                 Else
-                    i = i
+                    MsgBox("Failed to download " & n)
                 End If
             End If
 
@@ -238,7 +238,7 @@ EarlyExit:
         FTP.UserName = txtFTPUser.Text
         FTP.Password = DecodePSWD(txtFTPPw.Text)
 
-        If FTP.Delete(rc, False, Nothing) = True Then
+        If FTP.Delete(rc, False, o) = True Then
             lblMsg.Text = "Deleted " & rc
 
         Else
