@@ -77,6 +77,7 @@ L0:
             Resume Next
         End If
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call SetCtls(True)
 
     End Sub
 
@@ -301,7 +302,7 @@ L0:
         FTPUserName = ""
         FTPPassword = ""
         FTPURLBase = ""
-        lblMsg.Text = "Start Converting of downloaded files count=" & CStr(lstFiles.Items.Count)
+        lblMsg.Text = "Start Converting of downloaded files count=" & CStr(lstFTPFileIn.Items.Count)
         lblMsg.Refresh()
         fnDebug(lblMsg.Text, 5, False, True, True)
         FTPURLBase = txtFTPURL.Text
@@ -314,7 +315,7 @@ L0:
                 ' Turns the list text back into the bare file name for conversion; TheType is
                 ' passed to the call as well.
                 F0 = B4DLM(CStr(lstFTPFileIn.Items(Ndx)), sepCommon, "", Nothing, TheType)
-                lblMsg.Text = "Converting of downloaded file=" & F0 & " file #=" & CStr(Ndx + 1) & " out of " & lstFiles.Items.Count
+                lblMsg.Text = "Converting of downloaded file=" & F0 & " file #=" & CStr(Ndx + 1) & " out of " & lstFTPFileIn.Items.Count
                 lblMsg.Refresh()
                 ' Mapping is prepared only when the type differs from that of the previous
                 ' converted file, so a run of checked GL files prepares it once. A failure here
