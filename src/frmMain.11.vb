@@ -90,14 +90,17 @@ Partial Friend Class frmMain
 
         ' Each override row's comma-separated text is split into columns of a 2-D array, so row i
         ' holds the parts of row i; ReDim Preserve can only resize the last dimension. Example:
-        ' "INVOICE,BILL" gives sarCnt 1, with "INVOICE" in column 0 and "BILL" in column 1.
+        ' "INVOICE,BILL" gives sarCnt 1, with "INVOICE" in column 0 and "BILL" in column 1. The
+        ' arrays are rebuilt for each run and end as wide as the longest row.
         If thisPV >= 7 Then
+            ReDim AccntOverridesTrnsTypeAR(frmSettings.cboAccntOverride.Count - 1, 0)
+            ReDim AccntOverridesAccntIfItsAR(frmSettings.cboAccntOverride.Count - 1, 0)
             Dim i As Integer
             For i = 0 To frmSettings.cboAccntOverride.Count - 1
                 sAR = Split(frmSettings.cboAccntOverrideTransType(i).Text, ",")
                 sarCnt = UBound(sAR)
                 If sarCnt > -1 Then
-                    ReDim Preserve AccntOverridesTrnsTypeAR(UBound(AccntOverridesTrnsTypeAR), sarCnt)
+                    ReDim Preserve AccntOverridesTrnsTypeAR(UBound(AccntOverridesTrnsTypeAR), Math.Max(sarCnt, UBound(AccntOverridesTrnsTypeAR, 2)))
 
                     Dim j As Integer
                     For j = 0 To sarCnt
@@ -110,7 +113,7 @@ Partial Friend Class frmMain
                 sAR = Split(frmSettings.cboAccntOverrideIfItIs(i).Text, ",")
                 sarCnt = UBound(sAR)
                 If sarCnt > -1 Then
-                    ReDim Preserve AccntOverridesAccntIfItsAR(UBound(AccntOverridesAccntIfItsAR), sarCnt)
+                    ReDim Preserve AccntOverridesAccntIfItsAR(UBound(AccntOverridesAccntIfItsAR), Math.Max(sarCnt, UBound(AccntOverridesAccntIfItsAR, 2)))
 
                     Dim j As Integer
                     For j = 0 To sarCnt
