@@ -33,6 +33,7 @@ Partial Friend Class frmMain
         bInItemAssembly = False
         bInItemGroup = False
         bStop = False
+        bDoingDict = False
         retB = 0
         SkipSPLs = False
         fnDebug("Do it entered ", 5, False, True, True)
@@ -47,8 +48,8 @@ Partial Friend Class frmMain
         End If
         Dim resumeAt As Integer
         ' The check applies only when sales tax is on, PaySalesTax is not negative and the target
-        ' is not QBOE. Whatever button is chosen, the run stops at L4; Cancel only changes the
-        ' status text.
+        ' is not QBOE. Yes continues; any other answer stops the run at L4, and Cancel also
+        ' changes the status text.
         If cboZeroTaxItem.Text = "" And PaySalesTax > -1 And DoSalesTax And DoingQBOE = False Then
             Msg = "Zero Sales Tax Item Missing and may be required for proper tax Calculations"
             DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", _
@@ -56,7 +57,7 @@ Partial Friend Class frmMain
             If retB = MsgBoxResult.Cancel Then
                 lblMsg.Text = "User Cancelled " & Msg
             End If
-            GoTo L4
+            If retB <> MsgBoxResult.Yes Then GoTo L4
         End If
 
         FormMain.txtResumeRecNo.Text = Trim(FormMain.txtResumeRecNo.Text)
@@ -231,10 +232,12 @@ Partial Friend Class frmMain
             trx.Close()
             trx = Nothing
 
-            ' From here on, both names refer to the main file, or to the rewritten copy set just
-            ' below.
-            TheFN = Fn
-            TheFFN = Pth & Fn
+            ' Outside the dictionary pass, both names refer from here on to the main file, or to
+            ' the rewritten copy set just below.
+            If Not bDoingDict Then
+                TheFN = Fn
+                TheFFN = Pth & Fn
+            End If
 
             ' PrintLine ends each line with CRLF, so a CR-only or LF-only file is rewritten as
             ' ProdPath & "~" & Fn with CRLF endings. TheFFN then names that copy for the readers
@@ -301,13 +304,7 @@ Partial Friend Class frmMain
             While EOF1 = False
                 If Not pFixed AndAlso Not FileEncodeWrong AndAlso FormInternal.chkSysFileObjDontNew.Checked = True Then
                     DT = LineInput(1)
-                    InCnt = InCnt + 1
-                    OrigRec = DT
                     EOF1 = EOF(1)
-                    InCntWorkingOn = InCnt - 1
-                    If DT = "" Then
-                        Continue While
-                    End If
                     i = i + 1
                 ElseIf FileEncodeWrong OrElse pFixed Then
                     DT = ""
@@ -565,6 +562,11 @@ Partial Friend Class frmMain
 ' The common exit fills the bar and re-enables the controls on every path.
 L4:
         PB.Value = PB.Maximum
+        FileClose(1)
+        If GenTextStream IsNot Nothing Then
+            GenTextStream.Close()
+            GenTextStream = Nothing
+        End If
 
         fnDebug("Do It Exit " & CStr(DoIt), 5, False, True, True)
 
