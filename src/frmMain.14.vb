@@ -40,7 +40,7 @@ Partial Friend Class frmMain
         ' One timestamp serves every rename mode, so a single run names all its outputs the same
         ' way.
         Dim Pf As String = GetDateTimeString(Nothing, Nothing, "", Nothing)
-        If wub > -1 Then
+        If wub > 0 Then
             FEX = "." & sAR(wub)
             sAR(wub) = ""
             NewFn = Trim(Join(sAR, "."))
@@ -86,7 +86,7 @@ Partial Friend Class frmMain
             Dim WFT As String = Replace(FTarget, "%qbn%", QBCompanyName) & Fn
             If My.Computer.FileSystem.FileExists(WFT) Then
                 Msg = WFT & " exists, replace it?"
-                DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "", vbAbortRetryIgnore, -1, False, False, True, True)
+                DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "", vbYesNo, -1, False, False, True, True)
                 ' A retB of 7 leaves the existing target and the input file untouched. Any other
                 ' reply deletes the target first.
                 If retB = 7 Then GoTo Bye
@@ -120,7 +120,7 @@ Partial Friend Class frmMain
             Dim WFT as String = Replace(FTarget, "%qbn%", QBCompanyName) + WF
             If My.Computer.FileSystem.FileExists(WFT) Then
                 Msg = WFT & " exists, replace it?"
-                DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "", vbAbortRetryIgnore, -1, False, False, True, True)
+                DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "", vbYesNo, -1, False, False, True, True)
                 If retB = 7 Then GoTo Bye
                 WriteErr("INFO" & vbTab & vbTab & vbTab & "Deleting " & WFT, False, False)
                 fnDebug("Killing " & WFT, 5, False, True, True)
@@ -172,7 +172,7 @@ Partial Friend Class frmMain
             Dim WFT as String = Pth + WP + NewFn & FEX
             If My.Computer.FileSystem.FileExists(WFT) Then
                 Msg = WFT & " exists, replace it?"
-                DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "", vbAbortRetryIgnore, -1, False, False, True, True)
+                DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "", vbYesNo, -1, False, False, True, True)
                 If retB = 7 Then GoTo Bye
                 fnDebug("Killing " & WFT, 5, False, True, True)
                 fnDebug("Deleting " & WFT, 5, False, True, True)
