@@ -546,7 +546,7 @@ L6:
                     currRec1 = GetAccntFnFrom(tmpValue, sNdxAR, pgmFAccnt, Flds, L2, "", False, "", "")
                     If L2 > -1 Then
                         If currRec1 <> "" Then
-                            PutIfThere(currRec1, sNdxAR, fASSETACCNT, Flds, False)
+                            PutIfThere(currRec1, sNdxAR, pgmFAccnt, Flds, False)
                         End If
                     End If
                 End If
@@ -902,9 +902,8 @@ L6:
             'need to split on , and comma key to find saved comma
             If chkRemoveComma.Checked Then
                 ' With comma removal on, the name field loses every comma, so "Smith, John"
-                ' becomes "Smith John". The value is read through tNdxAR and written through
-                ' sNdxAR.
-                Flds(sNdxAR(pgmFName)) = Replace(Flds(tNdxAR(pgmFName)), ",", "")
+                ' becomes "Smith John". The value is read and written through tNdxAR.
+                Flds(tNdxAR(pgmFName)) = Replace(Flds(tNdxAR(pgmFName)), ",", "")
             End If
             TrnsFlds = VB6.CopyArray(Flds)
             WhichRequestMsgSet = RequestMsgSet
