@@ -50,9 +50,10 @@ Partial Friend Class frmMain
         ' The array is always widened to four slots, hours, minutes, a "0" and the sign flag,
         ' before it goes to TimeTrackingAddSub.
         If RetX < (3) Then ReDim Preserve SplitRet(3)
-        ' For a plain whole-hour value such as "3", only the hours slot is filled and the other
-        ' three are left empty.
+        ' For a plain whole-hour value such as "3", only the hours slot and the sign flag are filled
+        ' and the other two are left empty.
         If RetX = 0 Then
+            SplitRet(3) = CStr(bIsNeg)
         ElseIf Duration <> "" Then
             dMinutes = Math.Round(FixVal(Duration) * 60, 2, MidpointRounding.AwayFromZero)
             iMinutes = CInt(dMinutes)
