@@ -138,7 +138,7 @@ Partial Friend Class frmMain
                 Else
                     TheTRNSTYPE = TheAcct
                     If tNdxAR(pgmFTRNSTYPE) > -1 Then
-                        Flds(sNdxAR(pgmFTRNSTYPE)) = TheTRNSTYPE
+                        Flds(tNdxAR(pgmFTRNSTYPE)) = TheTRNSTYPE
                     End If
                     FormSettings.chkReplaceTransTypesMakeSPLTrns.Checked = True
                 End If
@@ -149,7 +149,8 @@ Partial Friend Class frmMain
                 Call GetIfThere(TheAcct, tNdxAR, pgmFName, Flds, False, 0, False, True, True, True, True)
                 Tmp2Str = RemoveExtraWhiteSpaces(TheAcct)
                 If Tmp2Str <> TheAcct Then
-                    Call PutIfThere(TheAcct, tNdxAR, pgmFName, Flds, False)
+                    Call PutIfThere(Tmp2Str, tNdxAR, pgmFName, Flds, False)
+                    Call PutIfThere(Tmp2Str, tNdxAR, pgmFName, TrnsFlds, False)
                 End If
             Else
                 ' In the on-error mode, a name that matches an existing customer, ignoring case
@@ -216,8 +217,8 @@ NameCheckDone:
                     If Len(CBO.Text) > 0 AndAlso Len(FormSettings.cboTrnsTypeTo(I).Text) > 0 Then
                         If UCase(CBO.Text) = TheTRNSTYPE Then
                             TheTRNSTYPE = FormSettings.cboTrnsTypeTo(I).Text
-                            If sNdxAR(pgmFTRNSTYPE) > -1 Then
-                                Flds(sNdxAR(pgmFTRNSTYPE)) = TheTRNSTYPE
+                            If tNdxAR(pgmFTRNSTYPE) > -1 Then
+                                Flds(tNdxAR(pgmFTRNSTYPE)) = TheTRNSTYPE
                             End If
                             Exit For
                         End If
@@ -504,7 +505,7 @@ NameCheckDone:
             ' and cfTxnNdx is then advanced.
             For I3 = pgmFCustFld1 To pgmFCustFld15
                 If tNdxAR(I3) > -1 Then
-                    Call GetIfThere(TheAcct, sNdxAR, I3, Flds, False, 0, False, True, True, True, True)
+                    Call GetIfThere(TheAcct, tNdxAR, I3, Flds, False, 0, False, True, True, True, True)
                     If TheAcct <> "" Then
                         '** See if pgmFOtherx (CustFldx) included in TrnsFlds
                         Tmp2Str = qbCommon.IIpgmFCustFldXXNamesOtherAR(I3 - pgmFCustFld1)
