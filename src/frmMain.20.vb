@@ -357,11 +357,13 @@ dontCache:
                                     ' amount of 100 over a quantity of 4 gives D1=-4, D2=-100
                                     ' and D = 25.
                                     D = Math.Round((D2 / D1), 2, MidpointRounding.AwayFromZero)
+                                    ItemPrice = Format(D, FormatPrice)
                                 End If
                             End If
                             If sTemp = "" Then
                                 If sNdxAR(pgmfCOST) > -1 Then
-                                    D = Math.Round((D / D1), 2, MidpointRounding.AwayFromZero)
+                                    D = Math.Round((D2 / D1), 2, MidpointRounding.AwayFromZero)
+                                    sTemp = Format(D, FormatPrice)
                                 End If
                             End If
 
@@ -439,7 +441,7 @@ dontCache:
                                     If St <> "PAYMENT" Then
                                         PaymentItemNmArray = Split(Item, ":")
                                         ITyp = ENORItemRet.orItemServiceRet
-                                        CntNdx = GetThisItemNdx(St, True, True, False, pOutReason)
+                                        CntNdx = GetThisItemNdx(Item, True, True, False, pOutReason)
                                         Item = StQB
                                         If CntNdx < 0 Then
                                             ' For a name with a parent, such as "Parts:Bolt",
