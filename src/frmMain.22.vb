@@ -203,6 +203,7 @@ Partial Friend Class frmMain
                         ' payment amount being posted.
                         ReceivePaymentLineAddSubIIF(-RunningPaymentAmtDbl, "", "", True, "", False, "")
                         SkipSPLs = True
+                        GoTo RPAutoApplied
                     End If
                 Else
                     DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmfAMOUNT)) & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
@@ -381,6 +382,7 @@ EndRP:
             End If
         End If
         'RP end
+RPAutoApplied:
         RPGetInvoicesFromCust = True
         ' Successful exits leave here, so only failures and early exits write the exit debug line
         ' at Done.
