@@ -869,8 +869,8 @@ Jump2:
 
                     ' Ship methods: with chkDynaAddShipMethod off, the user is asked and only
                     ' Yes resends; every other answer, Cancel included, skips the record. With
-                    ' it on, the method is added without asking, but the record is still
-                    ' skipped through Jump1 afterwards, and a failed add stops only on Cancel.
+                    ' it on, the method is added without asking and the request is resent; a
+                    ' failed add stops only on Cancel and otherwise skips through Jump1.
                     X = InStr(MsgTerm, "reference to QuickBooks Ship")
                     If X > 0 Then
                         FoundAdrs2 = Trim(Mid(MsgTerm, X + 20))
@@ -911,6 +911,7 @@ Jump2:
                                     End If
                                 Else
                                     CommonM.WriteErr("Ship Method " & FoundAdrs2 & " added", False, False)
+                                    GoTo TryIt
                                 End If
                             End If
                         End If
@@ -919,7 +920,7 @@ Jump2:
 
                     ' Payment methods use the same parsing and the same two paths as ship
                     ' methods, switched by chkDynaAddPaymentMethod. A method added here is
-                    ' also followed by a skip rather than a resend.
+                    ' also followed by a resend.
                     X = InStr(MsgTerm, "reference to QuickBooks Payment")
                     If X > 0 Then
                         FoundAdrs2 = Trim(Mid(MsgTerm, X + 20))
@@ -959,6 +960,7 @@ Jump2:
                                 End If
                             Else
                                 CommonM.WriteErr("Payment Method " & FoundAdrs2 & " added", False, False)
+                                GoTo TryIt
                             End If
                         End If
                         GoTo Jump1
@@ -1103,15 +1105,19 @@ Jump2:
                         ' zero-based index of the opening quote, so Mid from Ern + 2 starts at
                         ' the first name character and X - Ern - 1 is the name's length. For
                         ' entity "Acme Co", quotes at 40 and 48 give start 42 and length 7.
-                        ' When only the shorter phrase matched, IndexOf returns -1 and the
-                        ' quote search starts at index 37.
+                        ' When only the shorter phrase matched, the quote search starts just
+                        ' after that shorter phrase.
                         If qbCommon.StatusCode = 3140 Then
                             If qbCommon.StatusMessage.Contains("invalid reference to QuickBooks entity") = True OrElse
                                     qbCommon.StatusMessage.Contains("invalid reference to QuickBooks") = True Then
                                 If chkQBIIFSimulation.Checked = True Then
                                     If retries < 10 Then
                                         Ern = qbCommon.StatusMessage.IndexOf("invalid reference to QuickBooks entity")
-                                        Ern = Ern + Len("invalid reference to QuickBooks entity")
+                                        If Ern > -1 Then
+                                            Ern = Ern + Len("invalid reference to QuickBooks entity")
+                                        Else
+                                            Ern = qbCommon.StatusMessage.IndexOf("invalid reference to QuickBooks") + Len("invalid reference to QuickBooks")
+                                        End If
                                         Ern = qbCommon.StatusMessage.IndexOf("""", Ern)
                                         If Ern > -1 Then
                                             X = qbCommon.StatusMessage.IndexOf("""", Ern + 1)
@@ -1166,10 +1172,10 @@ Jump2:
                 ' DSStr decides the forced-clear case below.
                 qbCommon.TrnsObj = qbCommon.Response.Detail
 
-                DSStr = qbCommon.TrnsObj.type.getasstring
                 If qbCommon.TrnsObj Is Nothing Then
                     Continue For
                 End If
+                DSStr = qbCommon.TrnsObj.type.getasstring
                 ' Cleared status is set in two cases: the TRNS clear field is Y and
                 ' frmInternal's ignore option is off, or chkClearedForced is ticked and the
                 ' transaction is a Check or BillPaymentCheck. Anything else jumps to
@@ -1460,7 +1466,7 @@ NoAutoClrd:
 ' are reset so the next TRNS starts empty.
 InvDone:
         If Not MyRequestset Is Nothing Then MyRequestset.ClearRequests()
-        qbCommon.RequestMsgSet.ClearRequests()
+        If Not qbCommon.RequestMsgSet Is Nothing Then qbCommon.RequestMsgSet.ClearRequests()
         qbCommon.WhichRequestMsgSet = qbCommon.RequestMsgSet
         qbCommon.UseInventorySite = ""
         qbCommon.RequestMsgSetPayments.ClearRequests()
@@ -1569,8 +1575,8 @@ EndTrnsAddSubErr:
 
         ' Any other error ends the record. The request sets are cleared, and Resume InvDone
         ' resets the error state and runs the normal cleanup.
-        MyRequestset.ClearRequests()
-        qbCommon.RequestMsgSet.ClearRequests()
+        If Not MyRequestset Is Nothing Then MyRequestset.ClearRequests()
+        If Not qbCommon.RequestMsgSet Is Nothing Then qbCommon.RequestMsgSet.ClearRequests()
         qbCommon.WhichRequestMsgSet = qbCommon.RequestMsgSet
         Resume InvDone
     End Function
