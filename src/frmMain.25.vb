@@ -196,7 +196,7 @@ LRetry:
         ' With no type given, the type is derived from the first line object's type string. Mid(s,
         ' 3, Len(s) - 9) drops two leading and seven trailing characters, so a 16-character
         ' "xxInvoiceLineRet" gives "Invoice".
-        If CStr(pType) = "" Then
+        If pType = Nothing Then
             V = Nothing : V = pOrLineColl(1)
             Dim ObjType As String = V.Type.GetAsString()
             Dim lType As String = UCase(Mid(ObjType, 3, Len(ObjType) - 9))
@@ -497,6 +497,7 @@ LocalError:
                              , isFirstLn _
                              , True _
                             ) = False Then GoTo xit '-----> 
+            ndx += 1
         Next i
 
 Addtomain:
