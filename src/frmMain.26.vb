@@ -46,7 +46,7 @@ Partial Friend Class frmMain
 
                 Case UCase("SalesOrder")
                     lt = Interop.QBFC13.ENTxnDataExtType.tdetSalesOrder
-                    lo = pOrLineObj.SalesOrderineRet
+                    lo = pOrLineObj.SalesOrderLineRet
 
                 Case "ESTIMATE"
                     lt = Interop.QBFC13.ENTxnDataExtType.tdetEstimate
@@ -352,12 +352,12 @@ ErrorHandler:
                 End If
             Next rNdx
 
-            If rNdx > UBound(HdrNamesAR) Then
+            If rNdx > UBound(HdrsNdxAR) Then
                 'not already there, grow
                 ReDim Preserve HdrsNdxAR(rNdx + 10)
             End If
             ' HdrNamesAR always gets ten spare slots past rNdx, while HdrsNdxAR is grown only when
-            ' rNdx passes the end of HdrNamesAR.
+            ' rNdx passes its own end.
             ReDim Preserve HdrNamesAR(rNdx + 10)
 
             'add name to hdr table for future tab sheet reference
@@ -411,7 +411,7 @@ Old_Name:
                                 ' Renaming changes pFlds in place, so the caller's header row
                                 ' carries the new name, but the column map built above is not
                                 ' rebuilt here.
-                                x = Array.IndexOf(pFlds, cboIgnoreColumn(colNdx).Text)
+                                x = Array.IndexOf(pFlds, ignName)
                                 If x > -1 Then
                                     pFlds(x) = replName
                                 Else
