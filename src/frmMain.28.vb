@@ -144,12 +144,10 @@ Partial Friend Class frmMain
                         TrnsFlds = VB6.CopyArray(Flds) : TrnsAssmNdxAR = VB6.CopyArray(sNdxAR)
                         GetIfThere(ItemAssemblyName, sNdxAR, pgmFName, Flds, False, 0, , True, True, True, True)
                         ThisItemNdx = GetThisItemNdx(ItemAssemblyName, True, True, True)
-                        If ThisItemNdx < 0 Then '                       used for bld assembly but header is not yet ID'd
-                            If ThisItemNdx > -1 Then '                       added from above but not ID'd in header
-                                ListID = ItemXListIDAR(ThisItemNdx) : EditSequence = ItemXEditSequenceAR(ThisItemNdx)
-                            ElseIf ItemInventoryAssemblyRet IsNot Nothing Then
-                                ListID = ItemInventoryAssemblyRet.ListID.GetValue : EditSequence = ItemInventoryAssemblyRet.EditSequence.GetValue
-                            End If
+                        If ThisItemNdx > -1 Then '                       added from above but not ID'd in header
+                            ListID = ItemXListIDAR(ThisItemNdx) : EditSequence = ItemXEditSequenceAR(ThisItemNdx)
+                        ElseIf ItemInventoryAssemblyRet IsNot Nothing Then '  used for bld assembly but header is not yet ID'd
+                            ListID = ItemInventoryAssemblyRet.ListID.GetValue : EditSequence = ItemInventoryAssemblyRet.EditSequence.GetValue
                         End If
                         ' A non-negative index means the assembly is already known, so the Mod
                         ' call receives the current ListID and EditSequence; otherwise the
