@@ -204,7 +204,7 @@ Partial Friend Class frmMain
 
                     ElseIf orType = 4 Then  'itinventoryassembly
                         ItemInventoryAssemblyRet = ORItemRet.ItemInventoryAssemblyRet
-                        ItemObj = ORItemRet.ItemInventoryRet
+                        ItemObj = ORItemRet.ItemInventoryAssemblyRet
 
                         QBGetVal(ItemInventoryAssemblyRet.Name, ItemStr)
                         QBGetVal(ItemInventoryAssemblyRet.FullName, ItemFNStr)
