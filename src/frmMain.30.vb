@@ -358,8 +358,8 @@ LOOP_OUT:
         Else
             fnDebug("Do Folder Monitor nothing to do selected count=" & filIIF.Items.Count & " selecteditems count=" & filIIF.SelectedItems.Count & " nothing to do  path=" & filIIF.Path & " pattern=" & filIIF.Pattern, 5, False, True, True)
         End If
-        ' An error jumps past these lines to LOOP_OUT. In that case the monitoring stop option
-        ' stays selected and SetCtls(True) is not reached.
+        ' An error jumps past these lines to LOOP_OUT. In that case the error handler restores
+        ' the stop option and calls SetCtls(True) before continuing.
         If Not rButton Is Nothing Then rButton.Checked = True
         DoFolderMonitor = False
         SetCtls(True)
@@ -380,6 +380,8 @@ ErrGoTop:
         ' value it held when the error was raised.
         DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
         'continue
+        If Not rButton Is Nothing Then rButton.Checked = True
+        SetCtls(True)
         Resume LOOP_OUT
     End Function
 
@@ -406,7 +408,7 @@ ErrGoTop:
         For k = Len(s) To 0 Step -1
             If Not IsNumeric(Mid(s, k, 1)) Then Exit For
         Next k
-        If k = 0 Then
+        If k = Len(s) Then
             Cancel = True
             Msg = "Auto Increment start number is invalid"
             MsgBox(Msg, MsgBoxStyle.Information, "IIFImporter2")
@@ -434,7 +436,7 @@ EventExitSub:
         For k = Len(s) To 0 Step -1
             If Not IsNumeric(Mid(s, k, 1)) Then Exit For
         Next k
-        If k = 0 Then
+        If k = Len(s) Then
             Cancel = True
             Msg = "Auto Increment start number is invalid"
             MsgBox(Msg, MsgBoxStyle.Information, "IIFImporter2")
@@ -462,7 +464,7 @@ EventExitSub:
         For k = Len(s) To 0 Step -1
             If Not IsNumeric(Mid(s, k, 1)) Then Exit For
         Next k
-        If k = 0 Then
+        If k = Len(s) Then
             Cancel = True
             Msg = "Auto Increment start number is invalid"
             MsgBox(Msg, MsgBoxStyle.Information, "IIFImporter2")
@@ -490,7 +492,7 @@ EventExitSub:
         For k = Len(s) To 0 Step -1
             If Not IsNumeric(Mid(s, k, 1)) Then Exit For
         Next k
-        If k = 0 Then
+        If k = Len(s) Then
             Cancel = True
             Msg = "Auto Increment start number is invalid"
             MsgBox(Msg, MsgBoxStyle.Information, "IIFImporter2")
