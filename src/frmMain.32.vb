@@ -51,10 +51,10 @@ Partial Friend Class frmMain
             ' The edition word is whatever precedes the first remaining space, so a keyword
             ' preceded by no word leaves nothing to match.
             Ndx1 = InStr(sS, " ")
-            sS = UCase(Trim(Strings.Left(sS, Ndx1 - 1)))
             If Ndx1 = 0 Then
                 Exit Function
             End If
+            sS = UCase(Trim(Strings.Left(sS, Ndx1 - 1)))
 
             Dim I As Short
             ' Linear, case-insensitive scan; the first equal entry wins and its index becomes the
@@ -165,6 +165,7 @@ ERH:
         Erd = Err.Description
         Msg = "Load Other Forms Err=" & Ern & " " & Erd & ""
         If MyTesting Then Stop : Resume
+        Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
         Exit Function
     End Function
 
