@@ -138,7 +138,7 @@ L0:
             If Ern = 438 Then Resume Next
         End If
         If Ern = 438 Then Resume Next
-        DoErrorsNoReturn("QuickBooks Fc Employee Add Mod Common", "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn("QuickBooks Fc Employee Add Mod Common", "ERROR" & vbTab & InCnt & vbTab & vbTab & "Err=" & Ern & " " & Erd, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
     End Function
 
 
@@ -307,6 +307,7 @@ L1:
         ' reported and the function returns False.
         If Ern = 438 Then Resume Next
         Msg = "Do Scan Invoices4 CMs" & " " & " Err=" & Ern & " " & Erd
+        pOutReason = Msg
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
 
         Return False
