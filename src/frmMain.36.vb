@@ -188,11 +188,12 @@ Partial Friend Class frmMain
                         AllTypes(tmp) = Interop.QBFC13.ENTxnDelType.tdtInvoice
                     Else
                         ErrCnt += 1
-                        Msg = Msg & Flds(DoNotExport(0)) & vbTab & TheRefNo & vbTab & TheName & vbTab & InCntWorkingOn & vbCrLf
+                        Msg = Msg & Flds(DoNotExport(0)) & vbTab & Flds(DoNotExport(2)) & vbTab & If(DoNotExport(1) > -1, Flds(DoNotExport(1)), "") & vbTab & InCntWorkingOn & vbCrLf
                         GoTo NextLine
                     End If
                     If DoNotExport(1) > -1 Then
                         TheName = Flds(DoNotExport(1))
+                        Name(tmp) = TheName
                     End If
                     If DoNotExport(2) > -1 Then
                         DocNum(tmp) = Flds(DoNotExport(2))
@@ -285,6 +286,7 @@ FoundHdr:
                         End If
 
                         'we start with an IQBBase pointer in the response detail; also ENResponseType lets us know what kind of data object to expect
+                        If qbCommon.Response.Detail Is Nothing Then Continue For
                         qbCommon.InvoiceRetList = CType(qbCommon.Response.Detail, Interop.QBFC13.IInvoiceRetList)
                         For j = 0 To qbCommon.InvoiceRetList.Count - 1
 
@@ -329,7 +331,7 @@ NoMoreRecs:
                             End If
                         Next
                         If Msg <> "" Then
-                            Msg = "The follow errors occurred for these TxnIds" & vbCrLf & Replace("RefNo,Error,TxnId", ",", vbTab) & Msg
+                            Msg = "The follow errors occurred for these TxnIds" & vbCrLf & Replace("RefNo,Error,TxnId", ",", vbTab) & vbCrLf & Msg
                             ErrMsg = Msg
                             ' The failure dialog is capped at 500 characters, with the full text
                             ' in the second argument.
