@@ -327,6 +327,7 @@ Partial Friend Class frmMain
             ' is kept as text.
             Flds = Split(s, vbTab)
             iFlds = UBound(Flds)
+            If iFlds < 5 Then Continue Do
             BillCacheRefNoAR(BillCachePtr) = Flds(0)
             BillCacheDateAR(BillCachePtr) = Flds(1)
             BillCacheTxnNOAR(BillCachePtr) = Flds(2)

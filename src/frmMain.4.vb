@@ -65,9 +65,10 @@ Partial Friend Class frmMain
             End If
             vcFn = LineInput(1)
             ' Each line is split on tabs into RefNo, Date, TxnNo, Name, ListID and Amount, in that
-            ' order. A line with fewer than six fields makes an index below out of range.
+            ' order. A line with fewer than six fields is skipped.
             Flds = Split(vcFn, vbTab)
             iFlds = UBound(Flds)
+            If iFlds < 5 Then Continue Do
 
             VendorCreditCacheRefNoAR(VendorCreditCachePtr) = CStr(Flds(0))
             VendorCreditCacheDateAR(VendorCreditCachePtr) = CStr(Flds(1))
@@ -381,7 +382,7 @@ ErrExit:
 
     ''' <summary>
     ''' Walks RPQCollection, reading each payment's amount, customer, reference, date and IDs into
-    ''' locals, and calls DepositAddSubIIF("") once per entry. The loop runs whether or not the
+    ''' locals, and calls DepositAddSubIIF("") once per entry. The loop runs only when the
     ''' query call returned True.
     ''' </summary>
     Private Sub cmdFixDueDate_Click()
@@ -389,6 +390,8 @@ ErrExit:
 
 
         If Not ReceivePaymentToDepositQuerySub(RPQCollection) Then
+            fnDebug("cmdFixDueDate payment query failed", 5, False, True, True)
+            Exit Sub
         End If
         For Each ReceivePaymentToDepositRet In RPQCollection
 
@@ -401,6 +404,7 @@ ErrExit:
             QBGetVal(ReceivePaymentToDepositRet.TxnLineID, TxnLineID, False, False, False, False)
 
             If Not DepositAddSubIIF("") Then
+                fnDebug("cmdFixDueDate deposit add failed RefNum=" & RefNum, 5, False, True, True)
             End If
 
         Next
