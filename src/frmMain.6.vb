@@ -153,6 +153,7 @@ L1:
                                         pOutReason = lblMsg.Text
                                         GoTo PFFExit            '// canceled
                                     End If
+                                    GoTo nextff
                                 Else
 
                                     ' The shared error and status fields are cleared so that the
@@ -170,6 +171,7 @@ L1:
                                             pOutReason = lblMsg.Text
                                             GoTo PFFExit            '// canceled
                                         End If
+                                        GoTo nextff
                                     Else
                                         ' ForExeCountsAR(1) counts companies opened and
                                         ' ForExeCountsAR(0) counts files handled. This function
