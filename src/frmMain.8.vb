@@ -322,7 +322,7 @@ Partial Friend Class frmMain
         ' selection back if the full ReadIni replaced it.
         If Len(sCurrCountrySel) > 0 Then
             For WCnt = 0 To cboQBCountry.Items.Count - 1
-                If Len(cboQBCountry.Text) > 0 AndAlso sCurrCountrySel = VB.Left(cboQBCountry.Text, 2) Then
+                If cboQBCountry.Items(WCnt).ToString() <> "" AndAlso sCurrCountrySel = VB.Left(cboQBCountry.Items(WCnt).ToString(), 2) Then
                     cboQBCountry.SelectedIndex = WCnt
                     sFO = "Load setting country index again to " & QBCountry & " cbo=" & cboQBCountry.Text & "index=" & cboQBCountry.SelectedIndex
                     sF = 5
