@@ -319,6 +319,7 @@ ExitSub:
                 End If
                 EndTime = DateAndTime.Timer
                 WorkI = EndTime - StartTime
+                If WorkI < 0 Then WorkI = WorkI + 86400
                 lblMsg.Text = "Nav Loop - Timer=" & WorkI & " " & EndTime & ", Status = " & WB.ReadyState
                 If WorkI > 120 Then
                     Msg = "Time out attempting to get version info "
@@ -356,12 +357,12 @@ ExitSub:
                             My.Computer.Network.DownloadFile("https://www.updates.example/HostName.txt", ProdPath & "HostName.txt")
                         Catch ex As Exception
                             iNOP = iNOP
+                            HostNameFailed = True
+                            Ern = Err.Number
+                            Erd = ex.Message
                         End Try
 
-                        Ern = Err.Number
-                        Erd = Err.Description
-
-                        If Ern <> 0 Then
+                        If HostNameFailed Then
                             pOutReason = "Error downloading HostName.text " & Ern & " " & Erd
                             If My.Computer.FileSystem.FileExists(ProdPath & "HostName.txt") Then
                                 Kill(ProdPath & "HostName.txt")
@@ -635,8 +636,10 @@ ErrorHandler:
         VerbOpt1 = vbNullString
         VerbOpt2 = vbNullString
         IntTwo = 1
-        retB = ShellExecute(IntOne, VerbOpt1, UpdateUrl, VerbOpt2, DordavioTeXEXEPath, IntTwo)
-        ProductUpdateGetUpdate = True
+        Dim ShellRc As Long
+        ShellRc = ShellExecute(IntOne, VerbOpt1, UpdateUrl, VerbOpt2, DordavioTeXEXEPath, IntTwo)
+        retB = ShellRc
+        ProductUpdateGetUpdate = (ShellRc > 32)
     End Function
 
 End Class
