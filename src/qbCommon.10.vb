@@ -487,12 +487,13 @@ L_0000_0:
                                 End If
 
                                 ' For status 3175, 3176 or 3180 with lock in the message
-                                ' (case-sensitive), Msg gets a retry question in front of it,
-                                ' which the general prompt below repeats.
+                                ' (case-sensitive), Msg gets a retry question in front of it;
+                                ' Yes resends, otherwise the general prompt below repeats it.
                                 If ((StatusCode = 3175) Or (StatusCode = 3180)) Or (StatusCode = 3176) Then
                                     If InStr(StatusMessage, "lock") > 0 Then
                                         Msg = "Looks like the transactions is held by another user. Retry?" & vbCrLf & vbCrLf & Msg
                                         DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to Retry, No to Skip or Cancel to terminate", vbYesNoCancel, 99, False, False, True, True)
+                                        If retB = MsgBoxResult.Yes Then GoTo L_0000_0
                                     End If
                                 End If
 
@@ -561,14 +562,18 @@ L_0000_0:
                         TxnID = InvoiceRet.TxnID.GetValue
                         ListID = InvoiceRet.CustomerRef.ListID.GetValue
                         EditSequence = InvoiceRet.EditSequence.GetValue
-                        ' Invoice lines always go to the module-level InvoiceLineCollection,
-                        ' created on first use, even when pCollection is given. Only the
+                        ' Invoice lines go to pCollection when given, otherwise to the
+                        ' module-level InvoiceLineCollection, created on first use. Only the
                         ' InvoiceLineRet member of each OR entry is stored.
                         If pGetLines = True Then
                             For I = 0 To InvoiceRet.ORInvoiceLineRetList.Count - 1
                                 orInvoiceLineRet = InvoiceRet.ORInvoiceLineRetList.GetAt(I)
-                                If InvoiceLineCollection Is Nothing Then InvoiceLineCollection = New Collection
-                                InvoiceLineCollection.Add(orInvoiceLineRet.InvoiceLineRet)
+                                If Not pCollection Is Nothing Then
+                                    pCollection.Add(orInvoiceLineRet.InvoiceLineRet)
+                                Else
+                                    If InvoiceLineCollection Is Nothing Then InvoiceLineCollection = New Collection
+                                    InvoiceLineCollection.Add(orInvoiceLineRet.InvoiceLineRet)
+                                End If
                             Next
                         End If
                     ElseIf Response.Type.GetValue = QBFC13.ENResponseType.rtSalesOrderAddRs Then
