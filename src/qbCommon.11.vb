@@ -49,7 +49,7 @@ Partial Module qbCommon
         ' Only request 0 in the set is examined, so the transaction add must be the first request
         ' appended.
         Q = pRequestMsgSet.RequestList.GetAt(0).Detail
-        If Left(TheResponseType, 1) = "I" Then
+        If Left(TheResponseType, 7) = "Invoice" Then
             InvoiceRet = pRequestMsgSet.RequestList.GetAt(0).Detail
             ORInvoiceLineAddList = Q.ORInvoiceLineAddList
             V = Q.ORInvoiceLineAddList
