@@ -143,9 +143,9 @@ DataExtAddTxnSub_OptionalError:
         End If
 
         ' The delete goes through RequestMsgSetD, so RequestMsgSetC does not grow, the send below
-        ' is skipped, and this path ends with AA True.
+        ' is skipped, and this path ends with the delete result in AA.
         If Len(pData) = 0 Then
-            AA = DataExtDelTxnSub(pField, pTxnID, pLineTxnID, pTxnType)
+            AA = DataExtDelTxnSub(pField, pTxnID, pLineTxnID, pTxnType, pOwner)
         Else
             DataExtMod = RequestMsgSetC.AppendDataExtModRq
             DataExtMod.OwnerID.SetValue(pOwner)
@@ -192,9 +192,9 @@ DataExtAddTxnSub_OptionalError:
                 End If
             End If
         Else
-            ' Either nothing new was queued or sending was deferred with pDONow False, and both
-            ' count as success.
-            AA = True
+            ' Either nothing new was queued or sending was deferred with pDONow False. A queued
+            ' mod counts as success, and a delete keeps its own result.
+            If Len(pData) > 0 Then AA = True
         End If
         DataExtModTxnSub = (AA <> 0)
         Exit Function
@@ -228,7 +228,7 @@ DataExtModTxnSub_OptionalError:
 
         thesubSlsTaxLine.ORListTxn.TxnDataExt.TxnID.SetValue(pTxnID)
         thesubSlsTaxLine.ORListTxn.TxnDataExt.TxnDataExtType.SetValue(pTxnType)
-        thesubSlsTaxLine.ORListTxn.TxnDataExt.TxnLineID.SetValue(pLineTxnID)
+        If Len(pLineTxnID) > 0 Then thesubSlsTaxLine.ORListTxn.TxnDataExt.TxnLineID.SetValue(pLineTxnID)
 
 
         DataExtDelTxnSub = qbDoRequest("Data Ext Del", False, RequestMsgSetD, ResponseMsgSetD, False, True, Nothing, False, False, False, "", "", "", True, "", "")
