@@ -263,6 +263,8 @@ Loop1:
 		SalesReceiptQuery = RequestMsgSet.AppendSalesReceiptQueryRq
 		' fghak pcust may be blank
 		If Len(pRefNo) > 0 Then SalesReceiptQuery.ORTxnQuery.RefNumberList.Add(pRefNo)
+		If Len(pTxnID) > 0 Then SalesReceiptQuery.ORTxnQuery.TxnIDList.Add(pTxnID)
+		SalesReceiptQuery.IncludeLineItems.setValue(pGetLines)
 
 
 		QBAddVal(SalesReceiptQuery.ORTxnQuery.TxnFilter.EntityFilter.OREntityFilter.FullNameList, pCust)

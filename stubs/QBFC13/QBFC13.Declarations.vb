@@ -337,7 +337,7 @@ Public Interface ISalesReceiptAdd : Function [BillAddress]() As Object : Functio
 Public Interface ISalesReceiptLineAdd : Function [Other1]() As Object : Function [Other2]() As Object : End Interface
 Public Interface ISalesReceiptLineGroupAdd : End Interface
 Public Interface ISalesReceiptLineRet : End Interface
-Public Interface ISalesReceiptQuery : Function [ORTxnQuery]() As Object : End Interface
+Public Interface ISalesReceiptQuery : Function [IncludeLineItems]() As Object : Function [ORTxnQuery]() As Object : End Interface
 Public Interface ISalesReceiptRetList : Function [Count]() As Integer : Function GetAt(i As Integer) As Object : End Interface
 Public Interface ISalesRepAdd : Function [Initial]() As Object : Function [SalesRepEntityRef]() As Object : End Interface
 Public Interface ISalesRepMod : End Interface

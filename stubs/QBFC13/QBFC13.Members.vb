@@ -827,7 +827,7 @@ End Function
 Public Function [IncludeColumnList]() As Object Implements IAgingReportQuery.IncludeColumnList
 Return Kid("IncludeColumnList")
 End Function
-Public Function [IncludeLineItems]() As Object Implements IReceivePaymentQuery.IncludeLineItems, IBillPaymentCheckQuery.IncludeLineItems, IBillQuery.IncludeLineItems, IChargeQuery.IncludeLineItems, ICheckQuery.IncludeLineItems, ICreditMemoQuery.IncludeLineItems, IInvoiceQuery.IncludeLineItems, IJournalEntryQuery.IncludeLineItems, IPurchaseOrderQuery.IncludeLineItems, ISalesOrderQuery.IncludeLineItems, IVendorCreditQuery.IncludeLineItems
+Public Function [IncludeLineItems]() As Object Implements IReceivePaymentQuery.IncludeLineItems, IBillPaymentCheckQuery.IncludeLineItems, IBillQuery.IncludeLineItems, IChargeQuery.IncludeLineItems, ICheckQuery.IncludeLineItems, ICreditMemoQuery.IncludeLineItems, IInvoiceQuery.IncludeLineItems, IJournalEntryQuery.IncludeLineItems, IPurchaseOrderQuery.IncludeLineItems, ISalesOrderQuery.IncludeLineItems, IVendorCreditQuery.IncludeLineItems, ISalesReceiptQuery.IncludeLineItems
 Return Kid("IncludeLineItems")
 End Function
 Public Function [IncludeLinkedTxns]() As Object Implements IBillQuery.IncludeLinkedTxns, ICreditMemoQuery.IncludeLinkedTxns, IPurchaseOrderQuery.IncludeLinkedTxns
