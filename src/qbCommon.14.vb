@@ -187,20 +187,20 @@ Partial Module qbCommon
 			InvoiceQuery.IncludeLineItems.SetValue(True)
 		End If
 
-		' The paid status is set on every query except reference-number lookups, transaction-ID
-		' queries included. When it is left out it is the enum's zero value.
-		If Len(pRefNo) = 0 And myRefNoExists = 0 Then  '20150708 added myRefNoExists
+		' The paid status is set on every query except reference-number and transaction-ID
+		' lookups. When it is left out it is the enum's zero value.
+		If Len(pRefNo) = 0 And myRefNoExists = 0 And Len(pTxnID) = 0 And Not myTxnIDARExists Then  '20150708 added myRefNoExists
 
 			InvoiceQuery.ORInvoiceQuery.InvoiceFilter.PaidStatus.SetValue(pPaidStatus)
 
 		End If
 
-		' The customer filter is used only without reference numbers. FullNameWithChildren also
+		' The customer filter is used only without reference numbers or transaction IDs. FullNameWithChildren also
 		' matches sub-entries of the customer. With reference numbers, the name is checked after
 		' the results come back (see 333).
 		If Len(pName) > 0 Then
 			If Len(pRefNo) = 0 Then
-				If myRefNoExists = 0 Then  '20150708
+				If myRefNoExists = 0 And Len(pTxnID) = 0 And Not myTxnIDARExists Then  '20150708
 					If pWithChildren = True Then
 						InvoiceQuery.ORInvoiceQuery.InvoiceFilter.EntityFilter.OREntityFilter.FullNameWithChildren.SetValue(pName)
 					Else
@@ -510,7 +510,8 @@ subErr:
 		DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
 
 		' After the user has been notified, the method exits through Finsub2, so a failure returns
-		' whatever pBool held.
+		' False.
+		pBool = False
 		Resume Finsub2
 
 	End Function
