@@ -66,6 +66,7 @@ Partial Module qbCommon
         If Not IsNothing(pColTrns) Then CollectionClear(pColTrns)
         If Not IsNothing(pColLines) Then CollectionClear(pColLines)
         If Not IsNothing(pColLinked) Then CollectionClear(pColLinked)
+        Dim bWantRet As Boolean = Not IsNothing(pOutRetObj)
         If Not IsNothing(pOutRetObj) Then pOutRetObj = Nothing
         ' TI version resets new global collections.
         If pDoCollection Then
@@ -127,13 +128,13 @@ Partial Module qbCommon
                 CollectionClear(InvoiceLineCollection)
             End If
         End If
-        If pName <> "" Then
+        If pName <> "" AndAlso pTxnID = "" Then
             If pWithChild Then
-                InvoiceQuery.ORInvoiceQuery.InvoiceFilter.EntityFilter.OREntityFilter.FullNameList.Add(pName)
-            Else
                 InvoiceQuery.ORInvoiceQuery.InvoiceFilter.EntityFilter.OREntityFilter.FullNameWithChildren.SetValue(pName)
+            Else
+                InvoiceQuery.ORInvoiceQuery.InvoiceFilter.EntityFilter.OREntityFilter.FullNameList.Add(pName)
             End If
-        Else
+        ElseIf pRefNo <> "" AndAlso pTxnID = "" Then
             InvoiceQuery.ORInvoiceQuery.RefNumberList.Add(pRefNo)
         End If
 
@@ -225,7 +226,7 @@ SkipError:
                 For invNdx = 0 To invoiceList.Count - 1
                     fnDebug("invndx=" & CStr(invNdx), 5, False, True, True)
                     InvoiceRet = invoiceList.GetAt(invNdx)
-                    If IsNothing(pOutRetObj) = False Then pOutRetObj = InvoiceRet
+                    If bWantRet Then pOutRetObj = InvoiceRet
                     TxnID = InvoiceRet.TxnID.GetValue
                     EditSequence = InvoiceRet.EditSequence.GetValue
                     ' pEnding is compared as text with pPending. An invoice whose pending text
