@@ -124,6 +124,7 @@ Partial Module qbCommon
                 If Ern = 0 Then
                     ' In paging mode the cap becomes the page size, replacing any pMaxNum.
                     BillQuery.ORBillQuery.BillFilter.MaxReturned.SetValue(CInt(pIterationMax))
+                    BillQuery.iterator.SetValue(Interop.QBFC13.ENiterator.itStart)
                 End If
             Else
                 UsingIterateMode = False
@@ -175,7 +176,6 @@ Partial Module qbCommon
                 End If
 
             End If
-            b = False
             BillRetList = Response.Detail
             InvDate = ""
             For i = 0 To (BillRetList.Count - 1)
@@ -256,8 +256,9 @@ ContinueI:
                 RequestMsgSetI.ClearRequests()
                 RequestMsgSetI.Attributes.OnError = Interop.QBFC13.ENRqOnError.roeStop
                 BillQuery = RequestMsgSetI.AppendBillQueryRq
+                BillQuery.iterator.SetValue(Interop.QBFC13.ENiterator.itContinue)
                 BillQuery.iteratorID.SetValue(qbIteratorID)
-                BillQuery.ORBillListQuery.BillListFilter.MaxReturned.setValue(pIterationMax)
+                BillQuery.ORBillQuery.BillFilter.MaxReturned.setValue(pIterationMax)
             Else
                 Exit Do
 

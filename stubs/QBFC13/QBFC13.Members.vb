@@ -992,7 +992,7 @@ End Function
 Public Function [ItemSubtotalRet]() As Object Implements IORItemRet.ItemSubtotalRet
 Return Kid("ItemSubtotalRet")
 End Function
-Public Function [Iterator]() As Object Implements IItemInventoryAssemblyQuery.Iterator, IReceivePaymentQuery.iterator, ICustomerQuery.iterator, IInvoiceQuery.iterator, IItemQuery.iterator, IItemSubtotalQuery.iterator
+Public Function [Iterator]() As Object Implements IItemInventoryAssemblyQuery.Iterator, IReceivePaymentQuery.iterator, ICustomerQuery.iterator, IInvoiceQuery.iterator, IItemQuery.iterator, IItemSubtotalQuery.iterator, IBillQuery.iterator
 Return Kid("Iterator")
 End Function
 Public Function iteratorID() As Object Implements IResponse.iteratorID, IItemInventoryAssemblyQuery.iteratorID, IReceivePaymentQuery.iteratorID, IBillQuery.iteratorID, ICustomerQuery.iteratorID, IInvoiceQuery.iteratorID, IItemQuery.iteratorID, IItemSubtotalQuery.iteratorID
