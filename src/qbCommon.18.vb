@@ -117,8 +117,8 @@ Partial Module qbCommon
             '	Set the Ern to zero so as to go with Iterator query (Non-zero value is for not continuing)
             Ern = 0
             If (Ern = 0) Then
-                '		Set the iteratorID to empty to begin a new query
-                BillQuery.iteratorID.SetEmpty()
+                '		Start the iterator to begin a new query
+                BillQuery.iterator.SetValue(Interop.QBFC13.ENiterator.itStart)
                 If (Ern = 0) Then
                     BillQuery.ORBillQuery.BillFilter.MaxReturned.SetValue(pIterationMax)
                 End If
@@ -226,15 +226,14 @@ SkipNRet:
 
             If iteratorQuery = True Then
                 fnDebug("Bill Query Iteration loop Iterator Remaining" & iteratorRemainingCount, 5, False, True, True)
-                ' The next page needs a fresh request that carries the returned iterator ID. The
-                ' MaxReturned call is late-bound through CObj, so a missing member raises 438, and
-                ' ErrorExit resumes after it with iteration turned off. The following pass then
-                ' leaves the loop by Exit Do.
+                ' The next page needs a fresh request that carries the returned iterator ID and the
+                ' same page size through the bill filter.
                 RequestMsgSetI.ClearRequests()
                 RequestMsgSetI.Attributes.OnError = Interop.QBFC13.ENRqOnError.roeContinue
                 BillQuery = RequestMsgSetI.AppendBillQueryRq
+                BillQuery.iterator.SetValue(Interop.QBFC13.ENiterator.itContinue)
                 BillQuery.iteratorID.SetValue(sIteratorID)
-                CObj(BillQuery).ORBillListQuery.BillListFilter.MaxReturned.SetValue(pIterationMax)
+                BillQuery.ORBillQuery.BillFilter.MaxReturned.SetValue(pIterationMax)
             Else
                 Exit Do
             End If
