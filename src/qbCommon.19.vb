@@ -63,13 +63,13 @@ Partial Module qbCommon
         BillFilter = BillQuery.ORBillQuery.BillFilter
 
         ' Selection order: TxnIDs first, then list ID, then reference number, then date range.
-        ' Only one of these is used; the vendor name and MaxReturned added later apply on top of
-        ' it.
+        ' Only one of these is used; the vendor name (when no list ID or reference number is given)
+        ' and MaxReturned added later apply on top of it.
         If IsArray(pTxnIDAR) Then
             '==================================================================================
             'THIS CODE HAVE NOT BEEN DEBUGGED - WAITING FOR A SITUATION
             '==================================================================================
-            For vTxnCntr = 0 To UBound(TxnIDAR) - 1
+            For vTxnCntr = 0 To UBound(pTxnIDAR)
                 'Used by BuildProgressInvoice which calls pInvoiceQuerySubTI 
                 QBAddVal(BillQuery.ORBillQuery.TxnIDList, pTxnIDAR(vTxnCntr), False)
             Next vTxnCntr
@@ -113,8 +113,8 @@ Partial Module qbCommon
         End If
 
         '04/30/21 added paren
-        If Len(pName) > 0 Then
-            ' The vendor full name is added whichever selection branch was taken above.
+        If Len(pName) > 0 And pListID = "" And Len(pRefNo) = 0 Then
+            ' The vendor full name is added only when no list ID or reference number was given.
             BillQuery.ORBillQuery.BillFilter.EntityFilter.OREntityFilter.FullNameList.Add(pName)
         End If
 
@@ -172,9 +172,8 @@ Partial Module qbCommon
 
             If Ern = 0 Then
                 'Setup iterator so loops get more than 100
-                'PC-681 08/31/21 Not sure why this does not work
                 'Initial query
-                BillQuery.iteratorID.SetEmpty()
+                BillQuery.iterator.SetValue(ENiterator.itStart)
 
 
                 If Ern = 0 Then
@@ -263,7 +262,7 @@ Partial Module qbCommon
                 If (Len(pJob) > 0) AndAlso BillRet.ORItemLineRetList IsNot Nothing Then
                     ' Job matching ignores case: pJob "smith:kitchen" matches a line whose
                     ' CustomerRef is "Smith:Kitchen". The first matching line jumps to VBExit1,
-                    ' which skips the pDoCollection add.
+                    ' where the bill is added when pDoCollection is set.
                     For vItemCntr = 0 To BillRet.ORItemLineRetList.Count - 1
                         ORItemLineRet = BillRet.ORItemLineRetList.GetAt(vItemCntr)
                         'CustomerRef 
@@ -281,15 +280,13 @@ Partial Module qbCommon
                     GoTo VBExit2
                 End If
 
-                'No Job, then add to collect
-                If pDoCollection Then
-                    BillCollection.Add(BillRet)
-                End If
-
+                'Add to collect when collecting
 VBExit1:
                 ' The key is TxnID; adding a key already in the collection raises a runtime error
                 ' that goes to the error handler.
-                BillCollection.Add(BillRet, BillRet.TxnID.GetValue)
+                If pDoCollection Then
+                    BillCollection.Add(BillRet, BillRet.TxnID.GetValue)
+                End If
 
                 '01/26/10 End code to find Check of Bill
                 InvDate = BillRet.TxnDate.GetValue
@@ -325,6 +322,7 @@ VBExit2:
                 'The return iterator is nothing
                 RequestMsgSetI.Attributes.OnError = ENRqOnError.roeContinue
                 BillQuery = RequestMsgSetI.AppendBillQueryRq
+                BillQuery.iterator.SetValue(ENiterator.itContinue)
                 BillQuery.iteratorID.SetValue(vItrID)
                 BillQuery.ORBillQuery.BillFilter.MaxReturned.SetValue(pIterationMax)
             Else
