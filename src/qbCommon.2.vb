@@ -247,6 +247,7 @@ L1:
         If pNew OrElse ItemXNameAR Is Nothing Then
             CommonM.fnDebug("Check Itemx Bounds NEW=" & pNew & " itemx name ar=" & (ItemXNameAR Is Nothing), 5, False, True, True)
             ItemXndx = 0
+            iCurr = 0
             iNewSize = pInitVal
             ' The arrays feeding the item custom field combo box always have 31 slots (0 to 30),
             ' whatever the item count; the growth branch keeps that size.
@@ -311,7 +312,7 @@ L1:
         bRet = True
 L0:
         ' Returns at the label after the loop and again after the error handler resumes at L0.
-        Return True
+        Return bRet
 L1:
         CommonM.Ern = Err.Number
         CommonM.Erd = Err.Description
