@@ -82,8 +82,8 @@ Partial Module qbCommon
         Else
 
             ' Continuation: fields the caller left blank are taken from the previous payment
-            ' request. The date is read whatever pDate holds.
-            QBGetVal(ReceivePaymentAdd.TxnDate, TxnDate, False, False, False, False)
+            ' request. The date is read only when pDate is blank.
+            If pDate = "" Then QBGetVal(ReceivePaymentAdd.TxnDate, TxnDate, False, False, False, False)
             If pRefNo = "" Then QBGetVal(ReceivePaymentAdd.RefNumber, RefNo, False, False, False, False)
             If pPayMeth = "" Then QBGetVal(ReceivePaymentAdd.PaymentMethodRef.FullName, PayMeth, False, False, False, False)
             If pMemo = "" Then QBGetVal(ReceivePaymentAdd.Memo, Memo, False, False, False, False)
@@ -112,9 +112,9 @@ Partial Module qbCommon
         QBSetVal(ReceivePaymentAdd.Memo, Memo, False, False, False, "", False, False, "")
         QBSetVal(ReceivePaymentAdd.DepositToAccountRef.FullName, DepositTo, False, False, False, "", False, False, "")
 
-        ' Val reads up to the first character it cannot parse. So "1,250.00" becomes 1, and "99.5"
+        ' CDbl reads the whole amount. So "1,250.00" becomes 1250.00, and "99.5"
         ' becomes 99.50 before it is stored.
-        ReceivePaymentAdd.TotalAmount.SetValue(CDbl(Format(Val(Amt), "0.00")))
+        ReceivePaymentAdd.TotalAmount.SetValue(CDbl(Format(CDbl(Amt), "0.00")))
 
         QBSetVal(ReceivePaymentAdd.ARAccountRef.FullName, ARAccnt, False, False, False, "", False, False, "")
 
@@ -285,11 +285,14 @@ ErrorHandler:
         GetFldSNdxIfThere(ClassName, CommonHeaderM.pgmFName, False, False, True)
 
 
-        ' A first letter of Y, N or 0 gives "False", which ClassModSub turns into an inactive
-        ' class. Any other value leaves ActiveStatus unset, so IsActive is not sent.
+        ' A first letter of Y gives "False", which ClassModSub turns into an inactive class, and
+        ' N or 0 gives "Yes", an active class. Any other value leaves ActiveStatus unset, so
+        ' IsActive is not sent.
         Select Case UCase(Left(Val, 1))  ' inactive class
-            Case "Y", "N", "0"
+            Case "Y"
                 ActiveStatus = "False"
+            Case "N", "0"
+                ActiveStatus = "Yes"
         End Select
 
 
@@ -356,7 +359,7 @@ ErrorHandler:
         End If
 
 
-        ClassModSub = qbDoRequest("Class Mod", False, Nothing, ResponseMsgSet, False, True, Nothing, False, False, False, "", "", "", True, "", "")
+        ClassModSub = qbDoRequest("Class Mod", False, RequestMsgSet, ResponseMsgSet, False, True, Nothing, False, False, False, "", "", "", True, "", pOutReason)
         Exit Function
 
 ErrorHandler:
