@@ -80,7 +80,8 @@ Partial Module qbCommon
         If (qPtr < 0) Then
             qPtr = 0
         End If
-        ' When CustNdx is 0 the loop body never runs and the search goes straight to QuickBooks.
+        ' When CustNdx is 0 the loop body never runs and, given a name, the search goes straight
+        ' to QuickBooks.
         For i = qPtr To CustNdx - 1
             ' look for same name but different case
             If UcaseCustomerName <> "" And UcaseCustomerName = UCase(CustomerFNAR(i)) Then
@@ -99,7 +100,7 @@ Partial Module qbCommon
         Next 'i
 
         '   Query QuickBooks for the customer
-        If pDoQuery Then
+        If pDoQuery AndAlso pName <> "" Then
             ' Asks for one name with no collection or output arrays and with iteration requested.
             ' A non-empty name stops CustomerQuerySub from paging, and tRet is filled only when
             ' exactly one customer comes back.
@@ -107,16 +108,15 @@ Partial Module qbCommon
             If pCustSub Then
                 CustomerRet = tRet
                 pOutCustomerRet = tRet
-                ' A failed add only appends to the reason. The slot index below is still taken and
-                ' advanced.
+                ' A failed add only appends to the reason, and no slot index is taken.
                 If Not AddCustomerToARFromRet(tRet, CustNdx, True, Nothing, "") Then
                     pOutReason = pOutReason & "Add customer to AR from Ret failed "
+                Else
+                    ' Example: with CustNdx 12, the customer is stored at slot 12, ThisCustomerNdx
+                    ' becomes 12 and CustNdx becomes 13.
+                    ThisCustomerNdx = CustNdx
+                    CustNdx = CustNdx + 1
                 End If
-
-                ' Example: with CustNdx 12, the customer is stored at slot 12, ThisCustomerNdx
-                ' becomes 12 and CustNdx becomes 13.
-                ThisCustomerNdx = CustNdx
-                CustNdx = CustNdx + 1
             End If
         Else
             qPtr = qPtr
@@ -196,6 +196,7 @@ Optional ByRef pToModDate As Object = "", Optional ByRef pToModTime As Object = 
         CollectionClear(pCol)
 
         Dim endi As Integer = 0
+        Dim pageBase As Integer = 0
         If (pUseCustArray = False) Then
             ' New Object(0) makes a one-element array, so callers get a non-empty array even when
             ' nothing is found.
@@ -320,11 +321,12 @@ Optional ByRef pToModDate As Object = "", Optional ByRef pToModTime As Object = 
                     CheckCustomerBounds(False, 20, endi + 5, CustNdx + endi, "")
 
                 Else
-                    ' Each array gets Count + 1 slots, indexed from 0. For example, 3 customers
-                    ' give 4 slots, with slots 0 to 2 filled.
-                    pAR = New Object(endi) {}
-                    pAcctNoAR = New Object(endi) {}
-                    pListIDar = New Object(endi) {}
+                    ' Each array grows to the customers so far plus one slot, indexed from 0,
+                    ' keeping earlier pages. For example, 3 customers give 4 slots, with slots 0
+                    ' to 2 filled.
+                    ReDim Preserve pAR(pageBase + endi)
+                    ReDim Preserve pAcctNoAR(pageBase + endi)
+                    ReDim Preserve pListIDar(pageBase + endi)
                 End If
                 For i = 0 To (CustomerRetList.Count() - 1)
                     If aIIFImporterM.bStop = True Then
@@ -334,9 +336,9 @@ Optional ByRef pToModDate As Object = "", Optional ByRef pToModTime As Object = 
                         GoTo CustomerQuerySubExit
                     End If
                     CustomerRet = CustomerRetList.GetAt(i)
-                    ' pOutRet is set only when the page holds exactly one customer, so a
+                    ' pOutRet is set only when the whole result is exactly one customer, so a
                     ' multi-customer result leaves it Nothing.
-                    If CustomerRetList.Count = 1 Then
+                    If CustomerRetList.Count = 1 AndAlso pageBase = 0 AndAlso (Not endFlag OrElse RetCount = 0) Then
                         pOutRet = CustomerRet
                     End If
                     CustomerQuerySub = True
@@ -357,22 +359,26 @@ Optional ByRef pToModDate As Object = "", Optional ByRef pToModTime As Object = 
                     tempname = CustomerRet.Name.GetValue()
 
                     ' Every record goes into the collection in both modes. In shared-array mode
-                    ' nothing more is stored here.
+                    ' it is then added to the shared customer arrays.
                     pCol.Add(CustomerRet)
                     If pUseCustArray = True Then
+                        If AddCustomerToARFromRet(CustomerRet, CustNdx, True, Nothing, "") Then
+                            CustNdx = CustNdx + 1
+                        End If
                         Continue For
                     End If
-                    pAR(i) = CustomerRet.FullName.GetValue()
-                    pListIDar(i) = CustomerRet.ListID.GetValue()
+                    pAR(pageBase + i) = CustomerRet.FullName.GetValue()
+                    pListIDar(pageBase + i) = CustomerRet.ListID.GetValue()
                     ' The account number is optional on a customer, so it is read through
                     ' QBGetVal.
-                    QBGetVal(CustomerRet.AccountNumber, pAcctNoAR(i), False, False, False, False)
+                    QBGetVal(CustomerRet.AccountNumber, pAcctNoAR(pageBase + i), False, False, False, False)
 
-                    If CustomerRetList.Count = 1 Then
+                    If CustomerRetList.Count = 1 AndAlso pageBase = 0 AndAlso (Not endFlag OrElse RetCount = 0) Then
                         pOutRet = CustomerRet
                     End If
 
                 Next ' i
+                pageBase = pageBase + endi
                 If endFlag Then
                     ' The next page is a new continue request carrying the iterator ID from this
                     ' response and the same page size. It now stops at the first error instead of
