@@ -396,6 +396,7 @@ Err_:
         Dim itemRef As String
         Dim val As String
         PriceLevelItemModSub = False
+        On Error GoTo Err_
 
         fnDebug("Price Level Item Mod SubIIF entered ")
         ' Only the first call after Doing changes appends a new modify request, and it does so on
