@@ -257,7 +257,7 @@ DoErr1:
             Case ENORItemRet.orirItemOtherChargeRet
                 s = "ItemOtherChargeRet"
             Case ENORItemRet.orirItemSubtotalRet
-                s = "ItemItemSubtotalRet"
+                s = "ItemSubtotalRet"
         End Select
         If pUCase Then s = UCase(s)
         QBItemOrTypeToString = s
@@ -368,7 +368,7 @@ DoErr1:
             For cnt = 0 To UBound(SupQtyTypesAR)
                 If Len(SupQtyTypesAR(cnt)) = 0 Then Exit For '           empty so done
                 If ItemXITypeAR(ThisItemNdx) = SupQtyTypesAR(cnt) Then ' This item supported ?
-                    CheckRegItemTI = i + 1
+                    CheckRegItemTI = ThisItemNdx + 1
                     GoTo CheckRegItemTIExit
                 End If
             Next
