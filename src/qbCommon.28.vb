@@ -84,14 +84,13 @@ ProcErr:
             BillLineAddSub = ItemLineAddSub(pItem, BillAdd, pQty, pAmt, pDesc _
                     , pTaxCode, pClass, pCost, , pGroup, pAccnt, pBillable)
         End If
-        ' Set to True on every path that reaches this line, whatever the helper returned.
-        BillLineAddSub = True
+        ' The result is whatever the helper returned.
 
         Exit Function
 ProcErr:
         Ern = Err.Number
         Erd = Err.Description
-        Msg = "Bill Add Sub Err=" & Erd & " " & Erd & " " & WhereAT
+        Msg = "Bill Add Sub Err=" & Ern & " " & Erd & " " & WhereAT
         If (MyTesting) Then Stop : Resume
         ' 438 is the Visual Basic error for an unsupported property or method; like qbErrNotInVer,
         ' it skips the statement. Unlike the credit memo handler, the testing stop runs before
