@@ -97,8 +97,8 @@ ContinueD:
             QBSetVal(ORJournalLine.JournalCreditLine.AccountRef.FullName, pAccnt, False, False, False, "", False, False, "")
             QBSetVal(ORJournalLine.JournalCreditLine.Amount, Format(tAmt, "0.00"), False, False, False, "", False, False, "")
             QBSetVal(ORJournalLine.JournalCreditLine.Memo, pMemo, False, False, False, "", False, False, "")
-            ' The credit line's entity comes straight from pName.
-            QBSetVal(ORJournalLine.JournalCreditLine.EntityRef.FullName, pName, False, False, False, "", False, False, "")
+            ' The credit line takes tName as well, which may be the default picked above.
+            QBSetVal(ORJournalLine.JournalCreditLine.EntityRef.FullName, tName, False, False, False, "", False, False, "")
             tClass = pClass
             QBSetVal(ORJournalLine.JournalCreditLine.ClassRef.FullName, pClass, False, False, False, "", False, False, "")
             JournalEntryLineAddSub = True
@@ -174,13 +174,13 @@ Err01:
 Err0:
         Ern = Err.Number
         Erd = Err.Description
-        Msg = "JEAS Err=" & Erd & " " & Erd
+        Msg = "JEAS Err=" & Ern & " " & Erd
 
         If MyTesting Then Stop : Resume
         If Err.Number = qbErrNotInVer Then Resume Next
 
-        ' The message text is a fixed literal; no row number is substituted.
-        Msg = "Unable to process JE row#=& row"
+        ' The message text carries the row number and the error details.
+        Msg = "Unable to process JE row#=" & InCnt & vbCrLf & Msg
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate",
                          MsgBoxStyle.YesNo, 7, False, False, True, True)
 
@@ -226,7 +226,7 @@ Err0:
         Msg = "Journal Entry Debit Line Add Sub err=" & Ern & " " & Erd & vbCrLf & WhereAT
         If MyTesting Then Stop : Resume
         If Err.Number = qbErrNotInVer Then Resume Next
-        Msg = "Unable to process JE Debit Line row#=& row"
+        Msg = "Unable to process JE Debit Line row#=" & InCnt & vbCrLf & Msg
 
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate",
                          MsgBoxStyle.YesNo, 7, False, False, True, True)
@@ -273,7 +273,7 @@ Err0:
         Msg = "Journal Entry Credit Line Add Sub err=" & Ern & " " & Erd & vbCrLf & WhereAT
         If MyTesting Then Stop : Resume
         If Err.Number = qbErrNotInVer Then Resume Next
-        Msg = "Unable to process JE Credit Line row#=& row"
+        Msg = "Unable to process JE Credit Line row#=" & InCnt & vbCrLf & Msg
 
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate",
                          MsgBoxStyle.YesNo, 7, False, False, True, True)
