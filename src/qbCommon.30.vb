@@ -125,7 +125,7 @@ L0:
             ' -3.
             i = CheckAdd.Memo.GetMaxLengthByEdition(QBEdition)
 
-            Ern = (Ern = Err.Number)
+            Ern = Err.Number
             Erd = Err.Description
 
             If Ern <> 0 Then
