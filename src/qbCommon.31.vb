@@ -283,7 +283,7 @@ Partial Module qbCommon
 
                     ' TxnLineID is module-level and is filled only while it is empty, so it keeps
                     ' the first line ID read until something clears it.
-                    If Len(TxnLineID) = 0 Then TxnLineID = SalesOrderLineRet.TxnLineID.GetValue()
+                    If Len(TxnLineID) = 0 AndAlso Not (SalesOrderLineRet Is Nothing) Then TxnLineID = SalesOrderLineRet.TxnLineID.GetValue()
 
                     ' Group lines skip to Line12, so they are counted but never added to
                     ' pColLines.
@@ -312,10 +312,13 @@ Line12:
 
             If Not (SalesOrderRet.ORSalesOrderLineRetList Is Nothing) Then
 
-                ' SalesOrderLineRet still refers to the last line read by the loop above, so only
-                ' that line's custom fields are read here.
-                If Not (SalesOrderLineRet.DataExtRetList Is Nothing) Then
-                    For cnt = 0 To OrSalesOrderLineRet.SalesOrderLineRet.DataExtRetList.Count - 1
+                ' Each line's custom fields are read here; group lines have none and are passed
+                ' over.
+                For m = 0 To SalesOrderRet.ORSalesOrderLineRetList.Count - 1
+                OrSalesOrderLineRet = SalesOrderRet.ORSalesOrderLineRetList.GetAt(m)
+                SalesOrderLineRet = OrSalesOrderLineRet.SalesOrderLineRet
+                If Not (SalesOrderLineRet Is Nothing) AndAlso Not (SalesOrderLineRet.DataExtRetList Is Nothing) Then
+                    For cnt = 0 To SalesOrderLineRet.DataExtRetList.Count - 1
                         DataExtRet = SalesOrderLineRet.DataExtRetList.GetAt(cnt)
                         ' OwnerID is optional on a custom field and is read only when it is
                         ' present.
@@ -335,6 +338,7 @@ Line12:
                     Next cnt
 
                 End If  '  If Not (SalesOrderLineRet.DataExtRetList Is
+                Next m
             End If  '  If Not (SalesOrderLineRet.DataExt
 NextOrder:
         Next Ordndx
