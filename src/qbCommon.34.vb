@@ -78,7 +78,6 @@ Partial Module qbCommon
                 End If
             End If
 
-            V = Nothing
             QBSetVal(pItemLineAddR.BillableStatus, V, False, False, False, "", False, False, "")
 
         Else
@@ -320,6 +319,7 @@ ERH:
             CollectionClear(pCol)
         End If
 
+        Dim bWantRetObj As Boolean = Not IsNothing(pOutRetObj)
         If Not IsNothing(pOutRetObj) Then
             pOutRetObj = Nothing
         End If
@@ -449,7 +449,7 @@ ERH:
                 End If
 
 
-                If Not IsNothing(pOutRetObj) Then
+                If bWantRetObj Then
 
                     pOutRetObj = ItemDiscountRet
 
