@@ -232,6 +232,7 @@ ErrorHandler:
             Resume
         End If
         Msg = "Credit Card Add Sub Err=" & Ern & " " & Erd
+        Doing = ""
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
         Return RetOfCreditCardChargeAdd
     End Function

@@ -18,8 +18,8 @@ Partial Module qbCommon
         pOutReason = ""
         On Error GoTo L0
 
-        ' Set before the session is opened, so the flag is already "L" even if a later step in
-        ' this method raises.
+        ' Set before the session is opened; the handler clears it again, so a header that fails
+        ' is built anew by the next line.
         Doing = "L"
 
         Dim lpSession As String = ""
@@ -55,6 +55,7 @@ L0:
             Resume
         End If
         Msg = "Credit Card Add Sub Err=" & Ern & " " & Erd
+        Doing = ""
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
     End Function
 

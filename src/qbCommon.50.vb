@@ -74,6 +74,7 @@ ProcErr: If MyTesting Then Stop : Resume
 
         ' Hands the error text back to the caller, who can log why the record was skipped.
         pOutReason = Msg
+        Doing = ""
         DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, Err.Number, True)
         ' Goes back through ProcExit so the exit line is always logged, with the function still
         ' False.
@@ -191,6 +192,7 @@ ProcErr: If MyTesting Then Stop : Resume
 
 
         ' After the report, the function ends without Resume and returns False.
+        Doing = ""
         DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
 
     End Function
@@ -254,6 +256,7 @@ ProcErr: If MyTesting Then Stop : Resume
                 pOutReason = pOutReason & " " & ex.InnerException.Message
             End If
             If MyTesting Then Stop
+            Doing = ""
             DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
         End Try
 ProcExit:

@@ -188,6 +188,7 @@ DbErrorHandler:
             Resume
         End If
         Msg = "Credit Card Add Sub IIF err=" & Ern & " " & Erd
+        Doing = ""
         Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
 
 
@@ -272,6 +273,7 @@ DbErrorHandler:
         Msg = "Credit Card Credit Add Sub IIF err=" & Ern & " " & Erd
         ' The error text is handed back to the caller before the dialog; Resume SkipQBOpen then
         ' exits through the logging path with iOut still False.
+        Doing = ""
         pOutReason = Msg
         Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
 
