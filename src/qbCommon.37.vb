@@ -117,7 +117,7 @@ L0:
             QBSetVal(ORItemLineAdd.ItemLineAdd.OverrideItemAccountRef.FullName, pAccnt, False, False, False, "", False, False, "")
             QBSetVal(ORItemLineAdd.ItemLineAdd.Quantity, pQty, False, False, False, "", False, False, "")
             If pBillable <> "" Then
-                Dim RE As ENBillableStatus
+                Dim RE As ENBillableStatus = BillableFromString(pBillable)
                 ORItemLineAdd.ItemLineAdd.BillableStatus.SetValue(RE)
             End If
         Else
@@ -128,7 +128,7 @@ L0:
             QBSetVal(ExpenseLineAdd.CustomerRef.FullName, pCustomer, False, False, False, "", False, False, "")
             QBSetVal(ExpenseLineAdd.Memo, pMemo, False, False, False, "", False, False, "")
             If pBillable <> "" Then
-                Dim RE As ENBillableStatus
+                Dim RE As ENBillableStatus = BillableFromString(pBillable)
                 ExpenseLineAdd.BillableStatus.SetValue(RE)
             End If
         End If
@@ -159,6 +159,17 @@ L1:
         ' Resume clears the pending error and goes to the trace, and the result stays False
         ' because it was never set to True.
         Resume L0
+    End Function
+
+    ''' <summary>
+    ''' Converts a billable status as CreditCardChargeLineAddSub reads it: "H" means already
+    ''' billed, and any other value is converted to Boolean, so "True" gives billable and "False"
+    ''' not billable.
+    ''' </summary>
+    Private Function BillableFromString(ByVal pBillable As String) As ENBillableStatus
+        If pBillable = "H" Then Return ENBillableStatus.bsHasBeenBilled
+        If CBool(pBillable) Then Return ENBillableStatus.bsBillable
+        Return ENBillableStatus.bsNotBillable
     End Function
 
 End Module
