@@ -130,8 +130,8 @@ Partial Module qbCommon
             SalesOrderQuery.IncludeLineItems.SetValue(True)
         End If
 
-        If Len(pCust) > 0 Then
-            ' The customer filter is added whatever other filter mode was chosen above.
+        If Len(pCust) > 0 AndAlso Len(pRefNo) = 0 AndAlso Len(pTxnID) = 0 Then
+            ' The customer filter is added only when no reference number or transaction ID was given.
             QBAddVal(SalesOrderQuery.ORTxnNoAccountQuery.TxnFilterNoAccount.EntityFilter.OREntityFilter.FullNameList, pCust, False)
         End If
 

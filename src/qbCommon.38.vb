@@ -114,9 +114,9 @@ Partial Module qbCommon
         ' When pGetLines is False, entries come back without their debit and credit lines.
         If pGetLines = True Then JournalEntryQuery.IncludeLineItems.SetValue(True)
 
-        ' The customer name filter is added only when no reference number was given.
+        ' The customer name filter is added only when no reference number or transaction ID was given.
         If Len(pCust) > 0 Then
-            If Len(pRefNo) = 0 Then
+            If Len(pRefNo) = 0 And Len(pTxnID) = 0 Then
                 QBAddVal(JournalEntryQuery.ORTxnQuery.TxnFilter.EntityFilter.OREntityFilter.FullNameList, pCust, False)
             End If
         End If
