@@ -377,14 +377,14 @@ L0:
     ''' <summary>
     ''' pByCreditCard is an Object read as a Boolean under Option Strict Off, and Nothing counts as
     ''' False, which means the check path. Both paths pass the amount, transaction ids, auto-apply
-    ''' flag and set-credit flag. The just-set flag, credit array and reason are always passed as
-    ''' False, Nothing and "".
+    ''' flag, set-credit flag and just-set flag. The credit array and reason are always passed as
+    ''' Nothing and "".
     ''' </summary>
     Function BillPaymentLineAddSub(ByRef pAmtStr As String, Optional ByRef pTxnID As String = "", Optional ByRef pLineTxnID As String = "", Optional ByRef pAutoApply As Boolean = False, Optional ByRef pSetCredit As Boolean = False, Optional ByRef pJustSet As Boolean = False, Optional ByRef pCreditAR() As String = Nothing, Optional ByRef pByCreditCard As Object = Nothing) As Boolean
         If pByCreditCard Then
-            BillPaymentLineAddSub = BillPaymentCreditCardLineAddSub(pAmtStr, pTxnID, pLineTxnID, pAutoApply, pSetCredit, False, Nothing, "")
+            BillPaymentLineAddSub = BillPaymentCreditCardLineAddSub(pAmtStr, pTxnID, pLineTxnID, pAutoApply, pSetCredit, pJustSet, Nothing, "")
         Else
-            BillPaymentLineAddSub = BillPaymentCheckLineAddSub(pAmtStr, pTxnID, pLineTxnID, pAutoApply, pSetCredit, False, Nothing, "")
+            BillPaymentLineAddSub = BillPaymentCheckLineAddSub(pAmtStr, pTxnID, pLineTxnID, pAutoApply, pSetCredit, pJustSet, Nothing, "")
         End If
 
     End Function
