@@ -154,7 +154,7 @@ Partial Module qbCommon
         Else
             ' Each element of pListIDAR from index 0 to its upper bound becomes a ListID in the
             ' same request.
-            If Len(pListIDAR) Then
+            If IsArray(pListIDAR) Then
                 msgerr = True
 
                 For j = 0 To UBound(pListIDAR)
@@ -177,6 +177,7 @@ Partial Module qbCommon
                         ' a numeric string or the conversion raises an error that goes to DoErr2.
                         If Len(pMatchCriteria) <> 0 AndAlso Len(pName) <> 0 Then
                             ItemQuery.ORListQuery.ListFilter.ORNameFilter.NameFilter.MatchCriterion.SetValue(CInt(pMatchCriteria))
+                            ItemQuery.ORListQuery.ListFilter.ORNameFilter.NameFilter.Name.SetValue(pName)
                         Else
                             ' pFromModTime and pToModTime are only tested for being non-empty. The
                             ' time of day itself must already be inside pFromModDate or
@@ -570,7 +571,7 @@ Partial Module qbCommon
 
                         ' ItemCollection receives the ret of every broad query whenever the
                         ' collection exists, whether or not pCol was supplied.
-                        If Not ItemCollection Is Nothing Then
+                        If Not ItemCollection Is Nothing AndAlso Not (IsNothing(pCol) AndAlso IsNothing(pListIDAR)) Then
                             ItemCollection.Add(ORItemRet)
                         End If
                     End If
