@@ -159,7 +159,7 @@ NoAddr:
             xxx = Response.Detail
 VASExit:
             CommonM.fnDebug("Vendor Add Sub Exit " & VendorAddSub & " " & pOutReason & " Name=" & sName, 5, False, True, True)
-            Return True
+            Return VendorAddSub
 
 VASErr:
             ' Err is captured at once because the later calls can reset it.
