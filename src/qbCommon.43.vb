@@ -211,7 +211,7 @@ SkipQBOE:
 
         retObj = Response.Detail  ' output found or not
 
-        If IsNothing(pOutRetObj) = False Then pOutRetObj = qRetObj
+        pOutRetObj = qRetObj
         ' This point is reached after success, and also after a failure the user chose to continue
         ' past; bVendorCommonAddM is still False in the failure case.
         Return bVendorCommonAddM
