@@ -100,8 +100,8 @@ EH:
 
     ''' <summary>
     ''' Copies address arrays into BillAddress and ShipAddress on any request object, late-bound
-    ''' through pObj. Indexes 0 to 3 are the address lines, 10 is the city, 11 the state and 13 the
-    ''' postal code and country, so each array needs at least 14 elements. Passing Nothing for an
+    ''' through pObj. Indexes 0 to 3 are the address lines, 10 is the city, 11 the state, 12 the
+    ''' postal code and 13 the country, so each array needs at least 14 elements. Passing Nothing for an
     ''' array skips that address.
     ''' </summary>
     Public Function DoSalesAddr(ByVal pObj As Object, Optional ByRef pBAddrAR() As String = Nothing, Optional ByRef pSAddrAR() As String = Nothing) As Object
@@ -119,7 +119,7 @@ EH:
                 QBSetVal(.BillAddress.Addr4, pBAddrAR(3), False, False, False, "", False, False, "")
                 QBSetVal(.BillAddress.City, pBAddrAR(10), False, False, False, "", False, False, "") '[20.0]
                 QBSetVal(.BillAddress.State, pBAddrAR(11), False, False, False, "", False, False, "") '[20.0]
-                QBSetVal(.BillAddress.PostalCode, pBAddrAR(13), False, False, False, "", False, False, "") '[20.0]
+                QBSetVal(.BillAddress.PostalCode, pBAddrAR(12), False, False, False, "", False, False, "") '[20.0]
                 QBSetVal(.BillAddress.Country, pBAddrAR(13), False, False, False, "", False, False, "")
             End If
 
@@ -130,7 +130,7 @@ EH:
                 QBSetVal(.ShipAddress.Addr4, pSAddrAR(3), False, False, False, "", False, False, "")
                 QBSetVal(.ShipAddress.City, pSAddrAR(10), False, False, False, "", False, False, "") '[20.0]
                 QBSetVal(.ShipAddress.State, pSAddrAR(11), False, False, False, "", False, False, "") '[20.0]
-                QBSetVal(.ShipAddress.PostalCode, pSAddrAR(13), False, False, False, "", False, False, "") '[20.0]
+                QBSetVal(.ShipAddress.PostalCode, pSAddrAR(12), False, False, False, "", False, False, "") '[20.0]
                 QBSetVal(.ShipAddress.Country, pSAddrAR(13), False, False, False, "", False, False, "")
             End If
 

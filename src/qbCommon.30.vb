@@ -66,7 +66,7 @@ LimitExceed:
 
         ' With the default empty-string argument, no address fields are set. An array must reach
         ' index 19, or the read fails into L2. The counter i only steers Addr1 to Addr5 (elements
-        ' 0 to 4), and the later fields use fixed indexes 10, 11, 13 and 19.
+        ' 0 to 4), and the later fields use fixed indexes 10, 11, 12, 13 and 19.
         If IsArray(pAddrAR) Then
             i = 0
             'message to self pReg0 transferred through excel not as expected.  Usually 3 or maybe 5 addr.  QB shows 6.
@@ -84,7 +84,7 @@ LimitExceed:
             i = i + 1
             QBSetVal(CheckAdd.Address.State, pAddrAR(11), False, False, False, "", False, False, "")
             i = i + 1
-            QBSetVal(CheckAdd.Address.PostalCode, pAddrAR(13), False, False, False, "", False, False, "")
+            QBSetVal(CheckAdd.Address.PostalCode, pAddrAR(12), False, False, False, "", False, False, "")
             i = i + 1
             QBSetVal(CheckAdd.Address.Country, pAddrAR(13), False, False, False, "", False, False, "")
             i = i + 1

@@ -66,8 +66,8 @@ SkipQBOE:
             ' left blank.
             QBSetVal((pVendorAddModObj.VendorAddress.Addr1), pName, False, False, False, "", False, False, "")
         Else
-            ' The array is read by fixed index (0 to 3 for the street lines, 10 city, 11 state, 13
-            ' postal), so it needs at least 14 entries; a shorter array raises an error that goes
+            ' The array is read by fixed index (0 to 3 for the street lines, 10 city, 11 state, 12
+            ' postal, 13 country), so it needs at least 14 entries; a shorter array raises an error that goes
             ' to the general handler, not a resume.
             QBSetVal((pVendorAddModObj.VendorAddress.Addr1), pBAddrAR(0), False, False, False, "", False, False, "")
             QBSetVal((pVendorAddModObj.VendorAddress.Addr2), pBAddrAR(1), False, False, False, "", False, False, "")
@@ -75,7 +75,7 @@ SkipQBOE:
             QBSetVal((pVendorAddModObj.VendorAddress.Addr4), pBAddrAR(3), False, False, False, "", False, False, "")
             QBSetVal((pVendorAddModObj.VendorAddress.City), pBAddrAR(10), False, False, False, "", False, False, "")
             QBSetVal((pVendorAddModObj.VendorAddress.State), pBAddrAR(11), False, False, False, "", False, False, "")
-            QBSetVal((pVendorAddModObj.VendorAddress.PostalCode), pBAddrAR(13), False, False, False, "", False, False, "")
+            QBSetVal((pVendorAddModObj.VendorAddress.PostalCode), pBAddrAR(12), False, False, False, "", False, False, "")
             QBSetVal((pVendorAddModObj.VendorAddress.Country), pBAddrAR(13), False, False, False, "", False, False, "")
         End If
 

@@ -41,7 +41,7 @@ Partial Module qbCommon
         ' index 0.
         o = QBSessionManager.CreateMsgSetRequest(QBCountry, qbMaj, qbMin)
         o.ClearRequests()
-        RequestMsgSetA.Attributes.OnError = ENRqOnError.roeStop
+        o.Attributes.OnError = ENRqOnError.roeStop
         OtherNameAdd = o.AppendOtherNameAddRq()
         OtherNameAdd.Name.SetValue(pName)
         ' pAddObj is late-bound under Option Strict Off. When it is given, only its address fields
@@ -80,7 +80,7 @@ Partial Module qbCommon
             QBSetVal(OtherNameAdd.LastName, pLName, False, False, False, "", False, False, "")
             QBSetVal(OtherNameAdd.Notes, pNotes, False, False, False, "", False, False, "")
             ' The array must have at least 14 elements. Slots 0 to 3 hold the street lines, 10 and
-            ' 11 hold city and state, and 13 is read for both postal code and country. A shorter
+            ' 11 hold city and state, 12 holds the postal code and 13 the country. A shorter
             ' array raises an index error that jumps to L1.
             If pAddrAR IsNot Nothing Then
                 If IsArray(pAddrAR) Then
@@ -99,7 +99,7 @@ Partial Module qbCommon
                     i = i + 1
                     QBSetVal(OtherNameAdd.OtherNameAddress.City, pAddrAR(10), False, False, False, "", False, False, "")
                     QBSetVal(OtherNameAdd.OtherNameAddress.State, pAddrAR(11), False, False, False, "", False, False, "")
-                    QBSetVal(OtherNameAdd.OtherNameAddress.PostalCode, pAddrAR(13), False, False, False, "", False, False, "")
+                    QBSetVal(OtherNameAdd.OtherNameAddress.PostalCode, pAddrAR(12), False, False, False, "", False, False, "")
                     QBSetVal(OtherNameAdd.OtherNameAddress.Country, pAddrAR(13), False, False, False, "", False, False, "")
                 End If
             End If
