@@ -83,7 +83,7 @@ Partial Module qbCommon
 			If Not (pAddrAR Is Nothing) Then
 
 				' The array layout is fixed: elements 0 to 3 are address lines, 10 is city, 11 is
-				' state and 13 supplies postal code and country. An array with fewer than 14
+				' state, 12 is postal code and 13 is country. An array with fewer than 14
 				' elements raises an index error that goes to the handler.
 				If IsArray(pAddrAR) Then
 
@@ -110,7 +110,7 @@ Partial Module qbCommon
 
 					QBSetVal(EmployeeAddRq.EmployeeAddress.State, pAddrAR(11S), False, False, False, "", False, False, "")
 
-					QBSetVal(EmployeeAddRq.EmployeeAddress.PostalCode, pAddrAR(13S), False, False, False, "", False, False, "")
+					QBSetVal(EmployeeAddRq.EmployeeAddress.PostalCode, pAddrAR(12S), False, False, False, "", False, False, "")
 
 					QBSetVal(EmployeeAddRq.EmployeeAddress.Country, pAddrAR(13S), False, False, False, "", False, False, "")
 
