@@ -189,10 +189,10 @@ ErrorHandler:
 
             Else
 
-                ' Whatever the add returns, flow continues to ITEMFND and reports success with
-                ' ThisItemNdx as the index.
+                ' A failed add returns False with index -1; otherwise flow continues to ITEMFND and
+                ' reports success with ThisItemNdx as the index.
                 If AddItemToARandCollection(pName, ORItemRet, ItemRetX, pItemObjOut, -9999, pOutReason) = False Then
-                    i = i
+                    GoTo GetItemFromARExit
                 End If
             End If
 
