@@ -9,7 +9,7 @@ Partial Module qbCommon
     ''' Queries unit-of-measure sets and fills the module's UOM state, with one flat row per related
     ''' unit and one per-set column block starting with the base unit. Returns True once at least
     ''' one set has been read. pOutReason carries the status or error text. A name or ListID
-    ''' argument only sets the active-status filter. With neither given, the collections are cleared
+    ''' argument sets the active-status filter, and a name also filters by name. With neither given, the collections are cleared
     ''' and bounds are reset before querying.
     ''' </summary>
     Public Function UnitOfMeasureQuerySub(Optional ByRef pName As String = "", Optional ByRef pListID As String = "", Optional ByRef pActive As ENActiveStatus = ENActiveStatus.asAll, Optional ByRef pOutReason As String = "") As Boolean
@@ -45,6 +45,7 @@ Partial Module qbCommon
             UnitOfMeasureQuery.ORListQuery.ListFilter.ActiveStatus.SetValue(pActive)
         ElseIf pName <> "" Then
             UnitOfMeasureQuery.ORListQuery.ListFilter.ActiveStatus.SetValue(pActive)
+            QBAddVal(UnitOfMeasureQuery.ORListQuery.FullNameList, pName, False)
         Else
             CollectionClear(UnitOfMeasureSetCollection)
             CollectionClear(UnitOfMeasureCollection)
@@ -52,7 +53,6 @@ Partial Module qbCommon
             ' True before any rows are written. This reset path only runs when both pName and
             ' pListID are blank.
             CheckUOMBounds(True, 20, 10, -4, False, -30, "")
-            QBAddVal(UnitOfMeasureQuery.ORListQuery.FullNameList, pName, False)
         End If
 
         ResponseMsgSetQ = QBSessionManager.DoRequests(RequestMsgSetQ)
@@ -112,14 +112,15 @@ Partial Module qbCommon
                 For j = 0 To UnitOfMeasureSetRetList.Count - 1
                     UnitOfMeasureQuerySub = True
                     UnitOfMeasureSetRet = UnitOfMeasureSetRetList.GetAt(j)
-                    ' A set without related units jumps straight to L1. That skips any later sets
-                    ' and the closing bounds check. UnitOfMeasureQuerySub has already been set
+                    ' A set without related units gets a zero related count and is handled by
+                    ' the no-related-units branch below. UnitOfMeasureQuerySub has already been set
                     ' True at that point.
                     If UnitOfMeasureSetRet.RelatedUnitList Is Nothing Then
                         fnDebug("Unit of Meaure QUery Sub UnitOfMeasureSetRet.RelatedUnitList is nothing ", 5, False, True, True)
-                        GoTo L1
+                        ListIDCtr = 0
+                    Else
+                        ListIDCtr = UnitOfMeasureSetRet.RelatedUnitList.Count
                     End If
-                    ListIDCtr = UnitOfMeasureSetRet.RelatedUnitList.Count
 
                     ' On the first set of a response, the per-set arrays are reallocated and lose
                     ' their contents. The ratio table has one row per set and one column per slot
