@@ -57,12 +57,12 @@ Partial Module qbCommon
 
         OtherChargeQuery.OwnerIDList.Add("0")
 
-        ' A name lookup adds no active-status filter. With neither a name nor a single list ID,
+        ' A name lookup adds no active-status filter. With neither a name nor any list ID,
         ' pActive is applied as the status filter.
         If Len(pItem) > 0 Then
             OtherChargeQuery.ORListQueryWithOwnerIDAndClass.FullNameList.Add(pItem)
         Else
-            If Len(pListID) = 0 Then
+            If Len(pListID) = 0 AndAlso (pListIDAR Is Nothing OrElse pListIDAR.Length = 0) Then
                 Call QBSetVal(OtherChargeQuery.ORListQueryWithOwnerIDAndClass.ListWithClassFilter.ActiveStatus _
                     , pActive, False, False, False, "", False, False, "" _
                     )
@@ -71,7 +71,7 @@ Partial Module qbCommon
 
         ' Every element of a non-empty ID array is added, for example {"A","B"} adds two IDs;
         ' otherwise the single pListID goes to QBAddVal.
-        If Len(pListIDAR) Then
+        If pListIDAR IsNot Nothing AndAlso pListIDAR.Length > 0 Then
             HaveQBOE = True
             For I = 0 To UBound(pListIDAR)
                 OtherChargeQuery.ORListQueryWithOwnerIDAndClass.ListIDList.Add(pListIDAR(I))
@@ -139,8 +139,8 @@ ItemOtherChargeQuerySubExit:
 QBErrHand:
         If MyTesting Then
         End If
-        Call fnDebug(RequestMsgSet.ToXMLString, 5, False, True, True)
-        Call fnDebug(ResponseMsgSet.ToXMLString, 5, False, True, True)
+        Call fnDebug(RequestMsgSetD.ToXMLString, 5, False, True, True)
+        Call fnDebug(ResponseMsgSetD.ToXMLString, 5, False, True, True)
         ' The message box appears only when a name was given and pReportErr is set. Otherwise the
         ' failure is only logged and returned through pOutReason.
         If Len(pItem) > 0 Then
