@@ -239,7 +239,7 @@ ProcErr: If MyTesting Then Stop : Resume
             QBSetValT(TransferAdd.Memo, pgmFMemo, False, False)
 
             ' s is reused, now for the TRNS amount text.
-            GetIfThere(s, tNdxAR, pgmfAMOUNT, Flds, False, 0, B4, True, True, True, True)
+            GetIfThere(s, tNdxAR, pgmfAMOUNT, TrnsFlds, False, 0, B4, True, True, True, True)
 
             ' Only the size is kept, because direction comes from the account order. For example,
             ' "-250.00" becomes "250".
@@ -277,6 +277,7 @@ ProcExit:
         Dim AcctTo As String = ""
         Dim pTrnsAmt As Decimal
         Dim pSPLAmt As Decimal
+        Dim SPLAmnt As String = ""
 
         Try
             ' AndAlso builds the header only when Doing isn't "L". A failed header build ends the
@@ -295,8 +296,10 @@ ProcExit:
                 GoTo ProcExit
             End If
 
-            If Not Decimal.TryParse(TrnsAmnt, pSPLAmt) Then
-                pOutReason = "Invalid SPL amount " & TrnsAmnt & " Record#=" & InCntWorkingOn
+            GetFldSNdxIfThere(SPLAmnt, pgmfAMOUNT, False, False, True)
+            SPLAmnt = FixAmt(SPLAmnt, B1, True, True, "")
+            If Not Decimal.TryParse(SPLAmnt, pSPLAmt) Then
+                pOutReason = "Invalid SPL amount " & SPLAmnt & " Record#=" & InCntWorkingOn
                 DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
                 GoTo ProcExit
             End If
