@@ -302,7 +302,7 @@ NoGood:
                 ' A month of "--" passes through and returns "--" plus the year; other non-numeric
                 ' input returns "".
                 If pFrm <> "--" Then
-                    Msg = "Invalid CC Date (" & mCCDateText & "& in rec#" & CommonM.InCnt
+                    Msg = "Invalid CC Date (" & pFrom & "& in rec#" & CommonM.InCnt
                     CommonM.fnDebug(Msg, 5, False, True, True)
                     Exit Function
                 End If
@@ -310,7 +310,7 @@ NoGood:
                 ' Year is placed before month so the number orders by time, e.g. year 29, month 07
                 ' gives 2907.
                 Dim f1 As Integer = Val(Right(pFromYr, 2) & pFromMo)
-                Dim t1 As Integer = Val(mToYr & mToMo)
+                Dim t1 As Integer = Val(Format(Now, "yyMM"))
                 pToMo = pFromMo
                 pToYr = pFromYr
                 If f1 < t1 Then
