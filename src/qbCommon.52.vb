@@ -92,7 +92,8 @@ Partial Module qbCommon
         ' With no colon, the account is top level: NewAccName stays as pName and no parent
         ' reference is sent.
         If LastColon = 0 Then
-
+            TypeStr = pTypeStr
+            If TypeStr <> "" Then Typ13 = TypeOfAccount.qbUNDEF
         Else
 
             ' For "Expenses:Travel:Air", NewAccName becomes "Air" and ParentName becomes
@@ -272,10 +273,10 @@ DoneWithAddSub:
         bp -= 1
         fnDebug("Account Add Sub Exit " & AccountAddSub & " " & pOutReason & " level=" & bp & " name=" & pName & " type=" & Typ13 & " ParType=" & ParTyp & "/" & TypeStr & " ParentName=" & wrkParName, 5)
 
-        ' On success, the ListID from the shared Response's Detail is logged; if Response or its
-        ' Detail is Nothing, only a debug line is written.
+        ' On success, the ListID from the shared Response's Detail is logged; if this call sent no
+        ' request, or Response or its Detail is Nothing, only a debug line is written.
         If AccountAddSub Then
-            If Response Is Nothing Then
+            If Response Is Nothing OrElse ResponseMsgSet Is Nothing Then
                 fnDebug("Account Add Sub exiting - Response is nothing  ", 5)
             Else
 
@@ -346,9 +347,9 @@ TrapErr:
         If retB = 2 Then
             FormMain.lblMsg.Text = "Cancelled (AAS006117)"
         End If
-        ' The depth counter is reset before resuming at the common exit, so this record is skipped
+        ' The depth counter is kept at one or more before resuming at the common exit, so this record is skipped
         ' and the function returns False unless it was already set True.
-        bp = 0
+        If bp < 1 Then bp = 1
         Resume DoneWithAddSub ' it is a serious error, ignore this one record'
 
     End Function
