@@ -62,7 +62,7 @@ Module qbCommon
     ''' </summary>
     Private bq As Integer
     ''' <summary>
-    ''' The same depth counter for ClassAddSubIIF; a blank parent sets it to -3 before leaving.
+    ''' The same depth counter for ClassAddSubIIF; a blank parent sets it to 1 before leaving, so the decrement leaves it at 0.
     ''' </summary>
     Private br As Integer
 
@@ -128,7 +128,7 @@ Module qbCommon
                 ' splits to ["","East"] and rejoins to an empty parent.
                 Msg = "Class add sub - Parent is blank err:"
                 DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt - 1 & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                Return False
+                GoTo Exit_
             End If
             PA = sPar
             ' Does Parent exist - check class list
@@ -253,8 +253,8 @@ Err_:
     ''' <summary>
     ''' Works from the current import record rather than a name argument. It first reads the name
     ''' field, and when GetClassNdx already knows the class it sends a modify through ClassModSub
-    ''' using that class's ListID and EditSequence. It then builds a ClassAdd from the same name,
-    ''' splitting off parents and adding missing ones through ClassAddSub. Activity comes from the
+    ''' using that class's ListID and EditSequence, and returns its result. Otherwise it builds a
+    ''' ClassAdd from the same name, splitting off parents and adding missing ones through ClassAddSub. Activity comes from the
     ''' record's hidden field when there is one.
     ''' </summary>
     Public Function ClassAddSubIIF(Optional pParent As String = "", _
@@ -289,6 +289,7 @@ Err_:
             ' which is why both values come from the stored class.
             ClassAddSubIIF = ClassModSub(LiN, EdS, s1, _
                                          "", "", pOutReason)
+            Exit Function
         End If
         '--------------------------------------------------------------------------------------------------'
 
@@ -318,8 +319,8 @@ Err_:
             If LiN = "" Then
                 Msg = "Item Inventory add sub - Parent is blank err:"
                 DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt - 1 & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                ' After the decrement at Exit_ the counter reads -4 in the debug line.
-                br = -3   ' stop it
+                ' After the decrement at Exit_ the counter reads 0 in the debug line.
+                br = 1   ' stop it
                 GoTo Exit_
             End If
             PA = LiN
@@ -377,7 +378,7 @@ Err_:
         End If
 
 Exit_:
-        ' Only the paths that reach Exit_ lower the counter; the error handler returns directly.
+        ' Only the paths that reach Exit_ lower the counter; the error handler resets it to 0 and returns directly.
         br = br - 1
 
         fnDebug("Class Add Sub IIF exit " & ClassAddSubIIF & " " & pOutReason & " level=" & br, 5, False, True, True)
@@ -395,6 +396,7 @@ Err_:
 
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
         If retB = 2 Then aIIFImporterM.FormMain.lblMsg.Text = "Operation Canceled (CAS1231)"
+        br = 0
         Return False
 
     End Function
