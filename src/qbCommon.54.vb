@@ -202,7 +202,7 @@ Partial Module qbCommon
 
                 If Not VendorCreditRet.ORItemLineRetList Is Nothing Then
                     For i = 0 To VendorCreditRet.ORItemLineRetList.Count - 1
-                        VendorCreditRet = VendorCreditRet.ORItemLineRetList.GetAt(i)
+                        ORItemLineRet = VendorCreditRet.ORItemLineRetList.GetAt(i)
                         QBGetVal(ORItemLineRet.VendorCreditLineRet.ItemRef.FullName, pID, False, False, False, False)
                         QBGetVal(ORItemLineRet.VendorCreditLineRet.Desc, pID, False, False, False, False)
                         If pDoCollection Then
@@ -293,10 +293,10 @@ ProgramError:
             QBGetValFN(ReceivePaymentToDepositRet.CustomerRef, CustomerName, False, False)
             QBGetVal(ReceivePaymentToDepositRet.RefNumber, RefIDNum, False, False, False, False)
 
-            ' The date tested below starts as the customer name read above. In QBOE mode, or with
+            ' The date tested below starts as the payment's own transaction date. In QBOE mode, or with
             ' chkTransDate checked, it is replaced by the date picker text. On the desktop with
             ' the box unchecked it is kept as is.
-            TxnDate = CustomerName
+            QBGetVal(ReceivePaymentToDepositRet.TxnDate, TxnDate, False, False, False, False)
 
             BalDue = ""
             If TxnDate <> "" Then
@@ -335,6 +335,8 @@ OK2UseIt:
             pCol.Add(ReceivePaymentToDepositRet)
 
         Next i
+
+        ReceivePaymentToDepositQuerySub = True
 
 
         Exit Function
