@@ -50,7 +50,7 @@ Partial Module qbCommon
         iListDel.ListID.SetValue(pListID)
 
         ' With a delete type from the caller, that type is used directly; ListType is read from
-        ' the shared ORItemRet only when pType has zero length.
+        ' the shared ORItemRet when pType is missing or has zero length.
         If Not pType Is Nothing Then
             iListDelType = pType
             If Len(pType) = 0 Then
@@ -61,6 +61,7 @@ Partial Module qbCommon
         ' Without a usable pType, the delete type comes from the item record type, e.g.
         ' orirItemInventoryRet gives ldtItemInventory.
         If pType Is Nothing OrElse Len(pType) = 0 Then
+            ListType = ORItemRet.ortype
             Select Case ListType
 
                 Case QBFC13.ENORItemRet.orirItemDiscountRet
@@ -78,7 +79,7 @@ Partial Module qbCommon
                 Case QBFC13.ENORItemRet.orirItemPaymentRet
                     iListDelType = QBFC13.ENListDelType.ldtItemPayment
                 Case QBFC13.ENORItemRet.orirItemSalesTaxRet
-                    iListDelType = QBFC13.ENListDelType.ldtItemService
+                    iListDelType = QBFC13.ENListDelType.ldtItemSalesTax
                 Case QBFC13.ENORItemRet.orirItemServiceRet
                     iListDelType = QBFC13.ENListDelType.ldtItemService
                 Case QBFC13.ENORItemRet.orirItemSubtotalRet
@@ -134,11 +135,11 @@ Partial Module qbCommon
                             WriteErr("INFO" & vbTab & vbTab & Msg, False, False)
                             ' do InactiveSub
                             objTemp = RequestMsgSet.RequestList.GetAt(0)
-                            ' The delete type is read back from the queued request, but pType on
-                            ' the next line decides which modify routine runs.
+                            ' The delete type is read back from the queued request; a non-empty
+                            ' pType on the next line takes its place.
                             iListDelType2 = objTemp.Detail.ListDelType.GetValue()
                             objTemp = Nothing
-                            iListDelType2 = pType
+                            If Not pType Is Nothing AndAlso Len(pType) > 0 Then iListDelType2 = pType
 
                             Select Case iListDelType2
                                 Case QBFC13.ENListDelType.ldtCustomer
@@ -147,6 +148,8 @@ Partial Module qbCommon
                                     ' routines. Active is passed as False, with the caller's edit
                                     ' sequence.
                                     If CustomerModSub(pListID, pEditSequence, "", False, strName) = False Then
+                                    Else
+                                        ListDelSub = True
                                     End If
                                 Case QBFC13.ENListDelType.ldtVendor
                                     If VendorModSub(pListID, pEditSequence, "", False, "") = False Then
@@ -160,21 +163,23 @@ Partial Module qbCommon
                                     DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, True)
                                 Case Else
 
-                                    ' Other list types get an item modify object built from pType,
-                                    ' and the common item modify fills it.
-                                    SetItemObjByDelType(objTemp, pType)
+                                    ' Other list types get an item modify object built from the
+                                    ' delete type, and the common item modify fills it. The failed
+                                    ' delete is cleared first, so only the modify is sent.
+                                    RequestMsgSet.ClearRequests()
+                                    SetItemObjByDelType(objTemp, iListDelType2)
 
                             End Select
 
-                            ' A null object means no modify object came from the step above, and
-                            ' this is reported as a critical unknown type.
+                            ' For an item type, a null object means no modify object came from the
+                            ' step above, and this is reported as a critical unknown type.
                             If Not objTemp Is Nothing Then
                                 If ItemCommonModSub(pListID, pEditSequence, objTemp, "", False) = False Then
                                 Else
-                                    ListDelSub = True
+                                    ListDelSub = qbDoRequest("List Del Sub", False, Nothing, Nothing, False, True, Nothing, False, False, False, "", "", "", True, "", "")
 
                                 End If
-                            Else
+                            ElseIf iListDelType2 <> QBFC13.ENListDelType.ldtCustomer AndAlso iListDelType2 <> QBFC13.ENListDelType.ldtVendor AndAlso iListDelType2 <> QBFC13.ENListDelType.ldtAccount Then
                                 Msg = "List Del Sub - Unknown type"
                                 If MyTesting Then Stop
                                 DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, vbNo, False, False, True, 1, True)
@@ -310,15 +315,14 @@ Partial Module qbCommon
             ' set to name
             Tokens = Split(pName, ":")
             ' The last colon-separated token becomes the item name. For example, "Parts:Bolts:Hex"
-            ' gives i = 2 and the name "Hex". Blanking that token and rejoining gives
-            ' "Parts:Bolts:" as the parent full name, because Trim removes spaces but not the
-            ' separator.
+            ' gives i = 2 and the name "Hex". Dropping that token and rejoining gives
+            ' "Parts:Bolts" as the parent full name.
             i = UBound(Tokens)
             ' A name with no colon gives i = 0. No parent is set, and the whole string is used as
             ' the name.
             If i > 0 Then
                 pName = Tokens(i)
-                Tokens(i) = ""
+                ReDim Preserve Tokens(i - 1)
                 Temp = Trim(Join(Tokens, ":"))
                 QBSetVal(pObj.ParentRef.FullName, Temp, False, False, False, "", False, False, "")
             End If
