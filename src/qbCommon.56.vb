@@ -52,8 +52,8 @@ Partial Module qbCommon
                 EmployeeQuery.ORListQuery.ListIDList.Add(pListID)
             ElseIf Len(pName) > 0 Then
                 If Len(pMatchCriterion) > 0 Then
-                    CObj(EmployeeQuery.ORListQuery.FullNameList).ORNameFilter.NameFilter.MatchCriterion.SetValue(pMatchCriterion)
-                    CObj(EmployeeQuery.ORListQuery.FullNameList).ORNameFilter.NameFilter.Name.SetValue(pName)
+                    CObj(EmployeeQuery.ORListQuery.ListFilter).ORNameFilter.NameFilter.MatchCriterion.SetValue(pMatchCriterion)
+                    CObj(EmployeeQuery.ORListQuery.ListFilter).ORNameFilter.NameFilter.Name.SetValue(pName)
                 Else
                     EmployeeQuery.ORListQuery.FullNameList.Add(pName)
                 End If
@@ -87,9 +87,8 @@ Partial Module qbCommon
                     EditSequence = EmployeeRet.EditSequence.GetValue
                     PList = EmployeeRet.Name.GetValue
                     MyName = PList
-                    ' If a caller passes no collection while employees match, this Add raises an
-                    ' error that is handled at ERH.
-                    pCol.Add(EmployeeRet)
+                    ' A caller that passes no collection gets only the arrays.
+                    If pCol IsNot Nothing Then pCol.Add(EmployeeRet)
 
                     pOutNameAR(ndxRec) = PList
                     pOutListIDAR(ndxRec) = ListID
@@ -129,6 +128,7 @@ ERH:
     ''' </summary>
     Function EmployeeModSubIIF(ByVal pListID As String, ByVal pEditSequence As String, ByVal pName As String, Optional ByRef pOutReason As String = "") As Boolean
 
+        On Error GoTo ERH
         retB = 0 'mod2.0
         pOutReason = ""
         WhereAT = "quick books start Employee Mod qbFC rtn entered for "
@@ -204,7 +204,8 @@ ERH:
         Dim Tmp As String
         Dim EmployeeName As String = ""
         Dim Name As String
-        Dim col As Collection = Nothing
+        Dim col As Collection = New Collection
+        On Error GoTo ERH
 
         WhereAT = "quick books start Employee Mod qbFC rtn entered for "
         fnDebug("Employee Add Entered ", 5, False, True, True) 'mod2.0
