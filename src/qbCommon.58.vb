@@ -34,15 +34,14 @@ Partial Module qbCommon
     ' Only one request is appended, which is why the response is later read with GetAt(0).
     BillPaymentCheckQuery = RequestMsgSetQ.AppendBillPaymentCheckQueryRq()
 
-    QBAddVal(BillPaymentCheckQuery.ORTxnQuery.TxnFilter.EntityFilter.OREntityFilter.FullNameList, pName, False)
     'and now by Owner TransactionNumber
     BillPaymentCheckQuery.OwnerIDList.Add(0)
     QBAddVal(BillPaymentCheckQuery.ORTxnQuery.TxnFilter.AccountFilter.ORAccountFilter.FullNameList, pAccnt, False)
 
-    ' When pTxnID is given, that value goes into the entity ListID list and the whole date and
+    ' When pTxnID is given, that value goes into the TxnID list and the whole date and
     ' reference-number block below is skipped.
     If Len(pTxnID) > 0 Then
-      QBAddVal(BillPaymentCheckQuery.ORTxnQuery.TxnFilter.EntityFilter.OREntityFilter.ListIDList, pTxnID, False)
+      QBAddVal(BillPaymentCheckQuery.ORTxnQuery.TxnIDList, pTxnID, False)
     Else
       ' With no reference number, date ranges are applied as well as the reference list or range;
       ' the Else branch at the end applies only the reference filter and ignores the dates.
