@@ -31,6 +31,22 @@ Public Class ImportTests
         Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("Err="))
     End Sub
 
+    ''' <summary>On a system whose short date is day-first, a day-first date lands as that day.</summary>
+    <Fact>
+    Public Sub DayFirstDateOnADayFirstSystemLandsAsThatDay()
+        ProgramStart.Started()
+        Dim WasFormat As String = OSCommon.RegistryDateFormat
+        OSCommon.RegistryDateFormat = "dd/MM/yyyy"
+        Try
+            ProgramStart.Import("dayfirst.iif", "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &
+                "TRNS|INVOICE|20/02/2024|Accounts Receivable|Pier Bakery|18.00|5021" & vbCrLf & "SPL|INVOICE|20/02/2024|Sales||-18.00|5021" & vbCrLf & "ENDTRNS" & vbCrLf)
+        Finally
+            OSCommon.RegistryDateFormat = WasFormat
+        End Try
+        Dim Inv As XElement = ProgramStart.Company().Elements("InvoiceRet").Single(Function(i) i.Element("RefNumber").Value = "5021")
+        Assert.Equal("2024-02-20", CStr(Inv.Element("TxnDate")))
+    End Sub
+
     ''' <summary>An account already in QuickBooks is changed, not refused, when a file adds it again.</summary>
     <Fact>
     Public Sub AccountImportedAgainIsChanged()
