@@ -60,6 +60,38 @@ Public Class PaymentsTests
         Assert.DoesNotContain(ProgramStart.Asked, Function(q) q.Contains("Do This Payment"))
     End Sub
 
+    ''' <summary>
+    ''' Invoice auto-apply, "Oldest first - Exact amount first": of the customer's unapplied payments
+    ''' of 30 and 50, a new invoice of 50 is paid by the payment of 50 alone.
+    ''' </summary>
+    <Fact>
+    Public Sub InvoiceAutoApplyExactAmountFirstPaysWithTheExactPayment()
+        Dim S As String = Now.ToString("HHmmssfff")
+        Dim FM As frmMain = ProgramStart.Started()
+        Import(FM, "ExP" & S, Lists(S) &
+            Trns("PAYMENT", "01/10/2024", "Undeposited Funds", "Pay Cust " & S, "30.00", "P" & S, "") &
+            Spl("PAYMENT", "01/10/2024", "Accounts Receivable", "Pay Cust " & S, "-30.00", "P" & S, "", "") & "ENDTRNS" & vbCrLf &
+            Trns("PAYMENT", "01/12/2024", "Undeposited Funds", "Pay Cust " & S, "50.00", "Q" & S, "") &
+            Spl("PAYMENT", "01/12/2024", "Accounts Receivable", "Pay Cust " & S, "-50.00", "Q" & S, "", "") & "ENDTRNS" & vbCrLf)
+        Dim OldAuto As String = FM.cboInvoiceAutoApply.Text
+        FM.chkInvoiceAutoApply.Checked = True
+        FM.cboInvoiceAutoApply.Text = "Oldest first - Exact amount first"
+        Try
+            Import(FM, "ExI" & S, Hdr() &
+                Trns("INVOICE", "01/15/2024", "Accounts Receivable", "Pay Cust " & S, "50.00", "E" & S, "") &
+                Spl("INVOICE", "01/15/2024", "Pay Sales " & S, "Pay Cust " & S, "-50.00", "E" & S, "", "Pay Item " & S & vbTab & "50" & vbTab & "-1") & "ENDTRNS" & vbCrLf)
+        Finally
+            FM.chkInvoiceAutoApply.Checked = False
+            FM.cboInvoiceAutoApply.Text = OldAuto
+        End Try
+        Dim Co As XElement = ProgramStart.Company()
+        Dim Inv As XElement = Rec(Co, "InvoiceRet", "E" & S)
+        Assert.NotNull(Inv)
+        Assert.True(Applies(Rec(Co, "ReceivePaymentRet", "Q" & S), CStr(Inv.Element("TxnID"))), CStr(Rec(Co, "ReceivePaymentRet", "Q" & S)))
+        Assert.False(Applies(Rec(Co, "ReceivePaymentRet", "P" & S), CStr(Inv.Element("TxnID"))))
+        Assert.Equal(0.0, Val(CStr(Inv.Element("BalanceRemaining"))))
+    End Sub
+
     ''' <summary>A CREDIT MEMO whose split memo names an invoice is added and set as a credit on it.</summary>
     <Fact>
     Public Sub CreditMemoIsAppliedToItsInvoice()
