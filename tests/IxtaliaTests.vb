@@ -39,6 +39,27 @@ Public Class IxtaliaTests
     End Sub
 
     ''' <summary>
+    ''' Job 17: a Companies.txt line with key, ID and name but no fiscal month end is loaded with
+    ''' the lines after it.
+    ''' </summary>
+    <Fact>
+    Public Sub CompanyLoadFile_LoadsALineWithoutAMonthEnd()
+        ProgramStart.Started()
+        Dim Companies As String = (OSCommon.ProdPath & "Companies.txt").Replace("\", "/")
+        Dim OldCompanies As String = If(File.Exists(Companies), File.ReadAllText(Companies), Nothing)
+        File.WriteAllText(Companies, "IxCoA,IXA1,Ix Company A" & vbCrLf & Co & ",IX01,Ix Test Company,6" & vbCrLf)
+        Try
+            Dim Reason As String = ""
+            Assert.True(aIXTALIA2Ascend.CompanyLoadFile(Reason), Reason)
+            Assert.Equal(2, aIXTALIA2Ascend.CompanyNdx)
+            Assert.Equal({"IxCoA", Co}, aIXTALIA2Ascend.CompanyFndAR.Take(2))
+            Assert.Equal({"IXA1", "IX01"}, aIXTALIA2Ascend.CompanyIDAR.Take(2))
+        Finally
+            If OldCompanies Is Nothing Then File.Delete(Companies) Else File.WriteAllText(Companies, OldCompanies)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Job 19, AP: a one-row file converted first after start-up, when no row has been split yet,
     ''' writes its voucher's header and line.
     ''' </summary>
