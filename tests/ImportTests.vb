@@ -57,6 +57,17 @@ Public Class ImportTests
         Assert.Equal("Second", CStr(Acct.Element("Desc")))
     End Sub
 
+    ''' <summary>A sub-account three levels deep lands under its whole parent path, the missing
+    ''' parents added first.</summary>
+    <Fact>
+    Public Sub ThreeLevelSubAccountLandsUnderItsParentPath()
+        ProgramStart.Import("acct3.iif", "!ACCNT|NAME|ACCNTTYPE|ACCNUM" & vbCrLf & "ACCNT|Utilities:Gas:Harbor Gas Co|EXP|6150" & vbCrLf)
+        Dim Acct As XElement = ProgramStart.Company().Elements("AccountRet").Single(Function(a) CStr(a.Element("Name")) = "Harbor Gas Co")
+        Assert.Equal("Utilities:Gas", CStr(Acct.Element("ParentRef").Element("FullName")))
+        Assert.Equal("6150", CStr(Acct.Element("AccountNumber")))
+        Assert.Null(ProgramStart.Company().Elements("AccountRet").Single(Function(a) CStr(a.Element("FullName")) = "Utilities:Gas").Element("AccountNumber"))
+    End Sub
+
     ''' <summary>Job 7: File > Delete transactions, given the file that added them, deletes them.</summary>
     <Fact>
     Public Sub TransactionsOfAnIifFileAreDeleted()
