@@ -68,6 +68,17 @@ Public Class ImportTests
         Assert.Null(ProgramStart.Company().Elements("AccountRet").Single(Function(a) CStr(a.Element("FullName")) = "Utilities:Gas").Element("AccountNumber"))
     End Sub
 
+    ''' <summary>An account gets the number of its record when it is added and when it is changed.</summary>
+    <Fact>
+    Public Sub AccountNumberIsSentOnAddAndChange()
+        Dim Text As String = "!ACCNT|NAME|ACCNTTYPE|ACCNUM" & vbCrLf & "ACCNT|Dock Checking|BANK|"
+        Dim Number = Function() CStr(ProgramStart.Company().Elements("AccountRet").Single(Function(a) CStr(a.Element("Name")) = "Dock Checking").Element("AccountNumber"))
+        ProgramStart.Import("accnum1.iif", Text & "1010" & vbCrLf)
+        Assert.Equal("1010", Number())
+        ProgramStart.Import("accnum2.iif", Text & "1020" & vbCrLf)
+        Assert.Equal("1020", Number())
+    End Sub
+
     ''' <summary>Job 7: File > Delete transactions, given the file that added them, deletes them.</summary>
     <Fact>
     Public Sub TransactionsOfAnIifFileAreDeleted()
