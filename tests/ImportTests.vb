@@ -140,6 +140,24 @@ Public Class ImportTests
         Assert.Equal(0, CommonM.TheCountsAR(0))
     End Sub
 
+    ''' <summary>A customer that can't be added from one invoice doesn't stop the customers of the
+    ''' invoices after it from being added.</summary>
+    <Fact>
+    Public Sub CustomerAddedAfterAFailedOneFromAnInvoice()
+        Dim Inv = Function(n As String, r As String) "TRNS|INVOICE|7/6/2024|Accounts Receivable|" & n & "|10.00|" & r & vbCrLf & "SPL|INVOICE|7/6/2024|Sales||-10.00|" & r & vbCrLf & "ENDTRNS" & vbCrLf
+        ProgramStart.Answers("already in use") = "No"
+        ProgramStart.Answers("did not work") = "No"
+        Try
+            ProgramStart.Import("inv5.iif", "!VEND|NAME" & vbCrLf & "VEND|Gull Supply" & vbCrLf &
+                "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &
+                Inv("Gull Supply", "5004") & Inv("Reef Grocer", "5005"))
+        Finally
+            ProgramStart.Answers.Remove("already in use")
+            ProgramStart.Answers.Remove("did not work")
+        End Try
+        Assert.Contains(ProgramStart.Company().Elements("InvoiceRet"), Function(i) CStr(i.Element("RefNumber")) = "5005")
+    End Sub
+
     ''' <summary>Customers get the bill address of their own CUST record, also after a transaction,
     ''' and a customer added from a TRNS line gets that line's.</summary>
     <Fact>
