@@ -79,6 +79,21 @@ Public Class ImportTests
         Assert.Equal("1020", Number())
     End Sub
 
+    ''' <summary>A discount item imported with "add parents" unticked gets its rate.</summary>
+    <Fact>
+    Public Sub DiscountItemGetsItsRateWithoutAddingParents()
+        Dim FM As frmMain = ProgramStart.Started()
+        FM.chkAddParents.Checked = False
+        Try
+            ProgramStart.Import("disc.iif", "!ACCNT|NAME|ACCNTTYPE" & vbCrLf & "ACCNT|Discounts Given|INC" & vbCrLf &
+                "!INVITEM|NAME|INVITEMTYPE|DESC|ACCNT|PRICE" & vbCrLf & "INVITEM|Loyalty Off|DISC|Loyalty|Discounts Given|-5.00" & vbCrLf)
+        Finally
+            FM.chkAddParents.Checked = True
+        End Try
+        Dim Disc As XElement = ProgramStart.Company().Elements("ItemDiscountRet").Single(Function(i) CStr(i.Element("Name")) = "Loyalty Off")
+        Assert.Equal(5.0, Val(CStr(Disc.Descendants("DiscountRate").SingleOrDefault())))
+    End Sub
+
     ''' <summary>Job 7: File > Delete transactions, given the file that added them, deletes them.</summary>
     <Fact>
     Public Sub TransactionsOfAnIifFileAreDeleted()
