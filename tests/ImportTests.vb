@@ -185,4 +185,13 @@ Public Class ImportTests
         Assert.Equal("9 Sand Rd", Addr1("Dune Books"))
         Assert.Equal("4 Tide Ln", Addr1("Kelp Market"))
     End Sub
+
+    ''' <summary>A ship address with no city line keeps its street and its last two lines.</summary>
+    <Fact>
+    Public Sub ShipAddressWithoutACityLineKeepsAllItsLines()
+        ProgramStart.Import("ship.iif", "!CUST|NAME|SADDR1|SADDR2|SADDR3|SADDR4|SADDR5" & vbCrLf & "CUST|Dock Cafe|Dock Cafe|1 Pier St|Unit 4|London|SW1A 1AA" & vbCrLf)
+        Dim Ship As XElement = ProgramStart.Company().Elements("CustomerRet").Single(Function(c) CStr(c.Element("Name")) = "Dock Cafe").Element("ShipAddress")
+        Assert.Equal("1 Pier St", CStr(Ship.Element("Addr2")))
+        Assert.Contains(Ship.Elements(), Function(a) CStr(a).Contains("London SW1A 1AA"))
+    End Sub
 End Class
