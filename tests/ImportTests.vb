@@ -47,6 +47,25 @@ Public Class ImportTests
         Assert.Equal("2024-02-20", CStr(Inv.Element("TxnDate")))
     End Sub
 
+    ''' <summary>An item that an invoice line adds, its price left blank, takes amount over quantity as its price.</summary>
+    <Fact>
+    Public Sub ItemAddedFromAnInvoiceLineTakesItsPriceFromAmountAndQuantity()
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim WasAdd As Boolean = FM.chkAddItem.Checked
+        FM.chkAddItem.Checked = True
+        Try
+            ProgramStart.Import("inv4.iif", "!ACCNT|NAME|ACCNTTYPE" & vbCrLf & "ACCNT|Tile Sales|INC" & vbCrLf & "!CUST|NAME" & vbCrLf & "CUST|Tile Shop" & vbCrLf &
+                "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf &
+                "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM|INVITEM|QNTY|PRICE" & vbCrLf & "!ENDTRNS" & vbCrLf &
+                "TRNS|INVOICE|7/6/2024|Accounts Receivable|Tile Shop|100.00|5022" & vbCrLf &
+                "SPL|INVOICE|7/6/2024|Tile Sales||-100.00|5022|Grout Mix|-4|" & vbCrLf & "ENDTRNS" & vbCrLf)
+        Finally
+            FM.chkAddItem.Checked = WasAdd
+        End Try
+        Dim Item As XElement = ProgramStart.Company().Elements().Single(Function(i) i.Name.LocalName.StartsWith("Item") AndAlso CStr(i.Element("Name")) = "Grout Mix")
+        Assert.Equal(25.0, Val(Item.Descendants("Price").First().Value))
+    End Sub
+
     ''' <summary>An account already in QuickBooks is changed, not refused, when a file adds it again.</summary>
     <Fact>
     Public Sub AccountImportedAgainIsChanged()
