@@ -141,6 +141,20 @@ Public Class ImportTests
         Assert.Equal("Dana Painter", CStr(T.Element("EntityRef").Element("FullName")))
     End Sub
 
+    ''' <summary>A !TIMEACT record of minus whole hours lands as a negative duration.</summary>
+    <Fact>
+    Public Sub TimeRecordOfMinusWholeHoursLandsNegative()
+        Dim FM As frmMain = ProgramStart.Started()
+        FM.chkDoAllLists.Checked = True
+        FM.chkDoAllTrans.Checked = True
+        ProgramStart.Import("time2.iif", "!ACCNT|NAME|ACCNTTYPE" & vbCrLf & "ACCNT|Fence Income|INC" & vbCrLf &
+            "!VEND|NAME" & vbCrLf & "VEND|Eli Fencer" & vbCrLf & "!CUST|NAME" & vbCrLf & "CUST|Hill Farm" & vbCrLf &
+            "!INVITEM|NAME|INVITEMTYPE|ACCNT" & vbCrLf & "INVITEM|Fencing|SERV|Fence Income" & vbCrLf &
+            "!TIMEACT|DATE|JOB|EMP|ITEM|DURATION|NOTE" & vbCrLf & "TIMEACT|7/3/2024|Hill Farm|Eli Fencer|Fencing|-2|Correction" & vbCrLf)
+        Dim T As XElement = ProgramStart.Company().Elements("TimeTrackingRet").Single(Function(x) CStr(x.Element("Notes")) = "Correction")
+        Assert.Equal("-PT2H0M0S", CStr(T.Element("Duration")))
+    End Sub
+
     ''' <summary>A CHECK from an account QuickBooks doesn't have is reported; with IIF simulation and
     ''' an add-if-error choice the program adds the account and the check is stored.</summary>
     <Fact>
