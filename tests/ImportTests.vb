@@ -66,6 +66,23 @@ Public Class ImportTests
         Assert.Equal(25.0, Val(Item.Descendants("Price").First().Value))
     End Sub
 
+    ''' <summary>With "remove extra white spaces" on, an invoice's customer name loses its repeated spaces.</summary>
+    <Fact>
+    Public Sub InvoiceNameLosesRepeatedSpacesWhenAsked()
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim Was As Boolean = FM.chkRemoveExtraWhiteSpaces.Checked
+        FM.chkRemoveExtraWhiteSpaces.Checked = True
+        Try
+            ProgramStart.Import("inv5.iif", "!ACCNT|NAME|ACCNTTYPE" & vbCrLf & "ACCNT|Reef Sales|INC" & vbCrLf & "!CUST|NAME" & vbCrLf & "CUST|Reef Diner" & vbCrLf &
+                "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &
+                "TRNS|INVOICE|7/7/2024|Accounts Receivable|Reef  Diner|30.00|5023" & vbCrLf & "SPL|INVOICE|7/7/2024|Reef Sales||-30.00|5023" & vbCrLf & "ENDTRNS" & vbCrLf)
+        Finally
+            FM.chkRemoveExtraWhiteSpaces.Checked = Was
+        End Try
+        Dim Inv As XElement = ProgramStart.Company().Elements("InvoiceRet").Single(Function(i) CStr(i.Element("RefNumber")) = "5023")
+        Assert.Equal("Reef Diner", CStr(Inv.Element("CustomerRef").Element("FullName")))
+    End Sub
+
     ''' <summary>An account already in QuickBooks is changed, not refused, when a file adds it again.</summary>
     <Fact>
     Public Sub AccountImportedAgainIsChanged()
