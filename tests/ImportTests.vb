@@ -130,6 +130,30 @@ Public Class ImportTests
         Assert.Equal(5.0, Val(CStr(Disc.Descendants("DiscountRate").SingleOrDefault())))
     End Sub
 
+    ''' <summary>A class that the program added for a transaction is changed, not added a second
+    ''' time, when a file then lists it.</summary>
+    <Fact>
+    Public Sub ClassAddedForATransactionIsNotAddedAgainFromAClassRecord()
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim WasSim As Boolean = FM.chkQBIIFSimulation.Checked, WasAccnts As Boolean = FM.chkDynaAddAccnts.Checked
+        FM.chkDoAllLists.Checked = True
+        FM.chkDoAllTrans.Checked = True
+        Try
+            FM.chkQBIIFSimulation.CheckState = Windows.Forms.CheckState.Checked
+            FM.optAddIfErrOther.Checked = True
+            ProgramStart.Import("cls1.iif", "!CUST|NAME" & vbCrLf & "CUST|Wharf Grill" & vbCrLf &
+                "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|CLASS|AMOUNT|DOCNUM" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|CLASS|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &
+                "TRNS|INVOICE|7/7/2024|Accounts Receivable|Wharf Grill|Dockside|10.00|5010" & vbCrLf & "SPL|INVOICE|7/7/2024|Sales||Dockside|-10.00|5010" & vbCrLf & "ENDTRNS" & vbCrLf)
+        Finally
+            FM.chkQBIIFSimulation.Checked = WasSim
+            FM.chkDynaAddAccnts.Checked = WasAccnts
+        End Try
+        Dim Before As Integer = ProgramStart.Asked.Count
+        ProgramStart.Import("cls2.iif", "!CLASS|NAME" & vbCrLf & "CLASS|Dockside" & vbCrLf)
+        Assert.Single(ProgramStart.Company().Elements("ClassRet"), Function(c) UCase(CStr(c.Element("Name"))) = "DOCKSIDE")
+        Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("3100"))
+    End Sub
+
     ''' <summary>Job 7: File > Delete transactions, given the file that added them, deletes them.</summary>
     <Fact>
     Public Sub TransactionsOfAnIifFileAreDeleted()
