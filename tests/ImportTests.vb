@@ -154,6 +154,15 @@ Public Class ImportTests
         Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("3100"))
     End Sub
 
+    ''' <summary>An inventory item whose parent is missing is added under it, the parent added first.</summary>
+    <Fact>
+    Public Sub InventoryItemWithAMissingParentIsAddedUnderIt()
+        ProgramStart.Import("invpar.iif", "!ACCNT|NAME|ACCNTTYPE" & vbCrLf & "ACCNT|Hardware Sales|INC" & vbCrLf & "ACCNT|Hardware Cost|COGS" & vbCrLf & "ACCNT|Hardware Stock|OCASSET" & vbCrLf &
+            "!INVITEM|NAME|INVITEMTYPE|DESC|ACCNT|COGSACCNT|ASSETACCNT|PRICE" & vbCrLf & "INVITEM|Hardware:Hex Bolts|INVENTORY|Hex bolts|Hardware Sales|Hardware Cost|Hardware Stock|0.50" & vbCrLf)
+        Dim Item As XElement = ProgramStart.Company().Elements("ItemInventoryRet").Single(Function(i) CStr(i.Element("Name")) = "Hex Bolts")
+        Assert.Equal("Hardware", CStr(Item.Element("ParentRef").Element("FullName")))
+    End Sub
+
     ''' <summary>Job 7: File > Delete transactions, given the file that added them, deletes them.</summary>
     <Fact>
     Public Sub TransactionsOfAnIifFileAreDeleted()
