@@ -6,7 +6,6 @@ Partial Module aIIFImporterM
     ''' every exit from that entry.
     ''' </summary>
     Private ReStarted As Short
-    Private ReStarts As Short
     ''' <summary>
     ''' Returns True when the account is added, an existing one is modified, or a type 10 error is
     ''' bypassed. pOutReason carries the blank-name reason and the reason text from the lookup
@@ -59,10 +58,6 @@ Partial Module aIIFImporterM
         iFlds = UBound(sAR)
         ParentName = sAR(iFlds)
 
-        ' For the example, ReStarts = 3.
-        If ReStarted = 0 Then
-            ReStarts = sAR.Length
-        End If
         ReStarted = ReStarted + 1
         Counted = True
 
