@@ -185,24 +185,14 @@ Public Class ImportTests
         ProgramStart.Import("time.iif", "!ACCNT|NAME|ACCNTTYPE" & vbCrLf & "ACCNT|Labor Income|INC" & vbCrLf &
             "!VEND|NAME" & vbCrLf & "VEND|Dana Painter" & vbCrLf & "!CUST|NAME" & vbCrLf & "CUST|Lake House" & vbCrLf &
             "!INVITEM|NAME|INVITEMTYPE|ACCNT" & vbCrLf & "INVITEM|Painting|SERV|Labor Income" & vbCrLf &
-            "!TIMEACT|DATE|JOB|EMP|ITEM|DURATION|NOTE" & vbCrLf & "TIMEACT|7/3/2024|Lake House|Dana Painter|Painting|1:30|Deck" & vbCrLf)
+            "!TIMEACT|DATE|JOB|EMP|ITEM|DURATION|NOTE" & vbCrLf & "TIMEACT|7/3/2024|Lake House|Dana Painter|Painting|1:30|Deck" & vbCrLf &
+            "TIMEACT|7/3/2024|Lake House|Dana Painter|Painting|-2|Correction" & vbCrLf)
         Dim T As XElement = ProgramStart.Company().Elements("TimeTrackingRet").Single(Function(x) CStr(x.Element("Notes")) = "Deck")
         Assert.Equal("PT1H30M0S", CStr(T.Element("Duration")))
         Assert.Equal("Dana Painter", CStr(T.Element("EntityRef").Element("FullName")))
-    End Sub
-
-    ''' <summary>A !TIMEACT record of minus whole hours lands as a negative duration.</summary>
-    <Fact>
-    Public Sub TimeRecordOfMinusWholeHoursLandsNegative()
-        Dim FM As frmMain = ProgramStart.Started()
-        FM.chkDoAllLists.Checked = True
-        FM.chkDoAllTrans.Checked = True
-        ProgramStart.Import("time2.iif", "!ACCNT|NAME|ACCNTTYPE" & vbCrLf & "ACCNT|Fence Income|INC" & vbCrLf &
-            "!VEND|NAME" & vbCrLf & "VEND|Eli Fencer" & vbCrLf & "!CUST|NAME" & vbCrLf & "CUST|Hill Farm" & vbCrLf &
-            "!INVITEM|NAME|INVITEMTYPE|ACCNT" & vbCrLf & "INVITEM|Fencing|SERV|Fence Income" & vbCrLf &
-            "!TIMEACT|DATE|JOB|EMP|ITEM|DURATION|NOTE" & vbCrLf & "TIMEACT|7/3/2024|Hill Farm|Eli Fencer|Fencing|-2|Correction" & vbCrLf)
-        Dim T As XElement = ProgramStart.Company().Elements("TimeTrackingRet").Single(Function(x) CStr(x.Element("Notes")) = "Correction")
-        Assert.Equal("-PT2H0M0S", CStr(T.Element("Duration")))
+        ' Minus whole hours land as a negative duration.
+        Dim Neg As XElement = ProgramStart.Company().Elements("TimeTrackingRet").Single(Function(x) CStr(x.Element("Notes")) = "Correction")
+        Assert.Equal("-PT2H0M0S", CStr(Neg.Element("Duration")))
     End Sub
 
     ''' <summary>A CHECK from an account QuickBooks doesn't have is reported; with IIF simulation and
