@@ -19,6 +19,7 @@ Friend Module ProgramStart
     Public FileToOpen As String = ""
     Private Answerer As System.Threading.Timer
     Private LastBox As Form
+    Private Answering As Integer
 
     Public Function Started() As frmMain
         If Answerer Is Nothing Then
@@ -58,6 +59,8 @@ Friend Module ProgramStart
 
     ''' <summary>Presses a button of the modal box on top, as chosen by Answers.</summary>
     Private Sub Answer(ByVal pState As Object)
+        ' Timer calls can run side by side; only one answers at a time, so no box is answered twice.
+        If Threading.Interlocked.Exchange(Answering, 1) = 1 Then Return
         Try
             Dim Box As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
             If Box Is Nothing OrElse Box Is LastBox Then Return
@@ -90,6 +93,8 @@ Friend Module ProgramStart
             Console.WriteLine("[question] " & Box.Text & ": " & Texts & " -> " & Pick.Text)
             Box.BeginInvoke(New MethodInvoker(AddressOf Pick.PerformClick))
         Catch ex As Exception
+        Finally
+            Answering = 0
         End Try
     End Sub
 
