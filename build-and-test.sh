@@ -6,6 +6,9 @@ dotnet build ixtalia/IXTALIA2Ascend.vbproj -v q -nologo
 dotnet build tests/Tests.vbproj -v q -nologo
 export MONO_IOMAP=all
 cd tests/bin/Debug/net48
+# Mono's file dialog opens on the Desktop when the folder it last used is gone (a clone deleted
+# since the last run); an existing one keeps the dialog's Open from refusing the tests' file.
+export XDG_DESKTOP_DIR="$PWD"
 # The program reads its command line at start-up; one that begins with ";" is ignored, so the
 # runner is given the test assembly under that name.
 cp Tests.dll ";Tests.dll"
