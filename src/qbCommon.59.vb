@@ -32,14 +32,13 @@ Partial Module qbCommon
         RequestMsgSetQ.ClearRequests()
         RequestMsgSetQ.Attributes.OnError = Interop.QBFC13.ENRqOnError.roeContinue
         CheckQuery = RequestMsgSetQ.AppendCheckQueryRq
-        QBAddVal(CheckQuery.ORTxnQuery.TxnFilter.EntityFilter.OREntityFilter.FullNameList, pName, False)
         ' In qbXML, OwnerID 0 asks for the public data extensions to be returned with each check.
         CheckQuery.OwnerIDList.Add(CStr(0))
         QBAddVal(CheckQuery.ORTxnQuery.TxnFilter.AccountFilter.ORAccountFilter.FullNameList, pAccnt, False)
         ' A non-empty pTxnID takes precedence, and the date and reference-number filters below are
         ' then never set.
         If Len(pTxnID) > 0 Then
-            QBAddVal(CheckQuery.ORTxnQuery.TxnFilter.EntityFilter.OREntityFilter.ListIDList, pTxnID, False)
+            QBAddVal(CheckQuery.ORTxnQuery.TxnIDList, pTxnID, False)
         Else
             If Len(pRefNo) = 0 AndAlso Len(pTxnID) = 0 Then
                 ' For a reversed range the user must confirm. The To date is then replaced by the
@@ -143,7 +142,7 @@ NextSection:
                 Dim tmp As Object
                 tmp = CObj(CheckRet).ShipMethodRef
                 QBGetValFN(tmp, sShipMeth, False, False)
-                If UCase(sShipMeth) = UCase(pShipMeth) Then Continue For
+                If UCase(sShipMeth) <> UCase(pShipMeth) Then Continue For
             End If
             QBGetVal(CheckRet.RefNumber, sShipMeth, False, False, False, False)
 
@@ -172,6 +171,7 @@ L5:
         ' them.
         CommonM.Ern = Err.Number : CommonM.Erd = Err.Description
         pOutReason = "Check Query Err=" & CommonM.Ern & " " & CommonM.Erd
+        CommonM.Msg = pOutReason
         ' In testing mode, Stop breaks into the debugger and Resume retries the line that failed.
         If CommonM.MyTesting Then
             Stop
