@@ -129,7 +129,7 @@ MyErr:
             rVendorRet = .AppendVendorModRq
             rVendorRet.ListID.SetValue(pListID)
             rVendorRet.EditSequence.SetValue(pEditSequence)
-            rVendorRet.Name.SetValue(theFullName)
+            If theFullName <> "" Then rVendorRet.Name.SetValue(theFullName)
             QBSetVal(rVendorRet.Name, pName, False, False, False, "", False, False, "")
             QBSetVal(rVendorRet.IsActive, pActive, False, False, False, "", False, False, "")
             qbName = ""
