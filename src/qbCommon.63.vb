@@ -348,6 +348,7 @@ L1:
         If MyTesting Then Stop : GetAccntNdx = 0 : Resume
         DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, vbContinueStop, False, False, True, 1, True)
         If MyTesting Then Stop : Resume
+        Resume L0
 
     End Function
 
@@ -547,7 +548,7 @@ L1:
                         ' The invoice is read from the global Response, which is the last reply
                         ' received.
                         InvoiceRet = Response.Detail
-                        TheCountsAR(16) += iFile
+                        TheCountsAR(16) += 1
                         DoWriteLog("", "", "", "", "TRNS", "", InvoiceRet, " Changed ")
                     End If
                 End If
