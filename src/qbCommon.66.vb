@@ -87,14 +87,13 @@ Partial Module qbCommon
             , "", "", True, 500, 0, False, False, "") Then
                 Call fnDebug("Customer add sub com hdr, Adding parent=" & sParentElement, 5, False, True, True)
                 ' When the parent is missing, it is added recursively, and that call adds its own
-                ' missing ancestors the same way. The recursive call writes saParent(0) into the
-                ' slot passed by reference. Because this happens before ClearRequests below, the
-                ' parent's request has already been sent before this call builds its own.
+                ' missing ancestors the same way. Because this happens before ClearRequests below,
+                ' the parent's request has already been sent before this call builds its own.
                 If Not CustomerAddFromCheckSub(sParentElement, , saParent(iLevel - 1), Nothing, "") Then
                     ' If the parent add fails, the depth counter is reset and control jumps to
                     ' Ending, so the function returns False without sending a request for the
                     ' child.
-                    iLevel = 0
+                    iLevel = 1
                     GoTo Ending
                 End If
                 If saParent(iLevel - 1) = "" Then
@@ -130,7 +129,7 @@ Partial Module qbCommon
         QBSetVal(CustomerAdd.Name, mName, False, False, False, "", False, False, "")
         ' When there is no parent, an empty string is passed as the parent full name.
         QBSetVal(CustomerAdd.ParentRef.FullName, sParentElement, False, False, False, "", False, False, "")
-        ReturnedFullName = sParentElement & ":" & mName
+        ReturnedFullName = IIf(Len(sParentElement) > 0, sParentElement & ":", "") & mName
         If Not CheckAdd.Address Is Nothing Then
             ' From here on, sTestName is only a scratch buffer: each address field is read from
             ' the check into it and then written to the bill address, so it no longer holds the
@@ -209,6 +208,8 @@ OccursEvenIfNoReturn:
                 End If
                 If Len(sParentElement) > 0 Then
                     sTestName = sParentElement & ":" & mName
+                Else
+                    sTestName = mName
                 End If
                 Call fnDebug("Customer Add Sub Com Doing Query for s=" & sTestName, 5, False, True, True)
                 If Not CustomerQuerySub(Nothing, sTestName, "", Nothing _
@@ -222,7 +223,7 @@ OccursEvenIfNoReturn:
                                     , "YES to continue, NO to terminate", MsgBoxStyle.YesNo _
                                     , 7, False, False, True, True)
 
-                    Exit Function
+                    GoTo Ending
                 Else
                     ' The found customer is taken as the first entry of Response.Detail's list.
                     ' Its ListID and EditSequence replace the values read just before.
@@ -250,12 +251,12 @@ OccursEvenIfNoReturn:
 
         ' On the success path ListID is still empty at this point, so it is filled from the
         ' customer returned by the add.
-        If Len(ListID) = 0 Then
+        If Len(ListID) = 0 AndAlso CustomerAddFromCheckSub Then
             ListID = CustomerRet.ListID.GetValue
             EditSequence = CustomerRet.EditSequence.GetValue
         End If
         If Not IsNothing(pOutNewName) Then
-            pOutNewName = saParent(0)
+            pOutNewName = ReturnedFullName
         End If
 Ending:
         ' Each path that passes through Ending undoes the increment made on entry.
@@ -288,9 +289,9 @@ failed:
         Call DoErrorsNoReturnCancelStop(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & vbTab & pOutReason _
                             , "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo _
                             , 7, False, False, True, True)
-        ' After a critical error, iLevel is forced to -3, and Ending then lowers it to -4 before
+        ' After a critical error, iLevel is forced to 1, and Ending then lowers it to 0 before
         ' the function returns False.
-        iLevel = -3
+        iLevel = 1
 
         Resume Ending
         jwk = Nothing
