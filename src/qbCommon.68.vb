@@ -210,6 +210,22 @@ ReceivePaymentModSubErr:
         ' or use Entity list ids ore transaction list ids
         QBAddVal(TransactionFilter.TransactionEntityFilter.ORTransactionEntityFilter.ListIDList, pListID, False)
         QBAddVal(TransactionFilter.ORTransactionRefNumberFilter.RefNumberList, pRefNo, False)
+        QBAddVal(TransactionFilter.TransactionAccountFilter.ORTransactionAccountFilter.FullNameList, pAccnt, False)
+        If pRefNo = "" AndAlso pFromTxnRefNo <> "" Then
+            TransactionFilter.ORTransactionRefNumberFilter.RefNumberRangeFilter.FromRefNumber.SetValue(pFromTxnRefNo)
+        End If
+        If pRefNo = "" AndAlso pToRefNo <> "" Then
+            TransactionFilter.ORTransactionRefNumberFilter.RefNumberRangeFilter.ToRefNumber.SetValue(pToRefNo)
+        End If
+        If pFromTxnTxnDate <> "" Then
+            TransactionFilter.TransactionDateRangeFilter.ORTransactionDateRangeFilter.TxnDateRange.FromTxnDate.SetValue(CDate(pFromTxnTxnDate))
+        End If
+        If pToTxnDate <> "" Then
+            TransactionFilter.TransactionDateRangeFilter.ORTransactionDateRangeFilter.TxnDateRange.ToTxnDate.SetValue(CDate(pToTxnDate))
+        End If
+        If pPaidStatus <> "" Then
+            TransactionFilter.TransactionPaidStatusFilter.SetAsString(pPaidStatus)
+        End If
 
         ' When both dates are set and From is later than To, the user is asked to continue.
         ' Answering No calls CloseEnd. Otherwise To is set equal to From, so the range shrinks to
@@ -295,6 +311,7 @@ ReceivePaymentModSubErr:
                 ' This is set before the filters run, so afterwards it holds the type of the last
                 ' transaction returned, even one the filters skipped.
                 pOutTrnxTypeStr = TransactionRet.TxnType.GetAsString ' not needed locally
+                If Len(pTxnID) > 0 AndAlso TransactionRet.TxnID.GetValue <> pTxnID Then GoTo NextTransaction ' not ours continue
                 ' The ship-method check compares both sides upper-cased, so it ignores case. An
                 ' empty pShipMeth skips the check.
                 If Len(pShipMeth) > 0 Then

@@ -359,7 +359,7 @@ Public Interface ITransactionAccountFilter : End Interface
 Public Interface ITransactionClassFilter : End Interface
 Public Interface ITransactionDateRangeFilter : End Interface
 Public Interface ITransactionEntityFilter : Function [ORTransactionEntityFilter]() As Object : End Interface
-Public Interface ITransactionFilter : Function [ORTransactionRefNumberFilter]() As Object : Function [TransactionEntityFilter]() As Object : Function [TransactionModifiedDateRangeFilter]() As Object : Function [TransactionTypeFilter]() As Object : End Interface
+Public Interface ITransactionFilter : Function [ORTransactionRefNumberFilter]() As Object : Function [TransactionAccountFilter]() As Object : Function [TransactionDateRangeFilter]() As Object : Function [TransactionEntityFilter]() As Object : Function [TransactionModifiedDateRangeFilter]() As Object : Function [TransactionPaidStatusFilter]() As Object : Function [TransactionTypeFilter]() As Object : End Interface
 Public Interface ITransactionItemFilter : End Interface
 Public Interface ITransactionModifiedDateRangeFilter : Function [ORTransactionModifiedDateRangeFilter]() As Object : End Interface
 Public Interface ITransactionQuery : Function [ORTransactionQuery]() As Object : End Interface

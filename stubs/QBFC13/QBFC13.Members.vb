@@ -1698,6 +1698,12 @@ End Function
 Public Function ToXMLString() As String Implements IMsgSetRequest.ToXMLString, IMsgSetResponse.ToXMLString
 Return SetXML()
 End Function
+Public Function [TransactionAccountFilter]() As Object Implements ITransactionFilter.TransactionAccountFilter
+Return Kid("TransactionAccountFilter")
+End Function
+Public Function [TransactionDateRangeFilter]() As Object Implements ITransactionFilter.TransactionDateRangeFilter
+Return Kid("TransactionDateRangeFilter")
+End Function
 Public Function [TransactionEntityFilter]() As Object Implements ITransactionFilter.TransactionEntityFilter
 Return Kid("TransactionEntityFilter")
 End Function
@@ -1706,6 +1712,9 @@ Return Kid("TransactionFilter")
 End Function
 Public Function [TransactionModifiedDateRangeFilter]() As Object Implements ITransactionFilter.TransactionModifiedDateRangeFilter
 Return Kid("TransactionModifiedDateRangeFilter")
+End Function
+Public Function [TransactionPaidStatusFilter]() As Object Implements ITransactionFilter.TransactionPaidStatusFilter
+Return Kid("TransactionPaidStatusFilter")
 End Function
 Public Function [TransactionTypeFilter]() As Object Implements ITransactionFilter.TransactionTypeFilter
 Return Kid("TransactionTypeFilter")
