@@ -174,9 +174,9 @@ Partial Module qbCommon
             End If
             WhereAT = "IQS,  Do Loop  " & iRemain
             If Not DoingQBOE Then
-                ' The owner ID is added on desktop only, and it is added on every pass of the
+                ' The owner ID is added on desktop only, and only on the first pass of the
                 ' loop, because the same request object is sent again for each page.
-                ItemQuery.OwnerIDList.Add("0")
+                If ItemQuery.OwnerIDList.Count = 0 Then ItemQuery.OwnerIDList.Add("0")
             End If
             ' DoEvents lets the form process a Stop click before the blocking DoRequests call,
             ' which is why bStop is tested again straight after it.
@@ -574,7 +574,7 @@ DoErr:
         Call fnDebug(RequestMsgSetI.ToXMLString(), 5, False, True, True)
         Call fnDebug(ResponseMsgSetI.ToXMLString(), 5, False, True, True)
         Call DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
-        Resume DoExit
+        GoTo DoExit
 ErrorRtn:
         Ern = Err.Number
         Erd = Err.Description
