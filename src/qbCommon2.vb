@@ -26,6 +26,7 @@ Partial Module qbCommon
         Dim CustomerRetList_Count As Integer
         Dim iRemainingCount As Integer
         Dim X As Integer
+        Dim iBase As Integer
         Dim test As String
 
         fnDebug("Customer Query Sub " & pName, 5, False, True, True)
@@ -183,15 +184,15 @@ Partial Module qbCommon
                 Else
 
                     If Not IsNothing(pAR) Then
-                        ' ReDim gives r+1 slots, so a batch of 3 customers yields indices 0 to 3,
-                        ' of which 0 to 2 are filled by X.
-                        ReDim pAR(r)
+                        ' ReDim Preserve grows the arrays by the batch, so a first batch of 3
+                        ' customers yields indices 0 to 3, of which 0 to 2 are filled by X.
+                        ReDim Preserve pAR(iBase + r)
                     End If
                     If Not IsNothing(pAcctNoAR) Then
-                        ReDim pAcctNoAR(r)
+                        ReDim Preserve pAcctNoAR(iBase + r)
                     End If
                     If Not IsNothing(pListIDar) Then
-                        ReDim pListIDar(r)
+                        ReDim Preserve pListIDar(iBase + r)
                     End If
 
                 End If
@@ -204,7 +205,7 @@ Partial Module qbCommon
                     End If
 
                     CustomerRet = CustomerRetList.GetAt(X)
-                    If (CustomerRetList.Count = 1) Then
+                    If (CustomerRetList.Count = 1) AndAlso iBase = 0 Then
                         pOutRet = CustomerRet
 
                     End If
@@ -242,26 +243,27 @@ Partial Module qbCommon
                     Else
 
                         'Add name to array if needed and column pAR is not nothing
-                        If Not IsNothing(pAR) Then pAR(X) = CustomerRet.FullName.GetValue
+                        If Not IsNothing(pAR) Then pAR(iBase + X) = CustomerRet.FullName.GetValue
 
                         'Add ListID to array if needed and column pListIDar is not nothing
-                        If Not IsNothing(pListIDar) Then pListIDar(X) = CustomerRet.ListID.GetValue
+                        If Not IsNothing(pListIDar) Then pListIDar(iBase + X) = CustomerRet.ListID.GetValue
                         'Add Acct/No to array if needed and column pAcctNo is not nothing
                         If Not IsNothing(pAcctNoAR) Then
                             ' QBGetVal receives the array element for this record's account
                             ' number.
-                            QBGetVal(CustomerRet.AccountNumber, pAcctNoAR(X), False, False, False, False)
+                            QBGetVal(CustomerRet.AccountNumber, pAcctNoAR(iBase + X), False, False, False, False)
                         End If
 
 
                         'If only one customer is found in customer query set pOutRet
-                        If (CustomerRetList.Count = 1) Then
+                        If (CustomerRetList.Count = 1) AndAlso iBase = 0 Then
                             pOutRet = CustomerRet
                         End If
 
                     End If
 
                 Next
+                iBase = iBase + CustomerRetList_Count
                 ' A fresh continuation request replaces the previous one, carrying the saved
                 ' iterator ID and the same batch size.
                 If OK Then
