@@ -118,7 +118,8 @@ Partial Module qbCommon
                 End If
                 pToModDate = pFromModDate
             End If
-        ElseIf pFromModDate <> "" OrElse pToModDate <> "" Then
+        End If
+        If pFromModDate <> "" OrElse pToModDate <> "" Then
             ' B is the date-only flag of the QBFC SetValue call. A bare date keeps it True, while
             ' a time combined through GetDateTimeDBFormat turns it False, so the time part is
             ' honoured.
@@ -132,22 +133,22 @@ Partial Module qbCommon
                 End If
                 t0 = InStr(pFromModTime, " ")
                 If t0 > 0 Then
-                    W = pFromModDate
+                    W = GetDateTimeDBFormat(pFromModDate, pFromModTime, " ", "")
                     B = False
                     X = Trim(Mid(W, t0 + 1))
                 End If
                 Call RcvPaymntQR.ORTxnQuery.TxnFilter.ORDateRangeFilter.ModifiedDateRangeFilter.FromModifiedDate.SetValue(CDate(W), B)
+            End If
+            If pToModDate <> "" Then
                 If pToModDate <> "" Then
-                    If pToModDate <> "" Then
-                        B = True
-                        W = pToModDate
+                    B = True
+                    W = pToModDate
 
-                        If pToModTime <> "" Then
-                            B = False
-                            W = GetDateTimeDBFormat(pToModDate, pToModTime, " ", "")
-                        End If
-                        Call RcvPaymntQR.ORTxnQuery.TxnFilter.ORDateRangeFilter.ModifiedDateRangeFilter.ToModifiedDate.SetValue(CDate(W), B)
+                    If pToModTime <> "" Then
+                        B = False
+                        W = GetDateTimeDBFormat(pToModDate, pToModTime, " ", "")
                     End If
+                    Call RcvPaymntQR.ORTxnQuery.TxnFilter.ORDateRangeFilter.ModifiedDateRangeFilter.ToModifiedDate.SetValue(CDate(W), B)
                 End If
             End If
         End If
@@ -236,19 +237,17 @@ Retry:
                             End If
                         End If
                     End If
-                    ' Set before the account check, so pOutObjRet can point to a record that is
-                    ' then rejected and not added to pColTrns.
-                    pOutObjRet = R
-
-                    ' Account names are compared without regard to case, and only when no
-                    ' server-side account filter was applied.
+                    ' Account names are compared without regard to case and account ListIDs
+                    ' exactly, and only when no server-side account filter was applied.
                     If pARAccnt <> vbNullString Then
                         If pTxnID <> vbNullString OrElse pRefNum <> vbNullString Then
                             W = R.ARAccountRef.FullName.GetValue.ToUpper()
-                            If W <> pARAccnt.ToUpper() Then Continue For
+                            If W <> pARAccnt.ToUpper() AndAlso R.ARAccountRef.ListID.GetValue <> pARAccnt Then Continue For
                         End If
                     End If
 
+                    ' Set after the account check, so pOutObjRet only points to an accepted record.
+                    pOutObjRet = R
                     ' Each accepted record overwrites these outputs, so after the loop they
                     ' identify the last one in response order.
                     pOutTxnID = pOutObjRet.TxnID.GetValue
