@@ -201,13 +201,13 @@ EndIt:
 
 		QBSetVal(ExpenseLineAdd.Memo, pMemo, False, False, False, "", False, False, "")
 
-        ' An empty amount leaves Amount unset; otherwise the original pAmt string is what gets
+        ' An empty amount leaves Amount unset; otherwise the value cleaned by FixVal is what gets
         ' passed to SetValue.
         If pAmt <> "" Then
             D = FixVal(pAmt, False, True)
             If pAmt <> "" Then
                 AmtFormatted = VB6.Format(D, FormatAmt)
-                ExpenseLineAdd.Amount.SetValue(pAmt)
+                ExpenseLineAdd.Amount.SetValue(D)
             End If
         End If
         QBSetVal(ExpenseLineAdd.ClassRef.FullName, pClass, False, False, False, "", False, False, "")
