@@ -95,7 +95,7 @@ L1:
     ''' An exact name lookup asks for pName and, when pDoReverseAlso is set, also for its reversed
     ''' form. Every returned entity is collected into pCol.
     ''' </summary>
-    Function EntityQuerySub(Optional pName As String = "", Optional pListID As String = "", Optional pMatchCriterion As String = "", Optional ByRef pOutObj As Object = Nothing, Optional ByRef pOutTypeV As Object = Nothing, Optional ByRef pOutTypeStr As String = "", Optional ByRef pOutOrType As ENOREntityRet = -1, Optional ByRef pOutEditSequence As String = "", Optional ByRef pOutListID As String = "", Optional pDoReverseAlso As Boolean = False, Optional ByVal pIsOrigCustNm As Boolean = True, Optional ByRef pOutName As String = "", Optional ByRef pCol As Collection = Nothing, Optional ByRef pOutReason As String = "") As Boolean
+    Function EntityQuerySub(Optional pName As String = "", Optional pListID As String = "", Optional pMatchCriterion As String = "", Optional ByRef pOutObj As Object = Nothing, Optional ByRef pOutTypeV As Object = Nothing, Optional ByRef pOutTypeStr As String = "", Optional ByRef pOutOrType As ENOREntityRet = -1, Optional ByRef pOutEditSequence As String = "", Optional ByRef pOutListID As String = "", Optional pDoReverseAlso As Boolean = False, Optional ByRef pIsOrigCustNm As Boolean = True, Optional ByRef pOutName As String = "", Optional ByRef pCol As Collection = Nothing, Optional ByRef pOutReason As String = "") As Boolean
         ' This procedure asks Quickbooks for information about an entity and returns the Quickbooks return object
         'the procedure will return the edit sequence of the entity
         'the procedure also determines if the entity name is customer or vendor and returns that result
@@ -193,7 +193,7 @@ L1:
             pOutListID = sRetCustQB1.ListID.GetValue
             If pDoReverseAlso AndAlso sReverseName <> "" Then
                 If OREntityRetList.Count = 1 Then
-                    sName = pName
+                    sName = sRetCustQB1.Name.GetValue
                     If UCase(sName) = UCase(sReverseName) Then
                         pIsOrigCustNm = False
                     ElseIf UCase(sName) = UCase(pName) Then
