@@ -258,7 +258,7 @@ PriceLevelQuerySub_err:
                 End If
                 ' The per-item list is reached through PriceLevelPerItemRetCurrency here rather
                 ' than straight off ORPriceLevelRet.
-                If Not (PriceLevelRet.ORPriceLevelRet.PriceLevelPerItemRetCurrency.PriceLevelPerItemRetList Is Nothing) Then
+                If Not (PriceLevelRet.ORPriceLevelRet.PriceLevelPerItemRetCurrency Is Nothing) AndAlso Not (PriceLevelRet.ORPriceLevelRet.PriceLevelPerItemRetCurrency.PriceLevelPerItemRetList Is Nothing) Then
                     For X = 0 To PriceLevelRet.ORPriceLevelRet.PriceLevelPerItemRetCurrency.PriceLevelPerItemRetList.Count - 1
                         PriceLevelPerItemRet = PriceLevelRet.ORPriceLevelRet.PriceLevelPerItemRetCurrency.PriceLevelPerItemRetList.GetAt(X)
                         PriceLevelItemCollection.Add(PriceLevelPerItemRet)
