@@ -78,7 +78,7 @@ Partial Module qbCommon
         ElseIf Len(pName) > 0 AndAlso pMatchCriteria > -1 Then
             ItemInventoryAssemblyQuery.ORListQuery.ListFilter.ORNameFilter.NameFilter.MatchCriterion.SetValue(pMatchCriteria)
             ItemInventoryAssemblyQuery.ORListQuery.ListFilter.ORNameFilter.NameFilter.Name.SetValue(pName)
-        ElseIf Len(pListID) = 0 AndAlso Not DoingQBOE Then
+        ElseIf Len(pListID) = 0 AndAlso pListIDAR Is Nothing AndAlso Not DoingQBOE Then
             QBSetVal(ItemInventoryAssemblyQuery.ORListQuery.ListFilter.ActiveStatus, pActive, False, False, False, "", False, False, "")
         End If
 
@@ -114,6 +114,7 @@ Partial Module qbCommon
                 B = False
             End If
 
+            ItemInventoryAssemblyQuery.ORListQuery.ListFilter.ToModifiedDate.SetValue(CDate(K), B)
         End If
 
         Iterator = 1
@@ -378,7 +379,7 @@ AddThePayeeErr:
             Resume
         End If
         pOutReason = "An internal problem as occurred " & vbCrLf & pOutReason
-        DoErrorsNoReturnCancel(pOutReason, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(pOutReason, "CRITICAL" & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
         Resume niceExit
     End Function
 
