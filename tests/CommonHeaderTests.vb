@@ -115,5 +115,9 @@ Public Class CommonHeaderTests
         Assert.Equal("12-3456789", v.VendorTaxIdent.GetValue)
         Assert.True(CBool(v.IsVendorEligibleFor1099.GetValue))
         Assert.Equal("A-77", v.AccountNumber.GetValue)
+        ' Made inactive as ListDelSub does for a vendor in use: the name is left as it is.
+        Assert.True(qbCommon.VendorModSub(v.ListID.GetValue, v.EditSequence.GetValue, "", False))
+        Assert.True(qbCommon.VendorQuerySub("Acme Supply"))
+        Assert.False(CBool(CObj(qbCommon.VendorRet).IsActive.GetValue))
     End Sub
 End Class
