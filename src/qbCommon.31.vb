@@ -212,10 +212,10 @@ Partial Module qbCommon
 
             If Len(pShipMeth) > 0 Then 'shipping method
 
-                ' Orders whose ship method name equals pShipMeth, ignoring case, jump to NextOrder
-                ' and are left out of the results.
+                ' Orders whose ship method name differs from pShipMeth, ignoring case, jump to
+                ' NextOrder and are left out of the results.
                 QBGetValFN(SalesOrderRet.ShipMethodRef, QBVal, False, False)
-                If UCase(QBVal) = UCase(pShipMeth) Then
+                If UCase(QBVal) <> UCase(pShipMeth) Then
                     GoTo NextOrder
                 End If
             End If
