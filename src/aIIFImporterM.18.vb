@@ -179,7 +179,7 @@ Partial Module aIIFImporterM
                     Else
                     End If
 
-                    ReturnedFullName = sParentList & ":" & mName
+                    ReturnedFullName = IIf(Len(sParentList) > 0, sParentList & ":", "") & mName
 
                     'if there is a parent then add a fullname UpLine to the name
                     If DoCustomerAddModCommonIIF(CustomerAdd, pNdxAR, mName, sParentList, Flds, pOutReason) = False Then
