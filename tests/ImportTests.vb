@@ -228,6 +228,33 @@ Public Class ImportTests
         Assert.Equal(0, CommonM.TheCountsAR(0))
     End Sub
 
+    ''' <summary>With IIF simulation and "add as customer", a check's payee whose parent is a vendor is
+    ''' refused, and the next check's new sub-customer payee is still added and the check stored.</summary>
+    <Fact>
+    Public Sub CheckPayeeAddedAsCustomerAfterAFailedOne()
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim Chk = Function(n As String, r As String) "TRNS|CHECK|7/4/2024|Checking|" & n & "|-25.00|" & r & vbCrLf & "SPL|CHECK|7/4/2024|Repairs|" & n & "|25.00|" & r & vbCrLf & "ENDTRNS" & vbCrLf
+        Dim WasSim As Boolean = FM.chkQBIIFSimulation.Checked, WasAccnts As Boolean = FM.chkDynaAddAccnts.Checked
+        Dim Before As Integer = ProgramStart.Asked.Count
+        FM.chkDoAllLists.Checked = True
+        FM.chkDoAllTrans.Checked = True
+        ProgramStart.Answers("fix") = "No"
+        Try
+            FM.chkQBIIFSimulation.CheckState = Windows.Forms.CheckState.Checked
+            FM.optAddIfErrCustomer.Checked = True
+            ProgramStart.Import("chk3.iif", "!ACCNT|NAME|ACCNTTYPE" & vbCrLf & "ACCNT|Checking|BANK" & vbCrLf & "ACCNT|Repairs|EXP" & vbCrLf & "!VEND|NAME" & vbCrLf & "VEND|Kelp Traders" & vbCrLf &
+                "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &
+                Chk("Kelp Traders:Dock 4", "402") & Chk("Tide Taxi:Dock 5", "403"))
+        Finally
+            ProgramStart.Answers.Remove("fix")
+            FM.optAddIfErrOther.Checked = True
+            FM.chkQBIIFSimulation.Checked = WasSim
+            FM.chkDynaAddAccnts.Checked = WasAccnts
+        End Try
+        Assert.Equal("Tide Taxi:Dock 5", CStr(ProgramStart.Company().Elements("CheckRet").Single(Function(c) CStr(c.Element("RefNumber")) = "403").Element("PayeeEntityRef").Element("FullName")))
+        Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("CRITICAL"))
+    End Sub
+
     ''' <summary>A customer that can't be added from one invoice doesn't stop the customers of the
     ''' invoices after it from being added.</summary>
     <Fact>
