@@ -521,7 +521,7 @@ OnError:
         WhereAT = "IQS, Item Err " & StatusCode & " " & StatusMessage
         If DoingQBOE AndAlso (StatusCode = 1030) Then ' Hint no object in this version return error 'IDS-056
             ' Hint no object in this version; treat it as if there was no return
-            Resume EndItemQuerySub
+            GoTo EndItemQuerySub
         End If
         ' These codes mean no records of this kind came back. The function exits with False and
         ' leaves pOutReason empty.
