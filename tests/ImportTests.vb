@@ -154,6 +154,22 @@ Public Class ImportTests
         Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("3100"))
     End Sub
 
+    ''' <summary>A file that appends to a fixed-percentage price level finds it in the company: no error, no "not found".</summary>
+    <Fact>
+    Public Sub AppendFindsAFixedPercentagePriceLevel()
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim Was As Boolean = FM.chkDoPriceLevels.Checked, Before As Integer
+        FM.chkDoPriceLevels.Checked = True
+        Try
+            ProgramStart.Import("pl1.iif", "!PRICELEVEL|NAME|VALUE" & vbCrLf & "PRICELEVEL|Pier Gold|10" & vbCrLf & "PRICELEVEL|Pier Silver|5" & vbCrLf)
+            Before = ProgramStart.Asked.Count
+            ProgramStart.Import("pl2.iif", "!PRICELEVEL|NAME|VALUE|FUNCTION" & vbCrLf & "PRICELEVEL|Pier Silver|7|APPEND" & vbCrLf)
+        Finally
+            FM.chkDoPriceLevels.Checked = Was
+        End Try
+        Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("err=") OrElse q.Contains("not found"))
+    End Sub
+
     ''' <summary>An inventory item whose parent is missing is added under it, the parent added first.</summary>
     <Fact>
     Public Sub InventoryItemWithAMissingParentIsAddedUnderIt()
