@@ -140,16 +140,14 @@ Partial Module qbCommon
                 Call RcvPaymntQR.ORTxnQuery.TxnFilter.ORDateRangeFilter.ModifiedDateRangeFilter.FromModifiedDate.SetValue(CDate(W), B)
             End If
             If pToModDate <> "" Then
-                If pToModDate <> "" Then
-                    B = True
-                    W = pToModDate
+                B = True
+                W = pToModDate
 
-                    If pToModTime <> "" Then
-                        B = False
-                        W = GetDateTimeDBFormat(pToModDate, pToModTime, " ", "")
-                    End If
-                    Call RcvPaymntQR.ORTxnQuery.TxnFilter.ORDateRangeFilter.ModifiedDateRangeFilter.ToModifiedDate.SetValue(CDate(W), B)
+                If pToModTime <> "" Then
+                    B = False
+                    W = GetDateTimeDBFormat(pToModDate, pToModTime, " ", "")
                 End If
+                Call RcvPaymntQR.ORTxnQuery.TxnFilter.ORDateRangeFilter.ModifiedDateRangeFilter.ToModifiedDate.SetValue(CDate(W), B)
             End If
         End If
 
