@@ -133,7 +133,6 @@ Partial Module qbCommon
                 End If
                 t0 = InStr(pFromModTime, " ")
                 If t0 > 0 Then
-                    W = GetDateTimeDBFormat(pFromModDate, pFromModTime, " ", "")
                     B = False
                     X = Trim(Mid(W, t0 + 1))
                 End If
