@@ -75,7 +75,7 @@ End Class
 Public Class FtpTests
 
     ''' <summary>
-    ''' Job 5: FTP download and import. frmFTPSettings points at the local server; frmMain's
+    ''' FTP download and import. frmFTPSettings points at the local server; frmMain's
     ''' DoCmdFTPDownloadAndImport (as /FTPIMPORT runs it) fetches the two IIF files of the remote
     ''' folder into the IIF folder and imports them, and each remote file is renamed to name.done.
     ''' </summary>
@@ -114,10 +114,10 @@ Public Class FtpTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 18-19: IXTALIA2Ascend lists the company folders under AP on the server, selecting a
+    ''' IXTALIA2Ascend lists the company folders under AP on the server, selecting a
     ''' company lists its remote files, and "Download files for company" fetches them into the
     ''' output folder and, with "Delete File from FTP AFTER: Download", deletes them from the
-    ''' company's remote folder, all through frmIXTALIA2AscendMain's own routines. Issue 21: without
+    ''' company's remote folder, all through frmIXTALIA2AscendMain's own routines. Without
     ''' overwrite, a re-sent file whose local copy exists is neither downloaded nor deleted.
     ''' </summary>
     <Fact>

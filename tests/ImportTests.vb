@@ -3,7 +3,7 @@ Option Explicit On
 Imports System.Xml.Linq
 Imports System.Linq
 
-''' <summary>Job 2: an IIF file imported from frmMain's Go button reaches QuickBooks.</summary>
+''' <summary>An IIF file imported from frmMain's Go button reaches QuickBooks.</summary>
 Public Class ImportTests
 
     <Fact>
@@ -179,7 +179,7 @@ Public Class ImportTests
         Assert.Equal("Hardware", CStr(Item.Element("ParentRef").Element("FullName")))
     End Sub
 
-    ''' <summary>Job 7: File > Delete transactions, given the file that added them, deletes them.</summary>
+    ''' <summary>File > Delete transactions, given the file that added them, deletes them.</summary>
     <Fact>
     Public Sub TransactionsOfAnIifFileAreDeleted()
         Dim Text As String = "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &

@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 Imports IIFImporter2.My
 
 ''' <summary>
-''' IXTALIA2Ascend's conversion of downloaded files (job 19) and its Save Settings (job 20),
+''' IXTALIA2Ascend's conversion of downloaded files and its Save Settings,
 ''' through frmIXTALIA2AscendMain's own routines. The map files and Companies.txt are test data.
 ''' </summary>
 Public Class IxtaliaTests
@@ -14,7 +14,7 @@ Public Class IxtaliaTests
     Private Shared ReadOnly T As String = vbTab
 
     ''' <summary>
-    ''' Job 19, AP: rows sharing fields 0 and 1 become one voucher. The header file gets one row
+    ''' AP: rows sharing fields 0 and 1 become one voucher. The header file gets one row
     ''' per voucher (number, vendor, company ID from Companies.txt, group total), the line file one
     ''' row per input row, each under the map's headings.
     ''' </summary>
@@ -39,7 +39,7 @@ Public Class IxtaliaTests
     End Sub
 
     ''' <summary>
-    ''' Job 17: a Companies.txt line with key, ID and name but no fiscal month end is loaded with
+    ''' A Companies.txt line with key, ID and name but no fiscal month end is loaded with
     ''' the lines after it.
     ''' </summary>
     <Fact>
@@ -60,7 +60,7 @@ Public Class IxtaliaTests
     End Sub
 
     ''' <summary>
-    ''' Job 19, AP: a one-row file converted first after start-up, when no row has been split yet,
+    ''' AP: a one-row file converted first after start-up, when no row has been split yet,
     ''' writes its voucher's header and line.
     ''' </summary>
     <Fact>
@@ -79,7 +79,7 @@ Public Class IxtaliaTests
     End Sub
 
     ''' <summary>
-    ''' Job 19, one run of an AP file whose last row has no line break and two GL files: the AP
+    ''' One run of an AP file whose last row has no line break and two GL files: the AP
     ''' file's last voucher is written too. Each GL file takes one voucher number from the month
     ''' counter in CTL\&lt;Co&gt;GLCtl.csv and writes the counter back, so the next one continues
     ''' it; the period columns use the company's fiscal month end from Companies.txt. The run
@@ -120,7 +120,7 @@ Public Class IxtaliaTests
     End Sub
 
     ''' <summary>
-    ''' Job 20: Save Settings writes the form's tagged controls to its own section of the INI, and
+    ''' Save Settings writes the form's tagged controls to its own section of the INI, and
     ''' the form's ReadIni (as its Load runs it) reads them back.
     ''' </summary>
     <Fact>

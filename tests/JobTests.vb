@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports System.Xml.Linq
 Imports System.Linq
 
-''' <summary>Jobs 3, 4 and 16: drag and drop, a click in the list, folder monitoring and the command line.</summary>
+''' <summary>Drag and drop, a click in the list, folder monitoring and the command line.</summary>
 Public Class JobTests
 
     Private Shared Function NewFile(ByVal pCustomer As String, Optional ByVal pDir As String = "") As String
@@ -124,7 +124,7 @@ Public Class JobTests
         End Try
     End Sub
 
-    ''' <summary>Job 15: with no answer from the maker's server, activation refuses and the trial stays.</summary>
+    ''' <summary>With no answer from the maker's server, activation refuses and the trial stays.</summary>
     <Fact>
     Public Sub ActivationWithNoServerReplyRefusesAndTheTrialStays()
         ProgramStart.Started()

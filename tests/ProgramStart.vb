@@ -103,7 +103,7 @@ Friend Module ProgramStart
     End Function
 End Module
 
-''' <summary>Job 1: the program's own start-up.</summary>
+''' <summary>The program's own start-up.</summary>
 Public Class StartUpTests
     <Fact>
     Public Sub StartUpSetsThePathsMakesTheFoldersAndStaysInTrial()

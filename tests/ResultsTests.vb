@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' What an import adds reaches the Results window (frmImportResults) through the program's own
 ''' routing: the import calls DoWriteLog for each record QuickBooks accepts, DoWriteLog writes an
-''' INFO line through WriteNew2Log and WriteLog, and WriteLog (CommonM.5) puts it on the page its
+''' INFO line through WriteNew2Log and WriteLog, and WriteLog (CommonM) puts it on the page its
 ''' kind picks.
 ''' </summary>
 Public Class ResultsTests

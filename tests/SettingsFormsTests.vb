@@ -2,8 +2,8 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' The settings forms (job 10): what is set on them survives a restart through the INI, and an
-''' option of frmSettings changes what an import sends to QuickBooks (job 2).
+''' The settings forms: what is set on them survives a restart through the INI, and an
+''' option of frmSettings changes what an import sends to QuickBooks.
 ''' </summary>
 Public Class SettingsFormsTests
 
