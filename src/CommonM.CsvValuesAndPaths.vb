@@ -53,7 +53,7 @@ Partial Module CommonM
       On Error GoTo L6
       ' Both branches ReDim without Preserve, so whatever the caller left in pFlds is always
       ' cleared; the else branch keeps the caller's size.
-      If pOkToRedim = True Or IsArray(pFlds) = False Or Ern = 9 Then
+      If pOkToRedim = True Or IsArray(pFlds) = False Or Ern = ErrOutOfBounds Then
          ReDim pFlds(pRedimInit)
       Else
          ReDim pFlds(UBound(pFlds))

@@ -62,7 +62,7 @@ errHand:
         On Error GoTo errHand
         ' The first slot is allocated only in the unallocated case. Otherwise i already points at
         ' the spare empty slot left by the previous call.
-        If Ern = 9 Then ReDim QBErrorAR(0)
+        If Ern = ErrOutOfBounds Then ReDim QBErrorAR(0)
 
         QBErrorAR(i) = pMsg
 

@@ -360,7 +360,7 @@ derror:
         Msg = "Open Err Log err=" & Ern & " " & Erd & " The Err FFN=" & TheErrFFN
         ' Answering No calls CloseEnd, which ends the process. Answering Yes jumps back to L0 to
         ' try the open again.
-        If Ern = 70 Then 'file is in use by another user
+        If Ern = ErrFileLockedEn Then 'file is in use by another user
             Msg = TheErrFFN & " is held by another process, retry?"
             retB = MyMsgBox(Msg, MsgBoxStyle.YesNo, "IIFImporter2", Nothing, Nothing)
             If retB = MsgBoxResult.No Then

@@ -100,7 +100,7 @@ DoErr1:
         End If
         ' Error 9 means a subscript is out of range, that is, the line has more fields than pFlds
         ' has slots.
-        If Ern = 9 Then
+        If Ern = ErrOutOfBounds Then
             If pOkToRedim = True Then
                 If RedidmBol1 = False Then
                     RedidmBol1 = True

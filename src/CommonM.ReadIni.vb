@@ -913,7 +913,7 @@ Ehandler:
         Msg = ("Read ini Err=" & CStr(Ern) & " " & Erd)
         ' Error 70 is treated as the file being held by another process. Yes resumes at L60 to
         ' check for and reopen the file, and No ends the program.
-        If Ern = 70 Then
+        If Ern = ErrFileLockedEn Then
             Msg = TheFFN & " is held by another process, retry?"
             retB = MyMsgBox(Msg, MsgBoxStyle.YesNo, "IIFImporter2", Nothing, Nothing)
             If retB = MsgBoxResult.No Then

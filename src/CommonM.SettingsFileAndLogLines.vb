@@ -385,7 +385,7 @@ ErrHand:
         ' Error 70 is reported as the file being held by another process. No calls CloseEnd. Yes
         ' resumes at ErrTryAgain, which restarts the section from its header; with pOpen True the
         ' temp file is first truncated again.
-        If Ern = 70 Then
+        If Ern = ErrFileLockedEn Then
             Msg = TheFFN & " is held by another process, retry?"
             retB = MyMsgBox(Msg,
                 vbYesNo, "IIFImporter2")

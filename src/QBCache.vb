@@ -913,7 +913,7 @@ LocalErr:
         ' Error 70 is the runtime's permission-denied error, raised here when another process
         ' holds the file. After the prompt, Resume retries the same statement, so the write
         ' carries on once the file is released.
-        If Ern = 70 Then
+        If Ern = ErrFileLockedEn Then
 
             Msg = "Another Process has locked a cache file. YES AFTER is is released or No to terminate" & vbCrLf & Msg
 

@@ -213,7 +213,7 @@ L_ERR:
         Msg = "Cache Trans Rpt File Write Err=" & Ern & " " & Erd
         ' Error 70 is treated as the file being held by another process. Yes retries the failing
         ' statement through Resume, and No ends the program via CloseEnd.
-        If Ern = 70 Then
+        If Ern = ErrFileLockedEn Then
             Msg = "The output file is locked by another process. YES after the file is unlocked or NO to TERMINATE" & vbCrLf & QBCacheTransRptFFn
             retB = MsgBox(Msg, vbYesNo)
             If retB = vbNo Then
