@@ -671,7 +671,7 @@ Partial Module CommonM
         ReDim Preserve CountriesAR(i), CountryAbrAR(i)
         ' &H80000001 is the Windows HKEY_CURRENT_USER root, so both values come from the current
         ' user's regional settings, not the machine's.
-        CountryREgvalue = RegistryStuff.regQuery_A_Key(&H80000001, "Control Panel\International\", "sCountry", True, Nothing)
+        CountryREgvalue = RegistryStuff.regQuery_A_Key(HKEY_CURRENT_USER, "Control Panel\International\", "sCountry", True, Nothing)
         ' The short date pattern is stored in SecurityIncludeM.sRegistryShortDate and is not part
         ' of the return value.
         SecurityIncludeM.sRegistryShortDate = RegistryStuff.regQuery_A_Key(&H80000001, "Control Panel\International\", "sShortDate", True, Nothing)

@@ -179,7 +179,7 @@ Module OSCommon
         OSCurrentVersion = regQuery_A_Key(HKEY_LOCAL_MACHINE, "Software\Microsoft\Windows NT\CurrentVersion\", "CurrentVersion", True, Nothing)
         ' &H80000001 is the HKEY_CURRENT_USER handle, so this reads the signed-in user's format,
         ' not a machine-wide one.
-        RegistryDateFormat = regQuery_A_Key(&H80000001, "Control Panel\International", "sShortDate", True, Nothing)
+        RegistryDateFormat = regQuery_A_Key(HKEY_CURRENT_USER, "Control Panel\International", "sShortDate", True, Nothing)
         ' Any one test sets the flag. Example: CurrentVersion "6.1" gives Val 6.1, which is at
         ' least 6, so the flag is set even if the product name matches nothing. "5.1" with an XP
         ' product name leaves it False. The flag is never cleared here.
