@@ -371,7 +371,7 @@ derror:
         If MyTesting Then Stop : Resume
         ' For any other error, answering Yes sets ThisLog, so later calls skip the log entirely.
         retB = MsgBox("Error log had fatal error and will not be used. OK? ", MsgBoxStyle.YesNo, Title:=Nothing)
-        ThisLog = CBool(retB = vbYes)
+        ThisLog = (retB = vbYes)
     End Sub
 
     ''' <summary>

@@ -76,17 +76,17 @@ Partial Module CommonM
         iniChanged = True
         ' Only frmMain gets True in the first flag and only frmSettings, written last, gets True
         ' in the second, so these forms keep their places in the order.
-        SaveSettingsDoIt(frmMain, CBool(1), CBool(0), pJustDump, pFFn)
-        SaveSettingsDoIt(frmInternal, CBool(0), CBool(0), pJustDump, pFFn)
+        SaveSettingsDoIt(frmMain, True, False, pJustDump, pFFn)
+        SaveSettingsDoIt(frmInternal, False, False, pJustDump, pFFn)
         ' FTP and HTTP settings forms are written only when thisPV is 8 or more.
         If thisPV >= 8 Then
-            SaveSettingsDoIt(frmFTPSettings, CBool(0), CBool(0), pJustDump, pFFn)
-            SaveSettingsDoIt(frmHTTPSettings, CBool(0), CBool(0), pJustDump, pFFn)
+            SaveSettingsDoIt(frmFTPSettings, False, False, pJustDump, pFFn)
+            SaveSettingsDoIt(frmHTTPSettings, False, False, pJustDump, pFFn)
         End If
-        SaveSettingsDoIt(frmSettingsBase, CBool(0), CBool(0), pJustDump, pFFn)
-        If thisPV >= 9 Then SaveSettingsDoIt(frmQBFiles, CBool(0), CBool(0), pJustDump, pFFn)
-        SaveSettingsDoIt(frmListMappings, CBool(0), CBool(0), pJustDump, pFFn)
-        SaveSettingsDoIt(frmSettings, CBool(0), CBool(1), pJustDump, pFFn)
+        SaveSettingsDoIt(frmSettingsBase, False, False, pJustDump, pFFn)
+        If thisPV >= 9 Then SaveSettingsDoIt(frmQBFiles, False, False, pJustDump, pFFn)
+        SaveSettingsDoIt(frmListMappings, False, False, pJustDump, pFFn)
+        SaveSettingsDoIt(frmSettings, False, True, pJustDump, pFFn)
         FileClose(9)
         ' The cache rewrite is skipped on a dump, when caching is unchecked, or when thisPV is
         ' below 7.

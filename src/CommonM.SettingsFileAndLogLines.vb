@@ -263,7 +263,7 @@ ErrTryAgain:
 
                                 CLST = CType(intctl, CheckedListBox)
                                 For iz = 0 To CLST.Items.Count - 1
-                                    NamS = CStr(Val & "(" & CStr(idx) & ")" & "[" & CLST.Items(iz) & "]" & "=" & CLST.GetItemChecked(iz))
+                                    NamS = Val & "(" & CStr(idx) & ")" & "[" & CLST.Items(iz) & "]" & "=" & CLST.GetItemChecked(iz)
                                     PrintLine(IniFileNo, NamS)
                                     IniAR(iniNdx) = NamS
                                     iniSvCnt = iniSvCnt + 1
