@@ -20,8 +20,6 @@ Module BoxM
     ByRef pTop As Integer, ByRef pLeft As Integer, ByRef gBoxAR() As String,
     Optional ByRef pDontAskAgain As Boolean = False, Optional ByRef pModal As Compatibility.VB6.FormShowConstants = Compatibility.VB6.FormShowConstants.Modal,
     Optional ByRef pAdvanced As Boolean = False) As MsgBoxResult
-        Dim rv As MsgBoxResult
-
         gLbl = pLab
         gBtn = pBtns
         gTtle = pTtle
@@ -38,7 +36,6 @@ Module BoxM
         Else
             frmBox.Show()
         End If
-        rv = retB
-        MyBox = rv
+        MyBox = retB
     End Function
 End Module

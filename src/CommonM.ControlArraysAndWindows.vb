@@ -410,13 +410,11 @@ ErrorHandler:
         Dim DLreturn As Integer
         Dim SourcePath As String = ""
         Dim destPath As String = ""
-        Dim RetStat As Boolean
 
         SavePath = LorveTorProdExePath
         If pURL = "" Then pURL = "https://www.softwarevendor.example/" & pSubFolder
         If pSavePath <> "" Then SavePath = pSavePath
-        RetStat = GetWebFile(pURL & pMod, SavePath & pMod, SourcePath, destPath, False, pOutReason)
-        Return RetStat
+        Return GetWebFile(pURL & pMod, SavePath & pMod, SourcePath, destPath, False, pOutReason)
 
     End Function
 

@@ -219,7 +219,6 @@ ErrorHandler:
         'change month/day
         'This should be called with entries like received date but not with transaction date etc which should be mm/dd
         Dim Res As String = ""
-        Dim RevD As String
         Dim s2 As String
         Dim o1 As String()
         Dim ii As Integer
@@ -230,8 +229,7 @@ ErrorHandler:
         o1 = Split(pS, "/")
         ii = UBound(o1)
         If ii = 2 Then
-            RevD = o1(1) + "/" + o1(0) + "/" + o1(2)
-            Res = RevD
+            Res = o1(1) + "/" + o1(0) + "/" + o1(2)
         End If
 
 Exitfunction:

@@ -135,9 +135,7 @@ DoErr1:
 
         If ParsingDlm <> "," Then
             If frmInternal.chkDontUseParseCSV.Checked = True Or ParsingDlm = t Or ParsingDlm = "" Then ' you can simplepare at csv using csv parser line or simple one below but the first is fine for tab at parse it... you could say it to look at next col in qb with two following "" for blank line which seems better
-                Dim ParseItPrevBol As Boolean
-                ParseItPrevBol = ParseItPrev(pS, pFlds, pDLM, pStartNo, pOkToRedim) 'convert csv tonextQBcol parse to tab or sep char parse
-                Return ParseItPrevBol
+                Return ParseItPrev(pS, pFlds, pDLM, pStartNo, pOkToRedim) 'convert csv tonextQBcol parse to tab or sep char parse
             End If
         End If
 

@@ -328,7 +328,6 @@ L_ERR:
     ByRef pName As Object, Optional ByRef pAmt As Object = "") As Boolean
         On Error GoTo L_ERR
         Const cProcName As String = "CacheTransAddTo"  'this procname duplicates the function name
-        Dim retval As Boolean
 
         If Not frmSettingsBase.chkCacheTransReportEnabled.Checked Then
             Exit Function
@@ -347,8 +346,7 @@ L_ERR:
         CacheTransRptAR(CacheTransRptNdx, CacheTransRptDateCol) = pDate
         CacheTransRptAR(CacheTransRptNdx, CacheTransRptAmtCol) = pAmt
         CacheTransRptNdx = CacheTransRptNdx + 1
-        retval = True
-        CacheTransAddTo = retval
+        CacheTransAddTo = True
         Exit Function
 
 L_ERR:
