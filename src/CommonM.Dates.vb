@@ -220,16 +220,16 @@ ErrorHandler:
         'This should be called with entries like received date but not with transaction date etc which should be mm/dd
         Dim Res As String = ""
         Dim s2 As String
-        Dim o1 As String()
+        Dim DatePartsAR As String()
         Dim ii As Integer
         s2 = Trim(pS)
         If s2 = "" Then GoTo Exitfunction
         Res = pS
 
-        o1 = Split(pS, "/")
-        ii = UBound(o1)
+        DatePartsAR = Split(pS, "/")
+        ii = UBound(DatePartsAR)
         If ii = 2 Then
-            Res = o1(1) + "/" + o1(0) + "/" + o1(2)
+            Res = DatePartsAR(1) + "/" + DatePartsAR(0) + "/" + DatePartsAR(2)
         End If
 
 Exitfunction:

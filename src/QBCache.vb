@@ -534,8 +534,8 @@ LocalErr:
     ''' adding anything, so ItemXndx grows only for stored rows.
     ''' </summary>
     Private Function DoItemBuildIIF() As Boolean
-        Dim po As String
-        Dim aas As String
+        Dim InvItemType As String
+        Dim FlagYN As String
 
         On Error GoTo LocalErr
 
@@ -548,37 +548,37 @@ LocalErr:
             If GrpAsmCntL > 1 Then Return True
         End If
 
-        GetFldSNdxIfThere(po, fINVITEMTYPE, False, False, True)
+        GetFldSNdxIfThere(InvItemType, fINVITEMTYPE, False, False, True)
 
         ' Called before the hidden and name checks, so the arrays are sized for ItemXndx even when
         ' the row is then skipped.
         Call CheckItemXBounds(False, 2000, 1000, -33)
 
-        GetFldSNdxIfThere(aas, pgmfHidden, True, False, True)
+        GetFldSNdxIfThere(FlagYN, pgmfHidden, True, False, True)
 
-        Dim AssembleItemsSubFN As String = Flds(sNdxAR(pgmFName))
+        Dim FullName As String = Flds(sNdxAR(pgmFName))
 
         ' A hidden flag of "Y" or an empty name leaves ItemXndx unchanged, so the next row reuses
         ' the slot.
-        If aas = "Y" Or AssembleItemsSubFN = "" Then Return True
+        If FlagYN = "Y" Or FullName = "" Then Return True
 
-        Dim AssembARI As Integer
-        Dim SBasAssembleItems As String
+        Dim LastNameNdx As Integer
+        Dim ShortName As String
 
-        SBasAssembleItems = AssembleItemsSubFN
+        ShortName = FullName
 
         ' The leaf of a colon-separated full name becomes the short name. "Parent:Child:Leaf"
         ' gives sAR a UBound of 2, so ItemXNameAR gets "Leaf" while ItemXFNAR keeps the whole
         ' path; a name without colons is used for both.
-        sAR = Split(AssembleItemsSubFN, ":")
+        sAR = Split(FullName, ":")
 
-        AssembARI = UBound(sAR)
+        LastNameNdx = UBound(sAR)
 
-        If AssembARI > 0 Then SBasAssembleItems = sAR(AssembARI)
+        If LastNameNdx > 0 Then ShortName = sAR(LastNameNdx)
 
-        ItemXFNAR(ItemXndx) = AssembleItemsSubFN
+        ItemXFNAR(ItemXndx) = FullName
 
-        ItemXNameAR(ItemXndx) = SBasAssembleItems
+        ItemXNameAR(ItemXndx) = ShortName
 
         ' Each of the two name arrays falls back to the other, so neither is left empty when one
         ' of them has a value.
@@ -597,11 +597,11 @@ LocalErr:
         ' The pass-through flag is read first, and the bought-and-sold flag only when the first is
         ' empty. A "Y" in either marks the item as sales-and-purchase, and nothing here sets that
         ' flag back to False.
-        GetFldSNdxIfThere(aas, fISPASSEDTHRU, True, False, True)
+        GetFldSNdxIfThere(FlagYN, fISPASSEDTHRU, True, False, True)
 
-        If aas = "" Then GetFldSNdxIfThere(aas, fIsBoughtAndSold, True, False, True)
+        If FlagYN = "" Then GetFldSNdxIfThere(FlagYN, fIsBoughtAndSold, True, False, True)
 
-        If aas = "Y" Then ItemXSalesAndPurchaseAR(ItemXndx) = True
+        If FlagYN = "Y" Then ItemXSalesAndPurchaseAR(ItemXndx) = True
 
         GetFldSNdxIfThere(ItemXPrefVendorAR(ItemXndx), pgmFPrefVend, False, False, True)
 
@@ -613,13 +613,13 @@ LocalErr:
 
         ' GRP and ASSEMBLY rows map straight to their QBFC types and open the group window for the
         ' component rows that follow; all other types go through GetOrirFromIIFInvType.
-        If po = "GRP" Then
+        If InvItemType = "GRP" Then
 
             InGroupBol = True
 
             ItemXTypeOrirAR(ItemXndx) = Interop.QBFC13.ENORItemRet.orirtItemGroupRet
 
-        ElseIf po = "ASSEMBLY" Then
+        ElseIf InvItemType = "ASSEMBLY" Then
 
             InGroupBol = True
 
@@ -627,7 +627,7 @@ LocalErr:
 
         Else
 
-            ItemXTypeOrirAR(ItemXndx) = GetOrirFromIIFInvType(po)
+            ItemXTypeOrirAR(ItemXndx) = GetOrirFromIIFInvType(InvItemType)
 
         End If
 
@@ -663,9 +663,9 @@ LocalErr:
     ''' </summary>
     Private Function DoCustomerBuildIIF() As Boolean
         On Error GoTo LocalErr
-        Dim AssembleItemsSubFN As String
-        Dim AssembARI As Integer
-        Dim SBasAssembleItems As String
+        Dim FullName As String
+        Dim LastNameNdx As Integer
+        Dim ShortName As String
 
 
         lblMsgCurr.Text = "Build Customer Lists From Cache Started "
@@ -673,23 +673,23 @@ LocalErr:
         Call CheckCustomerBounds(False, 20, 100, -9, "")
 
         ' sNdxAR(pgmFName) is the name column that GetDynaNdxAR chose for the current record type.
-        AssembleItemsSubFN = Flds(sNdxAR(pgmFName))
+        FullName = Flds(sNdxAR(pgmFName))
 
-        If AssembleItemsSubFN = "" Then Return True
+        If FullName = "" Then Return True
 
-        SBasAssembleItems = AssembleItemsSubFN
+        ShortName = FullName
 
-        sAR = Split(AssembleItemsSubFN, ":")
+        sAR = Split(FullName, ":")
 
-        AssembARI = UBound(sAR)
+        LastNameNdx = UBound(sAR)
 
         ' As for items, "Parent:Job" gives CustomerNameAR the value "Job" and CustomerFNAR the
         ' value "Parent:Job".
-        If AssembARI > 0 Then SBasAssembleItems = sAR(AssembARI)
+        If LastNameNdx > 0 Then ShortName = sAR(LastNameNdx)
 
-        CustomerFNAR(CustNdx) = AssembleItemsSubFN
+        CustomerFNAR(CustNdx) = FullName
 
-        CustomerNameAR(CustNdx) = SBasAssembleItems
+        CustomerNameAR(CustNdx) = ShortName
 
         GetIfThere(CustomerListIDAR(CustNdx), sNdxAR, pgmFListID, Flds, False, 0, False, True, True, True, True)
 
@@ -739,26 +739,26 @@ LocalErr:
     Private Function DoVendorBuildIIF() As Boolean
         On Error GoTo LocalErr
 
-        Dim AssembleItemsSubFN As String
-        Dim AssembARI As Integer
-        Dim SBasAssembleItems As String
+        Dim FullName As String
+        Dim LastNameNdx As Integer
+        Dim ShortName As String
 
         Call CheckVendorBounds(False, 500, 100, -9, False)
 
 
         ' Vendors keep the full colon-separated name in VendorNameAR, unlike customers and items,
         ' which also keep a separate leaf name.
-        AssembleItemsSubFN = Flds(sNdxAR(pgmFName))
+        FullName = Flds(sNdxAR(pgmFName))
 
-        If AssembleItemsSubFN <> "" Then
+        If FullName <> "" Then
 
-            sAR = Split(AssembleItemsSubFN, ":")
+            sAR = Split(FullName, ":")
 
-            AssembARI = UBound(sAR)
+            LastNameNdx = UBound(sAR)
 
-            If AssembARI > 0 Then SBasAssembleItems = sAR(AssembARI)
+            If LastNameNdx > 0 Then ShortName = sAR(LastNameNdx)
 
-            VendorNameAR(VendorNdx) = AssembleItemsSubFN
+            VendorNameAR(VendorNdx) = FullName
 
             GetFldSNdxIfThere(VendorListIDAR(VendorNdx), pgmFListID, False, False, True)
 

@@ -48,12 +48,12 @@ Public Module WinApi
     ''' or out of the topmost band; it moves to x, y unless wFlags has SWP_NOMOVE (2) and takes size
     ''' cx, cy unless wFlags has SWP_NOSIZE (1). Nonzero when the window was found.
     ''' </summary>
-    Public Function SetWindowPos(ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags_ As Integer) As Integer
+    Public Function SetWindowPos(ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
         Dim F As Form = TryCast(Control.FromHandle(New IntPtr(hwnd)), Form)
         If F Is Nothing Then Return 0
         If hWndInsertAfter = -1 OrElse hWndInsertAfter = -2 Then F.TopMost = (hWndInsertAfter = -1)
-        If (wFlags_ And 2) = 0 Then F.Location = New Drawing.Point(x, y)
-        If (wFlags_ And 1) = 0 Then F.Size = New Drawing.Size(cx, cy)
+        If (wFlags And 2) = 0 Then F.Location = New Drawing.Point(x, y)
+        If (wFlags And 1) = 0 Then F.Size = New Drawing.Size(cx, cy)
         Return 1
     End Function
 
