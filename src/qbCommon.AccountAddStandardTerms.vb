@@ -11,7 +11,7 @@ Partial Module qbCommon
     ''' Tracks recursion depth in AccountAddSub: it goes up on entry, and DoneWithAddSub takes it
     ''' down on every exit; a negative value makes a call skip straight to the exit.
     ''' </summary>
-    Dim bp As Integer
+    Dim AccountAddDepth As Integer
     ''' <summary>
     ''' Adds one account whose name may be a colon-separated full path; if AccountQuerySub cannot
     ''' find the parent path, the function calls itself with that path first, so missing levels are
@@ -35,7 +35,7 @@ Partial Module qbCommon
         ' excel file should contain full name of the parent account in the first field
 
         Dim TypeStr As String
-        Dim Typ13 As ENAccountType = TypeOfAccount.qbBank
+        Dim AcctType As ENAccountType = TypeOfAccount.qbBank
 
         Dim wrkSubs() As String
         Dim wrkSubs2() As String
@@ -54,11 +54,11 @@ Partial Module qbCommon
         AccountAddSub = False
 
         ' A blank name counts as success, so a recursive parent add with an empty path does not
-        ' abort the child. bp is raised here because DoneWithAddSub always lowers it.
+        ' abort the child. AccountAddDepth is raised here because DoneWithAddSub always lowers it.
         If pName = "" Then
             pOutReason = "Name is blank Parent=" & pParent
             AccountAddSub = True
-            bp += 1
+            AccountAddDepth += 1
             GoTo DoneWithAddSub
         End If
 
@@ -67,8 +67,8 @@ Partial Module qbCommon
 
 
         wrkSubs = Nothing
-        If bp < 0 Then GoTo DoneWithAddSub
-        bp += 1
+        If AccountAddDepth < 0 Then GoTo DoneWithAddSub
+        AccountAddDepth += 1
 
         ' Removes spaces around colons before splitting: "Assets : Bank" first becomes "Assets
         ' :Bank" and then "Assets:Bank".
@@ -93,7 +93,7 @@ Partial Module qbCommon
         ' reference is sent.
         If LastColon = 0 Then
             TypeStr = pTypeStr
-            If TypeStr <> "" Then Typ13 = TypeOfAccount.qbUNDEF
+            If TypeStr <> "" Then AcctType = TypeOfAccount.qbUNDEF
         Else
 
             ' For "Expenses:Travel:Air", NewAccName becomes "Air" and ParentName becomes
@@ -114,7 +114,7 @@ Partial Module qbCommon
             ' If no type text is supplied, "BANK" becomes the type text used to derive a missing
             ' parent's type.
             TypeStr = pTypeStr                 ' OK for old formats where type was in file
-            Typ13 = TypeOfAccount.qbUNDEF
+            AcctType = TypeOfAccount.qbUNDEF
             If TypeStr = "" Then TypeStr = "BANK"
             If wrkLen > 0 Then
                 NewAccName = wrkSubs2(wrkLen)
@@ -145,8 +145,8 @@ Partial Module qbCommon
                 ' passed, so the child always matches its parent.
                 TypeStr = AccountRet.AccountType.GetAsString
                 TypeStr = UCase(TypeStr)
-                Typ13 = AccountRet.AccountType.GetValue()
-                pType = Typ13
+                AcctType = AccountRet.AccountType.GetValue()
+                pType = AcctType
 
             End If
 
@@ -154,12 +154,12 @@ Partial Module qbCommon
         End If
 
         ' A non-negative pType wins. Otherwise the type is derived from TypeStr, but only while
-        ' Typ13 is still negative (qbUNDEF is set on the colon path).
+        ' AcctType is still negative (qbUNDEF is set on the colon path).
         If pType > -1 Then
-            Typ13 = pType
+            AcctType = pType
         Else
-            If Typ13 < 0 Then
-                Typ13 = AccountTypeFromStr(TypeStr, pType)
+            If AcctType < 0 Then
+                AcctType = AccountTypeFromStr(TypeStr, pType)
             End If
         End If
 
@@ -190,7 +190,7 @@ Partial Module qbCommon
         ' without one.
         If Len(ParentName) > 0 Then AccountAdd.ParentRef.FullName.SetValue(ParentName)
 
-        AccountAdd.AccountType.SetValue(Typ13)
+        AccountAdd.AccountType.SetValue(AcctType)
 
         QBSetVal(AccountAdd.BankNumber, pBankNum)
         QBSetVal(AccountAdd.Desc, pDesc)
@@ -268,10 +268,10 @@ Partial Module qbCommon
 
 DoneWithAddSub:
 
-        ' Every path ends here, including TrapErr through Resume and the bp < 0 early exit, so the
+        ' Every path ends here, including TrapErr through Resume and the AccountAddDepth < 0 early exit, so the
         ' decrement pairs with the increments made on entry.
-        bp -= 1
-        fnDebug("Account Add Sub Exit " & AccountAddSub & " " & pOutReason & " level=" & bp & " name=" & pName & " type=" & Typ13 & " ParType=" & ParTyp & "/" & TypeStr & " ParentName=" & wrkParName, 5)
+        AccountAddDepth -= 1
+        fnDebug("Account Add Sub Exit " & AccountAddSub & " " & pOutReason & " level=" & AccountAddDepth & " name=" & pName & " type=" & AcctType & " ParType=" & ParTyp & "/" & TypeStr & " ParentName=" & wrkParName, 5)
 
         ' On success, the ListID from the shared Response's Detail is logged; if this call sent no
         ' request, or Response or its Detail is Nothing, only a debug line is written.
@@ -349,7 +349,7 @@ TrapErr:
         End If
         ' The depth counter is kept at one or more before resuming at the common exit, so this record is skipped
         ' and the function returns False unless it was already set True.
-        If bp < 1 Then bp = 1
+        If AccountAddDepth < 1 Then AccountAddDepth = 1
         Resume DoneWithAddSub ' it is a serious error, ignore this one record'
 
     End Function

@@ -97,8 +97,8 @@ Partial Module qbCommon
             QBAddVal(CheckQuery.ORTxnQuery.TxnFilter.EntityFilter.OREntityFilter.ListIDList, pListID, False)
         End If
 
-        Dim tmp33 As Object
-        tmp33 = RequestMsgSetQ.ToXMLString
+        Dim RequestXml As Object
+        RequestXml = RequestMsgSetQ.ToXMLString
         ' DoRequests sends the message set to QuickBooks and waits for the reply.
         ResponseMsgSetQ = QBSessionManager.DoRequests(RequestMsgSetQ)
         rsList = ResponseMsgSetQ.ResponseList

@@ -183,45 +183,45 @@ CheckVendorBoundsErr:
         On Error GoTo GetItemRetObjFromOrItemRetErr
         ' WhereAT is included in the error message, so it shows how far the function got.
         WhereAT = "GITTSFO starting"
-        Dim o As IORItemRet
+        Dim ORItemRet As IORItemRet
 
-        o = pOrObj
+        ORItemRet = pOrObj
         Dim RetVal As Object
         Dim Type1 As Short
 
         Dim orir1 As ENORItemRet
-        orir1 = o.ortype
+        orir1 = ORItemRet.ortype
         ' pOutOrir is ByRef, so the caller also receives the ortype that chose the branch.
-        If Not IsNothing(pOutOrir) Then pOutOrir = o.ortype
+        If Not IsNothing(pOutOrir) Then pOutOrir = ORItemRet.ortype
         RetVal = Nothing
 
-        ' Example: ortype orirItemServiceRet returns o.ItemServiceRet. An ortype with no case
+        ' Example: ortype orirItemServiceRet returns ORItemRet.ItemServiceRet. An ortype with no case
         ' leaves RetVal as Nothing, and Nothing is returned.
         Select Case orir1
             Case ENORItemRet.orirItemInventoryRet
-                RetVal = o.ItemInventoryRet
+                RetVal = ORItemRet.ItemInventoryRet
             Case ENORItemRet.orirItemInventoryAssemblyRet
-                RetVal = o.ItemInventoryAssemblyRet
+                RetVal = ORItemRet.ItemInventoryAssemblyRet
             Case ENORItemRet.orirItemNonInventoryRet
-                RetVal = o.ItemNonInventoryRet
+                RetVal = ORItemRet.ItemNonInventoryRet
             Case ENORItemRet.orirItemServiceRet
-                RetVal = o.ItemServiceRet
+                RetVal = ORItemRet.ItemServiceRet
             Case ENORItemRet.orirItemSubtotalRet
-                RetVal = o.ItemSubtotalRet
+                RetVal = ORItemRet.ItemSubtotalRet
             Case ENORItemRet.orirItemSalesTaxRet
-                RetVal = o.ItemSalesTaxRet
+                RetVal = ORItemRet.ItemSalesTaxRet
             Case ENORItemRet.orirItemSalesTaxGroupRet
-                RetVal = o.ItemSalesTaxGroupRet
+                RetVal = ORItemRet.ItemSalesTaxGroupRet
             Case ENORItemRet.orirItemPaymentRet
-                RetVal = o.ItemPaymentRet
+                RetVal = ORItemRet.ItemPaymentRet
             Case ENORItemRet.orirItemGroupRet
-                RetVal = o.ItemGroupRet
+                RetVal = ORItemRet.ItemGroupRet
             Case ENORItemRet.orirItemOtherChargeRet
-                RetVal = o.ItemOtherChargeRet
+                RetVal = ORItemRet.ItemOtherChargeRet
             Case ENORItemRet.orirItemDiscountRet
-                RetVal = o.ItemDiscountRet
+                RetVal = ORItemRet.ItemDiscountRet
             Case ENORItemRet.orirItemFixedAssetRet
-                RetVal = o.ItemFixedAssetRet
+                RetVal = ORItemRet.ItemFixedAssetRet
 
             Case Else
 

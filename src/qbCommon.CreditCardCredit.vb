@@ -117,8 +117,8 @@ L0:
             QBSetVal(ORItemLineAdd.ItemLineAdd.OverrideItemAccountRef.FullName, pAccnt, False, False, False, "", False, False, "")
             QBSetVal(ORItemLineAdd.ItemLineAdd.Quantity, pQty, False, False, False, "", False, False, "")
             If pBillable <> "" Then
-                Dim RE As ENBillableStatus = BillableFromString(pBillable)
-                ORItemLineAdd.ItemLineAdd.BillableStatus.SetValue(RE)
+                Dim Billable As ENBillableStatus = BillableFromString(pBillable)
+                ORItemLineAdd.ItemLineAdd.BillableStatus.SetValue(Billable)
             End If
         Else
             ExpenseLineAdd = CreditCardCreditAdd.ExpenseLineAddList.Append
@@ -128,8 +128,8 @@ L0:
             QBSetVal(ExpenseLineAdd.CustomerRef.FullName, pCustomer, False, False, False, "", False, False, "")
             QBSetVal(ExpenseLineAdd.Memo, pMemo, False, False, False, "", False, False, "")
             If pBillable <> "" Then
-                Dim RE As ENBillableStatus = BillableFromString(pBillable)
-                ExpenseLineAdd.BillableStatus.SetValue(RE)
+                Dim Billable As ENBillableStatus = BillableFromString(pBillable)
+                ExpenseLineAdd.BillableStatus.SetValue(Billable)
             End If
         End If
 

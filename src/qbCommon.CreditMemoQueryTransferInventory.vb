@@ -167,7 +167,7 @@ Partial Module qbCommon
             Dim RefNo2 As String
             Dim RefNo3 As String
             Dim gcnt As Object
-            Dim asd As Object
+            Dim LinkedTxnDate As Object
             TxnType = ""
             RefNo2 = ""
             ' Look for linked Txns
@@ -175,12 +175,12 @@ Partial Module qbCommon
                 For gcnt = 0 To CreditMemoRet.LinkedTxnList.Count - 1
                     TxnType = ""
                     RefNo2 = ""
-                    asd = CreditMemoRet.LinkedTxnList.GetAt(gcnt).TxnDate.GetValue
-                    Reason = asd
+                    LinkedTxnDate = CreditMemoRet.LinkedTxnList.GetAt(gcnt).TxnDate.GetValue
+                    Reason = LinkedTxnDate
                     ' The date text is split on "/" into Flds. Pieces 0, 1 and 2 feed the day
                     ' count below.
                     ParseIt(Reason, Flds, "/", True, 30, True, 0)
-                    asd = Reason
+                    LinkedTxnDate = Reason
                     RefNo3 = Flds(0)
                     DocNumber = Flds(1)
                     ttcnt = Flds(2)
@@ -192,7 +192,7 @@ Partial Module qbCommon
                     End If
                     RefNo3 = (RefNo3 * 12) + DocNumber + (ttcnt * 366)
                     TxnType = CreditMemoRet.LinkedTxnList.GetAt(gcnt).TxnType.GetValue
-                    asd = CreditMemoRet.LinkedTxnList.GetAt(gcnt).TxnDate.GetValue
+                    LinkedTxnDate = CreditMemoRet.LinkedTxnList.GetAt(gcnt).TxnDate.GetValue
                     RefNo2 = CreditMemoRet.LinkedTxnList.GetAt(gcnt).RefNumber.GetValue
                 Next gcnt
             End If

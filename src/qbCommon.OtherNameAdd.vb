@@ -27,8 +27,8 @@ Partial Module qbCommon
         pOutListID = ""
         SalesRepRet = Nothing
         Dim i As Short
-        Dim o As IMsgSetRequest
-        Dim t As IMsgSetResponse
+        Dim RequestMsgSet As IMsgSetRequest
+        Dim ResponseMsgSet As IMsgSetResponse
         Dim x As String
         CommonM.fnDebug("Other Name Add Sub Entered Name=" & pName, 5, False, True, True)
         QBOpen("", "", ENOpenMode.omDontCare, ENConnectionType.ctLocalQBD, True, "")
@@ -39,10 +39,10 @@ Partial Module qbCommon
         End If
         ' One request set holds only this single add, which is why the response is later read at
         ' index 0.
-        o = QBSessionManager.CreateMsgSetRequest(QBCountry, qbMaj, qbMin)
-        o.ClearRequests()
-        o.Attributes.OnError = ENRqOnError.roeStop
-        OtherNameAdd = o.AppendOtherNameAddRq()
+        RequestMsgSet = QBSessionManager.CreateMsgSetRequest(QBCountry, qbMaj, qbMin)
+        RequestMsgSet.ClearRequests()
+        RequestMsgSet.Attributes.OnError = ENRqOnError.roeStop
+        OtherNameAdd = RequestMsgSet.AppendOtherNameAddRq()
         OtherNameAdd.Name.SetValue(pName)
         ' pAddObj is late-bound under Option Strict Off. When it is given, only its address fields
         ' go into the request, and the phone, contact, name, e-mail and notes parameters are used
@@ -104,9 +104,9 @@ Partial Module qbCommon
                 End If
             End If
         End If
-        t = QBSessionManager.DoRequests(o)
+        ResponseMsgSet = QBSessionManager.DoRequests(RequestMsgSet)
         ' DoRequests returns one response per appended request, and only one was appended.
-        Response = t.ResponseList.GetAt(0)
+        Response = ResponseMsgSet.ResponseList.GetAt(0)
         StatusCode = Response.StatusCode
         StatusMessage = Response.StatusMessage
         StatusSeverity = Response.StatusSeverity

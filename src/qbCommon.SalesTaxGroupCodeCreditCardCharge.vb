@@ -258,7 +258,7 @@ ErrorHandler:
         Dim RetOfCreditCardChargeAdd As Boolean
         Dim result As Boolean
         Dim s As String
-        Dim e As ENBillableStatus
+        Dim Billable As ENBillableStatus
 
         result = False
         RetOfCreditCardChargeAdd = result
@@ -274,13 +274,13 @@ ErrorHandler:
         ' error handled below. An empty value leaves the billable status unset on the line.
         If pBillable <> "" Then
             If pBillable = "H" Then
-                e = ENBillableStatus.bsHasBeenBilled
+                Billable = ENBillableStatus.bsHasBeenBilled
             Else
                 B = pBillable
                 If B Then
-                    e = ENBillableStatus.bsBillable
+                    Billable = ENBillableStatus.bsBillable
                 Else
-                    e = ENBillableStatus.bsNotBillable
+                    Billable = ENBillableStatus.bsNotBillable
                 End If
             End If
         End If
@@ -303,7 +303,7 @@ ErrorHandler:
             QBSetVal(ORItemLineAdd.ItemLineAdd.OverrideItemAccountRef.FullName, pAccnt, False, False, False, "", False, False, "")
             QBSetVal(ORItemLineAdd.ItemLineAdd.Quantity, pQty, False, False, False, "", False, False, "")
             If pBillable <> "" Then
-                ORItemLineAdd.ItemLineAdd.BillableStatus.SetValue(e)
+                ORItemLineAdd.ItemLineAdd.BillableStatus.SetValue(Billable)
             End If
         Else  'expense line
             ' An expense line always takes its amount from pAmt, and pDesc becomes the line memo;
@@ -315,7 +315,7 @@ ErrorHandler:
             QBSetVal(ExpenseLineAdd.CustomerRef.FullName, pCustomer, False, False, False, "", False, False, "")
             QBSetVal(ExpenseLineAdd.Memo, pDesc, False, False, False, "", False, False, "")
             If pBillable <> "" Then
-                ExpenseLineAdd.BillableStatus.SetValue(e)
+                ExpenseLineAdd.BillableStatus.SetValue(Billable)
             End If
         End If
         result = True

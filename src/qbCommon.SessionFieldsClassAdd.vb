@@ -60,11 +60,11 @@ Module qbCommon
     ''' Recursion depth for ClassAddSub: raised on entry, lowered at Exit_, and forced to 1 before a
     ''' failing exit so that the decrement leaves it at 0.
     ''' </summary>
-    Private bq As Integer
+    Private ClassAddDepth As Integer
     ''' <summary>
     ''' The same depth counter for ClassAddSubIIF; a blank parent sets it to 1 before leaving, so the decrement leaves it at 0.
     ''' </summary>
-    Private br As Integer
+    Private ClassAddIIFDepth As Integer
 
     ''' <summary>
     ''' Splits a colon-separated full name into leaf and parent path, and adds missing parents first
@@ -97,7 +97,7 @@ Module qbCommon
 
         QBOpen(Full, "", ENOpenMode.omDontCare, ENConnectionType.ctLocalQBD, True, "")    ' If QuickBooks is not open, open it and start the Session
 
-        bq = bq + 1   ' counts levels as it recurses
+        ClassAddDepth = ClassAddDepth + 1   ' counts levels as it recurses
 
         PA = pParent                                ' Save "the" parent
         S = Trim(pName)                            ' Save name - removed parent qualification
@@ -135,13 +135,13 @@ Module qbCommon
             If Not ClassQuerySub(PA, "", Nothing, Nothing, "", Nothing, "") Then
                 ' No. Lets add it
                 If Not ClassAddSub(PA, "", "", Nothing, Nothing, pOutReason) Then     ' add it
-                    ' A failed parent add abandons this level too; setting bq to 1 makes the
+                    ' A failed parent add abandons this level too; setting ClassAddDepth to 1 makes the
                     ' decrement at Exit_ leave it at 0.
-                    bq = 1
+                    ClassAddDepth = 1
                     GoTo Exit_
                 End If
                 ' Now get it again
-                S = Trim(WR(bq - 1))
+                S = Trim(WR(ClassAddDepth - 1))
             End If
         ElseIf i = 0 Then
             ' No. 
@@ -170,7 +170,7 @@ Module qbCommon
         If Not qbDoRequest("ClassAdd", False, RequestMsgSetX, ResponseMsgSetX, False, True, Nothing, False, False, False, "", "", "", True, "", "") Then
             fnDebug("Class Add Sub return from QuickBooks DO BAD ", 5, False, True, True)
             If retB = 2 Then
-                bq = 1 ' BAD OR THREW ERROR BUT NOT RETRY - (RETRY=RETB=1) EXIT OUT OF EVERYTHING
+                ClassAddDepth = 1 ' BAD OR THREW ERROR BUT NOT RETRY - (RETRY=RETB=1) EXIT OUT OF EVERYTHING
             End If
             GoTo Exit_
         Else
@@ -213,10 +213,10 @@ Module qbCommon
         ClassAddSub = True
 
 Exit_:
-        fnDebug("Class Add Sub Exit " & ClassAddSub & " level=" & bq & " " & pOutReason, 5, False, True, True)
+        fnDebug("Class Add Sub Exit " & ClassAddSub & " level=" & ClassAddDepth & " " & pOutReason, 5, False, True, True)
 
         ' Runs on success and on every failure path, since both reach Exit_.
-        bq = bq - 1
+        ClassAddDepth = ClassAddDepth - 1
         ' WRITE LOG RECORD
         If ClassAddSub AndAlso ClassRet IsNot Nothing Then
             ' A failure while reading the ListID moves on rather than re-entering the handler, so
@@ -245,7 +245,7 @@ Err_:
         ' When retB is 2 after the prompt, the main form's label shows that the operation was
         ' canceled.
         If retB = 2 Then aIIFImporterM.FormMain.lblMsg.Text = "Operation Canceled (CAS1231)"
-        bq = 1 ' BAD EXIT OUT OF EVERYTHING
+        ClassAddDepth = 1 ' BAD EXIT OUT OF EVERYTHING
         Resume Exit_
 
     End Function
@@ -293,7 +293,7 @@ Err_:
         End If
         '--------------------------------------------------------------------------------------------------'
 
-        br = br + 1   ' counts levels as it recurses
+        ClassAddIIFDepth = ClassAddIIFDepth + 1   ' counts levels as it recurses
 
         PA = pParent                                ' Save "the" parent
 
@@ -320,7 +320,7 @@ Err_:
                 Msg = "Item Inventory add sub - Parent is blank err:"
                 DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt - 1 & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
                 ' After the decrement at Exit_ the counter reads 0 in the debug line.
-                br = 1   ' stop it
+                ClassAddIIFDepth = 1   ' stop it
                 GoTo Exit_
             End If
             PA = LiN
@@ -331,7 +331,7 @@ Err_:
                     GoTo Exit_        ' No penalty - just not added (duplicate or user said don't add)
                 End If
                 ' Now get it again
-                S = Trim(WR(br - 1))
+                S = Trim(WR(ClassAddIIFDepth - 1))
             End If
         ElseIf i = 0 Then
             '   Simple no parent - does it already exist?
@@ -379,9 +379,9 @@ Err_:
 
 Exit_:
         ' Only the paths that reach Exit_ lower the counter; the error handler resets it to 0 and returns directly.
-        br = br - 1
+        ClassAddIIFDepth = ClassAddIIFDepth - 1
 
-        fnDebug("Class Add Sub IIF exit " & ClassAddSubIIF & " " & pOutReason & " level=" & br, 5, False, True, True)
+        fnDebug("Class Add Sub IIF exit " & ClassAddSubIIF & " " & pOutReason & " level=" & ClassAddIIFDepth, 5, False, True, True)
 
         Exit Function
 
@@ -396,7 +396,7 @@ Err_:
 
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
         If retB = 2 Then aIIFImporterM.FormMain.lblMsg.Text = "Operation Canceled (CAS1231)"
-        br = 0
+        ClassAddIIFDepth = 0
         Return False
 
     End Function

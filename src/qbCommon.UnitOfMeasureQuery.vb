@@ -22,7 +22,7 @@ Partial Module qbCommon
         Dim BaseUnitAbbreviation As String
         Dim BaseUnitFullName As String
         On Error GoTo L2
-        Dim i23 As Short
+        Dim DefaultUnitCtr As Short
         Dim ListIDAR() As String
         Dim ArNameOrig() As String
         Dim RelatedTypeAsStr As String
@@ -198,14 +198,14 @@ Partial Module qbCommon
                     Dim V3Abv As String = ""
 
                     If DefaultUnitList IsNot Nothing Then
-                        i23 = DefaultUnitList.Count
-                        fnDebug("UOMQS, default count=" & i23, 5, False, True, True)
-                        For i23 = 0 To DefaultUnitList.Count - 1
-                            WhereAT = "UOMQS, default ndx=" & i23 & " UOMNdx=" & UOMNdx
+                        DefaultUnitCtr = DefaultUnitList.Count
+                        fnDebug("UOMQS, default count=" & DefaultUnitCtr, 5, False, True, True)
+                        For DefaultUnitCtr = 0 To DefaultUnitList.Count - 1
+                            WhereAT = "UOMQS, default ndx=" & DefaultUnitCtr & " UOMNdx=" & UOMNdx
                             V = Nothing
                             V2 = Nothing
                             V3 = Nothing
-                            DefaultUnitRet = DefaultUnitList.GetAt(i23)
+                            DefaultUnitRet = DefaultUnitList.GetAt(DefaultUnitCtr)
 
                             V3Abv = DefaultUnitRet.Unit.GetValue()
                             aUsedFor = DefaultUnitRet.UnitUsedFor.GetAsString()
@@ -220,7 +220,7 @@ Partial Module qbCommon
                             UOMDefaultStrAR(UOMNdx) = UOMDefaultStrAR(UOMNdx) & V2 & vbTab
                             UOMUsedForStrAR(UOMNdx) = UOMUsedForStrAR(UOMNdx) & V1 & vbTab
                             aMaxSuppNdx = aMaxSuppNdx
-                        Next i23
+                        Next DefaultUnitCtr
                     End If
 
                     WhereAT = "UOMQS, Related"

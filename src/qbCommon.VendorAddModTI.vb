@@ -155,8 +155,8 @@ NoAddr:
                 If CommonM.retB = 7 Then CommonM.CloseEnd()
 
             End If
-            Dim xxx As Object
-            xxx = Response.Detail
+            Dim ResponseDetail As Object
+            ResponseDetail = Response.Detail
 VASExit:
             CommonM.fnDebug("Vendor Add Sub Exit " & VendorAddSub & " " & pOutReason & " Name=" & sName, 5, False, True, True)
             Return VendorAddSub

@@ -29,7 +29,7 @@ Partial Module qbCommon
 #End Region
 
     'email errors
-    Private cc As Boolean
+    Private EmailFixDefaultAsked As Boolean
 
     ''' <summary>
     ''' Returns True only when at least one vendor type comes back, and pColl then holds the
@@ -446,11 +446,11 @@ L0:
             fnDebug(sMod, vbLog, False, True, True)
 
             'once asked, dont ask again this session
-            If cc = True Then
+            If EmailFixDefaultAsked = True Then
             Else
-                ' The module flag cc lasts for the whole run, so the question about changing the
+                ' The module flag EmailFixDefaultAsked lasts for the whole run, so the question about changing the
                 ' default is asked at most once per session.
-                cc = True
+                EmailFixDefaultAsked = True
                 jim = "Change the default to always turn off email flag for invalid/missing email addresses?" & vbCrLf & _
                 "Must save the settings to make 'permanent'"
                 sMod = "INFO" & vbTab & jim
@@ -501,8 +501,8 @@ L1:
         Dim iCnt As Integer = 0
 
         Dim iNdx As Integer = Nothing
-        Dim ja = True
-        Dim ja1 = True
+        Dim DoClear = True
+        Dim DoNow = True
         Dim iFile As Short = 0
 
         Dim iR As Integer = Nothing
@@ -513,8 +513,8 @@ L1:
 
         On Error GoTo L2
 
-        ja = True
-        ja1 = True
+        DoClear = True
+        DoNow = True
         iFile = 0
 
         ' The four CMTrnsToPost arrays are parallel, and CMTrnsToPostNdx is the number of entries
@@ -526,25 +526,25 @@ L1:
             s2 = CMTrnsToPostEditSequenceAR(iR)
             s3 = CMTrnsToPostRefNoAR(iR)
             D = CMTrnsToPostAmtAR(iR)
-            ' ja1 is True only for the last entry. With three entries it goes False, False, True.
-            ja1 = iR = CMTrnsToPostNdx - 1
+            ' DoNow is True only for the last entry. With three entries it goes False, False, True.
+            DoNow = iR = CMTrnsToPostNdx - 1
 
             ' When the first miscellaneous option is checked, both flags are forced True on every
             ' entry.
             If frmSettingsBase.lstOptMisc.GetItemChecked(0) Then
-                ja = True ' only print 1st pg
-                ja1 = True
+                DoClear = True ' only print 1st pg
+                DoNow = True
             End If
 
             ' Entries with no TxnID, no edit sequence or a zero amount are skipped, but iFile
             ' still advances for them.
             If s <> "" AndAlso s2 <> "" AndAlso D <> 0.0 Then
-                If PostCreditToInvoice(s, s2, True, D, TheCMTxnID, ja, ja1, "", "", True, True, pOutReason) = False Then
+                If PostCreditToInvoice(s, s2, True, D, TheCMTxnID, DoClear, DoNow, "", "", True, True, pOutReason) = False Then
                     ' A failed post stops the loop only when retB is vbCancel. Any other failure
                     ' moves on to the next entry.
                     If retB = vbCancel Then GoTo L1
                 Else
-                    If ja1 Then 'cnt only 1st pg
+                    If DoNow Then 'cnt only 1st pg
                         ' The invoice is read from the global Response, which is the last reply
                         ' received.
                         InvoiceRet = Response.Detail
@@ -557,8 +557,8 @@ L1:
                 CMTrnsToPostEditSequenceAR(iR) = ""
 
                 'tho only print if changed
-                If ja1 Then
-                    ja = False 'ok now only want the numbers printed here..
+                If DoNow Then
+                    DoClear = False 'ok now only want the numbers printed here..
                 End If
             End If
             iFile += 1
