@@ -80,11 +80,11 @@ Partial Module qbCommon
 
         DoEvents()
 
-        ' A pending stop request is consumed here, and retB is set to 2, the same value the
+        ' A pending stop request is consumed here, and retB is set to vbCancel, the same value the
         ' prompts leave on Cancel.
         If bStop = True Then
             bStop = False
-            retB = 2
+            retB = vbCancel
             GoTo DoneWithAddSub
         End If
         wrkSubs = Split(wrkName, ":")
@@ -233,9 +233,9 @@ Partial Module qbCommon
                     DoErrorsNoReturnCancel(Msg, Msg & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation",
                                            MsgBoxStyle.YesNo, 7, , , True, True)
 
-                    ' retB 2 leaves the loop with the result still False. The other answers go on
+                    ' retB vbCancel leaves the loop with the result still False. The other answers go on
                     ' to count the error and dump the response and request XML to the debug log.
-                    If retB = 2 Then Exit For     ' they clicked cancel'
+                    If retB = vbCancel Then Exit For     ' they clicked cancel'
 
                     ' TheCountsAr(5) tallies failed adds. TheCountsAr(6) below tallies successes,
                     ' counting only the first response.
@@ -344,7 +344,7 @@ TrapErr:
         DoErrorsNoReturnCancel(Msg, "CRITICAL" & Msg, "YES to continue, NO to terminate, Cancel to cancel operation",
                                vbYesNo, 7, , , True, True)
 
-        If retB = 2 Then
+        If retB = vbCancel Then
             FormMain.lblMsg.Text = "Cancelled (AAS006117)"
         End If
         ' The depth counter is kept at one or more before resuming at the common exit, so this record is skipped
@@ -523,7 +523,7 @@ TrapErr:
         ' as the reason and returns False.
         DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation",
                                vbYesNoCancel, 7, , , True, 1, True)
-        If retB = 2 Then
+        If retB = vbCancel Then
             FormMain.lblMsg.Text = "Operation Canceled (STAS1231)"
 
         End If

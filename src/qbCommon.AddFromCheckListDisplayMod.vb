@@ -98,10 +98,10 @@ Function EmployeeAddFromCheckSub(ByRef pName As String, Optional ByRef pFName As
         ' so a warning-level status falls through and is treated as a success.
         If StatusCode > 1 AndAlso StatusSeverity = "Error" Then
             Msg = "Error Adding Employee name " & pName & vbCrLf & Msg
-            ' The function returns False whichever button is chosen; retB of 2 only changes the
+            ' The function returns False whichever button is chosen; retB of vbCancel only changes the
             ' status label.
             DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & Row & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
-            If retB = 2 Then
+            If retB = vbCancel Then
                 FormMain.lblMsg.Text = "Operation Canceled (ONAS03323)"
             End If
             EmployeeAddFromCheckSub = False
@@ -124,7 +124,7 @@ ERROR_HANDLER:
     If MyTesting Then Debugger.Break() : Resume 'done
     ' An unexpected error is reported like a failed add and also returns False.
     DoErrorsNoReturnCancel(Msg, "ERROR" & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
-    If retB = 2 Then
+    If retB = vbCancel Then
         FormMain.lblMsg.Text = "Cancelled (EAS004193) " & Msg
     End If
     EmployeeAddFromCheckSub = False
@@ -145,11 +145,11 @@ Function OtherNameAddFromCheckSub(ByVal pName As String, Optional pAddrAR As Str
         pOutReason = "Blank Name"
     Else
         ' DoEvents lets the form process a stop click before the request is sent. If bStop is set,
-        ' retB is forced to 2 and nothing is added.
+        ' retB is forced to vbCancel and nothing is added.
         DoEvents()      '3.7.3.8
         If bStop Then
             bStopIgnore = True
-            retB = 2
+            retB = vbCancel
         Else
             RequestMsgSetC.ClearRequests()              'empty out ram
             OtherNameAdd = RequestMsgSetC.AppendOtherNameAddRq() 'IOtherNameAdd       'Create an OtherNameAdd request in the request msg set.
@@ -189,7 +189,7 @@ Function OtherNameAddFromCheckSub(ByVal pName As String, Optional pAddrAR As Str
             If StatusCode > 1 Then
                 pOutReason = "Error Adding other name " & pName & vbCrLf & Msg
                 DoErrorsNoReturnCancel(pOutReason, "WARNING" & vbTab & Row & vbTab & pName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
-                If retB = 2 Then
+                If retB = vbCancel Then
                     FormMain.lblMsg.Text = "Operation Canceled (ONAS03323)"
                 End If
             Else

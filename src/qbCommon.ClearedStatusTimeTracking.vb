@@ -277,7 +277,7 @@ GetItemRetObjFromOrItemRetErr:
 
         On Error GoTo TimeTrackingAddSubErr
 
-        ' retB is reset here because it is tested after the prompts below; a value of 2 abandons
+        ' retB is reset here because it is tested after the prompts below; a value of vbCancel abandons
         ' the add.
         retB = 0
         pOutReason = ""
@@ -323,9 +323,9 @@ DateLine:
         If FullD <> "" Then
             If Not FixDate(D, FullD, False, Reason) Then
                 DoErrorsNoReturnCancelStop(Reason, "ERROR" & vbTab & CStr(InCntWorkingOn) & vbTab & TheName & vbTab & vbTab & Reason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                ' When retB is 2 after the prompt, the request is never sent and the function
+                ' When retB is vbCancel after the prompt, the request is never sent and the function
                 ' returns False.
-                If retB = 2 Then GoTo fini
+                If retB = vbCancel Then GoTo fini
             End If
         End If
         QBSetVal(pTimeTrackingAdd.TxnDate, D, False, False, False, "", False, False, "")
@@ -351,7 +351,7 @@ DateLine:
 doRequest:
         If Not qbDoRequest("Time Tracking Add", False, Nothing, Nothing, False, True, Nothing, False, False, False, "", "", "", True, "", pOutReason) Then
 
-            If retB = 2 Then GoTo fini
+            If retB = vbCancel Then GoTo fini
 
         Else
 
@@ -499,7 +499,7 @@ fini:
         ' here and without logging the exit.
         If Not qbDoRequest("Time Tracking Add", False, RequestMsgSetTT, ResponseMsgSetTT, False, True, Nothing, False, False, False, "", "", "", True, "", "") Then
 
-            If retB = 2 Then Exit Function
+            If retB = vbCancel Then Exit Function
 
             Exit Function
 

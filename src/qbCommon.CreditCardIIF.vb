@@ -159,9 +159,9 @@ SkipDateChange:
                                         "YES to continue, NO to terminate, Cancel to cancel operation", _
                                         MsgBoxStyle.YesNo, 7, False, False, True, True)
 
-                ' A retB of 2 after the dialog skips setting the date and memo, and the function
+                ' A retB of vbCancel after the dialog skips setting the date and memo, and the function
                 ' returns False; any other answer carries on with whatever FixDate left in Date2.
-                If retB = 2 Then
+                If retB = vbCancel Then
                     GoTo SkipQBOpen
                 End If
             End If
@@ -243,7 +243,7 @@ SkipDateChange:
                                         "YES to continue, NO to terminate, Cancel to cancel operation", _
                                         MsgBoxStyle.YesNo, 7, False, False, True, True)
 
-                If retB = 2 Then
+                If retB = vbCancel Then
                     GoTo SkipQBOpen
                 End If
             End If
@@ -425,7 +425,7 @@ DbErrorHandler:
             Msg = "Line Add Sales Tax Invalid Trns Type " & TrnsType
             Call DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", _
                                                 MsgBoxStyle.YesNo, 7, False, False, True, True)
-            If retB = 2 Then
+            If retB = vbCancel Then
                 FormMain.lblMsg.Text = "Canceled (LAST08367)"
             End If
             Exit Function

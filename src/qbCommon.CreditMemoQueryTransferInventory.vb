@@ -400,9 +400,9 @@ Herr:
         ResponseMsgSetX = QBSessionManager.DoRequests(RequestMsgSetX)
 		Response = ResponseMsgSetX.ResponseList.GetAt(0)
 		
-		' Preloads 6, the value of MsgBoxResult.Yes. When a warning is shown, retB is replaced by
+		' Preloads vbYes. When a warning is shown, retB is replaced by
 		' the status code.
-		retB = 6
+		retB = vbYes
 		' Status 0 and 530 count as success. Codes above 1 are reported and return False. Status 1
 		' matches neither test and also counts as success.
 		If Response.StatusCode = 0 Or Response.StatusCode = 530 Then

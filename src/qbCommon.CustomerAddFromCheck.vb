@@ -196,7 +196,7 @@ OccursEvenIfNoReturn:
             Call fnDebug("ResponseXML " & ResponseMsgSetC.ToXMLString, 5, False, True, True)
             Call fnDebug("RequestXML " & RequestMsgSetC.ToXMLString, 5, False, True, True)
 
-            retB = 6
+            retB = vbYes
             ' A duplicate is confirmed by querying the full name rebuilt from the request's own
             ' Name and ParentRef, for example "A:B" plus "C" gives "A:B:C".
             If StatusCode = qbErrAlreadyInList AndAlso InStr(UCase(StatusMessage), "ALREADY IN") > 0 Then

@@ -55,7 +55,7 @@ Partial Module qbCommon
         ' Only one request was appended, so GetAt(0) is its reply.
         ResponseMsgSetC = QBSessionManager.DoRequests(RequestMsgSetC)
         Response = ResponseMsgSetC.ResponseList.GetAt(0)
-        retB = 6
+        retB = vbYes
         Msg = "Status: Code = " & Response.StatusCode &
               ", Message = " & Response.StatusMessage & _
               ", Severity = " & Response.StatusSeverity & vbCrLf
@@ -69,7 +69,7 @@ Partial Module qbCommon
             CustomerModSub = True
             CustModCnt += 1
         ElseIf (Response.StatusCode > 1) Then
-            ' retB now holds the failing status code in place of the 6 set above.
+            ' retB now holds the failing status code in place of the vbYes set above.
             retB = Response.StatusCode
             fnDebug(Msg, 5, False, True, True)
             fnDebug("ResponseXML " & ResponseMsgSetC.ToXMLString, 5, False, True, True)
@@ -138,7 +138,7 @@ MyErr:
 
         ResponseMsgSetC = QBSessionManager.DoRequests(RequestMsgSetC)
         Response = ResponseMsgSetC.ResponseList.GetAt(0)
-        retB = 6
+        retB = vbYes
         Msg = "Status: Code = " & Response.StatusCode &
                               ", Message = " & Response.StatusMessage &
                               ", Severity = " & Response.StatusSeverity & vbCrLf

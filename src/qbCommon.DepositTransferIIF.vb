@@ -47,9 +47,9 @@ Partial Module qbCommon
             ' FixDate writes the normalized date into s and the failure text into rsn.
             If Not FixDate(s, TrnsDate, False, rsn) Then
                 DoErrorsNoReturnCancelStop(rsn, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & rsn, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                ' A retB of 2 after the prompt abandons the header and returns False; any other
+                ' A retB of vbCancel after the prompt abandons the header and returns False; any other
                 ' answer goes on with s as FixDate left it.
-                If retB = 2 Then GoTo ProcExit
+                If retB = vbCancel Then GoTo ProcExit
             End If
         End If
 
@@ -229,8 +229,8 @@ ProcErr: If MyTesting Then Stop : Resume
             If TrnsDate <> "" Then
                 If Not FixDate(s, TrnsDate, False, rsn) Then
                     DoErrorsNoReturnCancelStop(rsn, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & rsn, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                    ' A retB of 2 after the prompt jumps out of the Try and returns False.
-                    If retB = 2 Then GoTo ProcExit
+                    ' A retB of vbCancel after the prompt jumps out of the Try and returns False.
+                    If retB = vbCancel Then GoTo ProcExit
                 End If
             End If
 

@@ -234,9 +234,9 @@ L1:
             fnDebug("ResponseMsgSetE is nothing", 5, False, True, True)
         End If
         DoErrorsNoReturn(msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-        ' When the shared retB is 2 after the prompt, the main form shows that the operation was
+        ' When the shared retB is vbCancel after the prompt, the main form shows that the operation was
         ' aborted.
-        If retB = 2 Then
+        If retB = vbCancel Then
             FormMain.lblMsg.Text = "Operation aborted (EQ123)"
         End If
 

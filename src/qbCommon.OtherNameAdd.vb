@@ -117,9 +117,9 @@ Partial Module qbCommon
             pOutReason = "Status: Code = " & StatusCode & ", Message = " & StatusMessage & ", Severity = " & StatusSeverity & vbCrLf
             pOutReason = "Error Adding other name " & pName & vbCrLf & pOutReason
             CommonM.DoErrorsNoReturnCancel(pOutReason, "WARNING" & vbTab & ExcelStub.Row & vbTab & pName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-            ' A retB of 2 after the prompt is treated as a cancel and shown on the main form; retB
+            ' A retB of vbCancel after the prompt is treated as a cancel and shown on the main form; retB
             ' was reset to 0 at entry, so an older answer cannot trigger this.
-            If CommonM.retB = 2 Then
+            If CommonM.retB = vbCancel Then
                 aIIFImporterM.FormMain.lblMsg.Text = "Operation Canceled (ONAS03323)"
             End If
         ElseIf StatusCode <> 0 Then

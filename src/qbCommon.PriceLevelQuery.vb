@@ -70,8 +70,8 @@ Partial Friend Module qbCommon
             fnDebug(Msg, 5, False, True, True)
             fnDebug("ResponseXML " & ResponseMsgSetC.ToXMLString, 5, False, True, True)
             fnDebug("RequestXML " & RequestMsgSetC.ToXMLString, 5, False, True, True)
-            ' retB is set to 6 to mark that this query hit a reported error.
-            retB = 6
+            ' retB is set to vbYes to mark that this query hit a reported error.
+            retB = vbYes
             Msg = "Price Level " & pName & " rec=" & InCnt & vbCrLf & Msg
             DoErrorsNoReturn(Msg, "ERROR" & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
 
@@ -220,8 +220,8 @@ PriceLevelQuerySub_err:
             fnDebug("ResponseXML " & ResponseMsgSetC.ToXMLString, 5, False, True, True)
             fnDebug("RequestXML " & RequestMsgSetC.ToXMLString, 5, False, True, True)
 
-            ' retB was set to 0 on entry, so 6 here marks this call's failure only.
-            retB = 6
+            ' retB was set to 0 on entry, so vbYes here marks this call's failure only.
+            retB = vbYes
             Msg = "Price Level " & pName & " rec=" & InCnt & vbCrLf & Msg
             DoErrorsNoReturn(Msg, "ERROR" & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
 

@@ -255,13 +255,13 @@ Retry:
                     ReceivePaymentQuerySub = True
                 Next
             ElseIf StatusCode > 1 Then 'Anything other than a good return 
-                ' Code 3175 means another process holds a lock on the payment. When retB equals 6,
-                ' the value of MsgBoxResult.Yes, the identical request is resent from Retry.
+                ' Code 3175 means another process holds a lock on the payment. When retB equals vbYes,
+                ' the identical request is resent from Retry.
                 If StatusCode = 3175 Then
                     Msg = "Another process is locking a Receive Payment for " & Cname
                     fnDebug(Msg, 5, False, True, True)
                     DoErrorsNoReturn(Msg, "INFO" & vbTab & Cname & vbTab & Msg, "YES to Retry, NO to TERMINATE, Cancel to Skip", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                    If retB = 6 Then
+                    If retB = vbYes Then
                         GoTo Retry
                     End If
                 End If

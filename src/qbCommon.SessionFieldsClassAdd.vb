@@ -86,7 +86,7 @@ Module qbCommon
 
         On Error GoTo Err_
 
-        ' Reset here so that a value of 2 tested after the request or the error prompt comes from
+        ' Reset here so that a value of vbCancel tested after the request or the error prompt comes from
         ' this call, not an earlier one.
         retB = 0                    ' Assume OK
         pOutReason = ""
@@ -169,7 +169,7 @@ Module qbCommon
 
         If Not qbDoRequest("ClassAdd", False, RequestMsgSetX, ResponseMsgSetX, False, True, Nothing, False, False, False, "", "", "", True, "", "") Then
             fnDebug("Class Add Sub return from QuickBooks DO BAD ", 5, False, True, True)
-            If retB = 2 Then
+            If retB = vbCancel Then
                 ClassAddDepth = 1 ' BAD OR THREW ERROR BUT NOT RETRY - (RETRY=RETB=1) EXIT OUT OF EVERYTHING
             End If
             GoTo Exit_
@@ -242,9 +242,9 @@ Err_:
         pOutReason = Msg
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
 
-        ' When retB is 2 after the prompt, the main form's label shows that the operation was
+        ' When retB is vbCancel after the prompt, the main form's label shows that the operation was
         ' canceled.
-        If retB = 2 Then aIIFImporterM.FormMain.lblMsg.Text = "Operation Canceled (CAS1231)"
+        If retB = vbCancel Then aIIFImporterM.FormMain.lblMsg.Text = "Operation Canceled (CAS1231)"
         ClassAddDepth = 1 ' BAD EXIT OUT OF EVERYTHING
         Resume Exit_
 
@@ -395,7 +395,7 @@ Err_:
         If Err.Number = qbErrNotInVer Then Resume Next
 
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-        If retB = 2 Then aIIFImporterM.FormMain.lblMsg.Text = "Operation Canceled (CAS1231)"
+        If retB = vbCancel Then aIIFImporterM.FormMain.lblMsg.Text = "Operation Canceled (CAS1231)"
         ClassAddIIFDepth = 0
         Return False
 

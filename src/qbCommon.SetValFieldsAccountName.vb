@@ -85,9 +85,9 @@ Partial Module qbCommon
             CommonM.fnDebug("Truncating " & d & " len=" & Len(d) & " max=" & i & " code=" & QBSetValFlds & " err=" & Ern & " " & Erd, 5, False, True, True)
             DoErrorsNoReturn(Msg, Severity & vbTab & InCnt & vbTab & Msg & vbTab & dd & vbTab & d, "Yes to truncate, No to Terminate, Cancel to not update this field", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
             QBSetValFlds = Math.Abs(qbErrStringTooLong)
-            ' 2 is the MsgBoxResult value for Cancel, which matches the prompt's "not update this
+            ' vbCancel matches the prompt's "not update this
             ' field" choice, so SetValue is skipped.
-            If retB = 2 Then GoTo Flds
+            If retB = vbCancel Then GoTo Flds
         End If
         pObj.SetValue(d)
         GoTo Flds

@@ -118,10 +118,10 @@ Partial Module qbCommon
                                      "YES to continue, NO to terminate", _
                                      "ERROR" & vbTab & pName & vbTab & Msg, _
                                      "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
-                    ' vbNo ends the program through CloseEnd, and 2 skips the loop that reads the
+                    ' vbNo ends the program through CloseEnd, and vbCancel skips the loop that reads the
                     ' results.
                     If retB = vbNo Then CloseEnd()
-                    If retB = 2 Then GoTo ExitHere
+                    If retB = vbCancel Then GoTo ExitHere
                 End If
             End If
 

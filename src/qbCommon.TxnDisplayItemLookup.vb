@@ -154,16 +154,16 @@ ErrorHandler:
                 ListID = ListIDFND(0)
                 If pDoQueryIfFound Then
                     ' Re-queries by the cached ListID, passed as the first slot of ListIDFND, to
-                    ' fill pItemObjOut. If that fails, retB is set to 2 and the function returns
+                    ' fill pItemObjOut. If that fails, retB is set to vbCancel and the function returns
                     ' False.
                     If Not ItemQuerySub("", "", "", "", "", "", "", "", pItemObjOut, ListIDFND, Nothing, -1, Nothing, Nothing, True, "") Then
                         Msg = "Get Item From AR Item Not found in QuickBooks item=" & _
                             ItemEntered & " on row=" & InCntWorkingOn & " ItemXndx=" & ItemXndx
                         DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", _
                                     vbYesNo, 7, False, False, True, True)
-                        ' retB = 2 is a module-wide failure flag that GetThisItemNdx also checks
+                        ' retB = vbCancel is a module-wide failure flag that GetThisItemNdx also checks
                         ' after an add.
-                        retB = 2
+                        retB = vbCancel
                         GoTo GetItemFromARExit
                     End If
                 End If
@@ -175,7 +175,7 @@ ErrorHandler:
 
         If pDoQueryIfNotFound Then
 
-            ' Not cached: queries by name. A failed query reports, sets retB to 2 and returns
+            ' Not cached: queries by name. A failed query reports, sets retB to vbCancel and returns
             ' False.
             If ItemQuerySub(pName, "", "", "", "", "", "", "", pItemObjOut, Nothing, Nothing, ItemRetX, ORItemRet, Nothing, True, pOutReason) = False Then
                 Msg = "Get Item From AR Item  Not found in QuickBooks item=" & _
@@ -183,7 +183,7 @@ ErrorHandler:
                 DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", _
                             vbYesNo, 7, False, False, True, True)
 
-                retB = 2
+                retB = vbCancel
                 GoTo GetItemFromARExit
 
 
@@ -303,10 +303,10 @@ ErrorHandler:
             If ItemQuerySub(pItem, "", "", "", "", "", "", "", Nothing, Nothing, Reason, ItemRetX, ORItemRet, Nothing, True, pOutReason) = False Then
                 Ndx = Ndx
             ElseIf ReturnVal < 0 Then
-                ' If the add fails with retB = 2, the function exits still returning -9393.
+                ' If the add fails with retB = vbCancel, the function exits still returning -9393.
                 ' Otherwise the new item is taken to be in the last filled slot, ItemXndx - 1.
                 If Not AddItemToARandCollection(pItem, ORItemRet, ItemRetX, Reason, -9999, pOutReason) Then
-                    If retB = 2 Then GoTo GetThisItemNdxExit
+                    If retB = vbCancel Then GoTo GetThisItemNdxExit
                 End If
                 ReturnVal = ItemXndx - 1
 
@@ -371,7 +371,7 @@ ErrorHandler:
                 Optional ByRef pOutReason As String = "") As Boolean
 
         On Error GoTo ErrorHandler
-        ' Resets the shared failure flag so a stale 2 from an earlier item does not carry over.
+        ' Resets the shared failure flag so a stale vbCancel from an earlier item does not carry over.
         retB = 0
         pOutReason = ""
         Dim sTaxLAdd As Object

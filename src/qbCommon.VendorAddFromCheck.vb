@@ -81,11 +81,11 @@ Partial Module qbCommon
         ResponseType = Response.Type.GetValue
 
         ' Status codes 0 and 1 count as success; anything higher is shown to the user, and a retB
-        ' of 2 also marks the operation canceled on the main form.
+        ' of vbCancel also marks the operation canceled on the main form.
         If StatusCode > 1 Then
             Msg = "Error Adding other name " & pName & vbCrLf & Msg
             DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & ExcelStub.Row & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-            If retB = 2 Then
+            If retB = vbCancel Then
                 FormMain.lblMsg.Text = "Operation Canceled (ONAS03323)"
             End If
             GoTo GetOUT

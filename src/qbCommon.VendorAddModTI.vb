@@ -109,9 +109,9 @@ NoAddr:
 
             ' Only one request was appended, so the first response is the add's response.
             Response = ResponseMsgSetC.ResponseList.GetAt(0)
-            ' Preset to 6, the value of MsgBoxResult.Yes, so the check for 7 below fires only when
+            ' Preset to vbYes, so the check for vbNo below fires only when
             ' the prompt records a NO.
-            CommonM.retB = 6
+            CommonM.retB = vbYes
             CommonM.Msg = "Status: Code = " & Response.StatusCode & ", Message = " & Response.StatusMessage & ", Severity = " & Response.StatusSeverity & vbCrLf
             StatusCode = Response.StatusCode
             StatusMessage = Response.StatusMessage
@@ -150,9 +150,9 @@ NoAddr:
                 ' log.
                 CommonM.DoErrors(FirstName & "YES to continue, NO to terminate",
                                  MsgBoxStyle.YesNo, Replace(FirstName, vbCrLf, vbTab), False, False, True, True, True)
-                ' 7 is MsgBoxResult.No: the user chose to terminate, so the program is ended
+                ' vbNo: the user chose to terminate, so the program is ended
                 ' through CloseEnd.
-                If CommonM.retB = 7 Then CommonM.CloseEnd()
+                If CommonM.retB = vbNo Then CommonM.CloseEnd()
 
             End If
             Dim ResponseDetail As Object
@@ -278,9 +278,9 @@ VMSErr:
 
         ' YesNoCancel lets the user continue, terminate or cancel the whole operation.
         CommonM.DoErrorsNoReturnStdCancel(CommonM.Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
-        ' 2 is MsgBoxResult.Cancel; the main form's status label then shows that the operations
+        ' On vbCancel the main form's status label then shows that the operations
         ' were cancelled.
-        If CommonM.retB = 2 Then aIIFImporterM.FormMain.lblMsg.Text = "Operations Canceled (CMS05835)"
+        If CommonM.retB = vbCancel Then aIIFImporterM.FormMain.lblMsg.Text = "Operations Canceled (CMS05835)"
         ' Returns False unless VendorCommonAddModSub had already set bPutOK before the error.
         Return bPutOK
     End Function

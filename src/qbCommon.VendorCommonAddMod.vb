@@ -159,7 +159,7 @@ SkipQBOE:
 
         End If
 
-        ' retB starts at vbYes and is replaced by the status code on failure; the checks against 2
+        ' retB starts at vbYes and is replaced by the status code on failure; the checks against vbCancel
         ' below read it after the prompt.
         retB = vbYes
 
@@ -191,7 +191,7 @@ SkipQBOE:
                 fnDebug(Msg, 5, False, True, True)
 
                 DoErrorsNoReturnCancelStop(Msg, "WARNING" & vbTab & VendNameOn & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
-                If retB = 2 Then
+                If retB = vbCancel Then
                     FormMain.lblMsg.Text = "Operation Aborted (CAS5823)"
                 End If
 
@@ -202,7 +202,7 @@ SkipQBOE:
             ' Any other failure is reported against the spreadsheet row in ExcelStub.Row, and the
             ' user chooses whether to continue.
             DoErrorsNoReturn(Msg, "ERROR" & vbTab & ExcelStub.Row & vbTab & vbTab, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, True)
-            If retB = 2 Then
+            If retB = vbCancel Then
                 FormMain.lblMsg.Text = "Operation Canceled (CAS123)"
                 Exit Function
             End If
