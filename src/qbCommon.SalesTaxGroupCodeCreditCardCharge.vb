@@ -203,10 +203,8 @@ ErrorHandler:
     ByRef pDocNum As String, ByRef pDate As String, Optional ByRef pMemo As String = "", _
             Optional ByRef pClass As String = "") As Boolean
         Dim RetOfCreditCardChargeAdd As Boolean
-        Dim result As Boolean
 
-        result = False
-        RetOfCreditCardChargeAdd = result
+        RetOfCreditCardChargeAdd = False
         On Error GoTo ErrorHandler
         ' Doing = "L" marks an open charge header, so that later line calls append to it instead
         ' of starting a new charge.
@@ -221,8 +219,7 @@ ErrorHandler:
         QBSetVal(CreditCardChargeAdd.RefNumber, pDocNum, False, False, False, "", False, False, "")
         QBSetVal(CreditCardChargeAdd.TxnDate, pDate, False, False, False, "", False, False, "")
         QBSetVal(CreditCardChargeAdd.Memo, pMemo, False, False, False, "", False, False, "")
-        result = True
-        RetOfCreditCardChargeAdd = result
+        RetOfCreditCardChargeAdd = True
         Return RetOfCreditCardChargeAdd
 ErrorHandler:
         Ern = Err.Number
@@ -256,12 +253,10 @@ ErrorHandler:
                     Optional ByRef pMemoTrns As String = "", _
                     Optional ByRef pBillable As String = "") As Boolean
         Dim RetOfCreditCardChargeAdd As Boolean
-        Dim result As Boolean
         Dim s As String
         Dim Billable As ENBillableStatus
 
-        result = False
-        RetOfCreditCardChargeAdd = result
+        RetOfCreditCardChargeAdd = False
         ' The header call comes before On Error, so header failures are reported by that method's
         ' own handler.
         If Doing <> "L" Then 'Checks
@@ -318,8 +313,7 @@ ErrorHandler:
                 ExpenseLineAdd.BillableStatus.SetValue(Billable)
             End If
         End If
-        result = True
-        RetOfCreditCardChargeAdd = result
+        RetOfCreditCardChargeAdd = True
         Return RetOfCreditCardChargeAdd
 ErrorHandler:
         Ern = Err.Number

@@ -134,8 +134,7 @@ Flds:
     ''' formatting.
     ''' </summary>
     Public Function QBSetValFldsFN(ByVal pObj As Object, ByVal pDat As Integer, Optional ByVal pBlanksOK As Boolean = False, Optional ByVal pFlds() As String = Nothing, Optional ByVal pExceedsMaxLenIsErr As Boolean = False) As Integer
-        Dim Outset As Integer = QBSetValFlds(pObj.FullName, pDat, pBlanksOK, pFlds, pExceedsMaxLenIsErr)
-        Return Outset
+        Return QBSetValFlds(pObj.FullName, pDat, pBlanksOK, pFlds, pExceedsMaxLenIsErr)
     End Function
     ''' <summary>
     ''' Resolves an account from pTheAccntFld, or from the record via GetIfThere. It splits "number
