@@ -163,7 +163,7 @@ Partial Module qbCommon
                     UOMSetNameAR(UOMNdx) = UOMSetFullName
 
                     If pName = "" AndAlso pListID = "" Then
-                        UnitOfMeasureCollection.Add(CType(UnitOfMeasureSetRet, Object))
+                        UnitOfMeasureCollection.Add(UnitOfMeasureSetRet)
                     End If
 
                     QBGetVal(UnitOfMeasureSetRet.BaseUnit.Name, BaseUnitFullName, False, False, False, False)
