@@ -176,7 +176,7 @@ ChkMap:
             ' A blank name returns False at once, without passing through exitRtn.
             If FMapName = "" Then
                 Msg = "Required Install file (MapName) is blank "
-                DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 Return False
             End If
 
@@ -185,7 +185,7 @@ ChkMap:
             If GetMapName(FMapName) = False Then
                 Msg = "Required Install file MapName " & Name1 & " not found"
 
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "Hit Yes to Return, No to Terminate", MsgBoxStyle.YesNo, 7, False, False, True, False)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "Hit Yes to Return, No to Terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, False)
                 GoTo exitRtn
             End If
         End If
@@ -224,7 +224,7 @@ DoMap:
             ' and stops the loop.
             If NdxRunning > 20000 Then
                 Msg = "Map file is invalid > 20000 records " & FMapName
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 Exit For
             End If
             NdxRunning += 1
@@ -303,10 +303,10 @@ NexRec:
             Msg = "The following Pgm names in the map file were not found" & vbCrLf & wm & vbCrLf & vbCrLf & useMapName
             fnDebug(Msg, 5, False, True, True)
             If pReportErr = True Then
-                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "Hit Yes to Continue, No to TERMINATE, or Cancel", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "Hit Yes to Continue, No to TERMINATE, or Cancel", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                 ' A retB of 2, the MsgBox Cancel result, stops the load and shows a status
                 ' message.
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     frmIXTALIA2AscendMain.lblMsg.Text = "Operation Cancelled (MHK3838)"
                     GoTo exitRtn
                 End If
@@ -319,7 +319,7 @@ NexRec:
             fnDebug(Msg, 5, False, True, True)
             ' When reporting is on, this path returns False whichever button is pressed.
             If pReportErr = True Then
-                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "Hit Yes to Continue, No to TERMINATE, or Cancel", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "Hit Yes to Continue, No to TERMINATE, or Cancel", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                 GoTo exitRtn
             End If
         End If
@@ -343,7 +343,7 @@ EndIt:
             Stop
             Resume
         End If
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume exitRtn
 
     End Function
@@ -402,7 +402,7 @@ EndIt:
             Stop
             Resume
         End If
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Exit Function
 
     End Function

@@ -115,7 +115,7 @@ Module aIXTALIA2Ascend
             Next
         End If
         ThisVerNo = s
-        ReDim TheCountsAR(10)
+        ReDim TheCountsAR(TheCountsMaxEn)
         ReDim TheAmtsAR(TheAmtsMaxEn)
         CurrDateYYYYMMYY = GetDateTimeDBFormat((Today))
 
@@ -156,7 +156,7 @@ ErrorHandler:
         If MyTesting = True Then Stop : Resume
 DoErr:
         ' Reports the error as critical, shows its number and text, then calls CloseEnd.
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         retB = MyMsgBox(ModName & " err=" & Err.Number & "=" & Err.Description, MsgBoxStyle.Critical, "IIFImporter2")
         CloseEnd()
 EndRoutine:
@@ -310,7 +310,7 @@ ErrorHandler:
         On Error Resume Next
         FileClose(19)
 DoErr:
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 
 

@@ -102,7 +102,7 @@ Partial Friend Class frmAbout
                         End If
                     End If
                     '
-                    retB = (ShellExecute(0, vbNullString, sFN, vbNullString, OSCommon.DordavioTeXEXEPath, 1))
+                    retB = (ShellExecute(0, vbNullString, sFN, vbNullString, OSCommon.DordavioTeXEXEPath, SW_SHOWNORMAL))
                     '
                 End If
                 '
@@ -121,7 +121,7 @@ Partial Friend Class frmAbout
         Dim siteurl As String
 
         siteurl = "?prod=IIFImporter2&ver=" & pvLevelsAR(thisPV) & "&extra=39A" & CStr(thisPV) & "203BE"
-        retB = (ShellExecute(0, vbNullString, "https://www.support-site.example/Support.php/" & siteurl, vbNullString, OSCommon.DordavioTeXEXEPath, 1))
+        retB = (ShellExecute(0, vbNullString, "https://www.support-site.example/Support.php/" & siteurl, vbNullString, OSCommon.DordavioTeXEXEPath, SW_SHOWNORMAL))
 
     End Sub
 
@@ -375,7 +375,7 @@ L1:
             Stop
             Resume
         End If
-        DoErrorsNoReturn(Msg, "CRITICAL " & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL " & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume L0
     End Sub
 
@@ -568,7 +568,7 @@ GetKeyError: 'Cleanup After An Error Has Occured...
     ''' </summary>
     Private Sub lblExeFolder_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblExeFolder.Click
         On Error Resume Next
-        retB = ShellExecute(0, Nothing, OSCommon.AppPath, Nothing, OSCommon.DordavioTeXEXEPath, 1)
+        retB = ShellExecute(0, Nothing, OSCommon.AppPath, Nothing, OSCommon.DordavioTeXEXEPath, SW_SHOWNORMAL)
     End Sub
     ''' <summary>
     ''' Like lblExeFolder_Click, but uses the text of the clicked label, which frmAbout_Load sets to
@@ -577,7 +577,7 @@ GetKeyError: 'Cleanup After An Error Has Occured...
     Private Sub lblWorkingFolder_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblWorkingFolder.Click
         Dim Index As Short = lblWorkingFolder.GetIndex(eventSender)
         On Error Resume Next
-        retB = ShellExecute(0, Nothing, lblWorkingFolder(Index).Text, Nothing, OSCommon.DordavioTeXEXEPath, 1)
+        retB = ShellExecute(0, Nothing, lblWorkingFolder(Index).Text, Nothing, OSCommon.DordavioTeXEXEPath, SW_SHOWNORMAL)
     End Sub
 
 End Class

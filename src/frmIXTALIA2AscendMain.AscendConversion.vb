@@ -632,7 +632,7 @@ ErrHandler:
         ' Otherwise the message goes to pOutReason and the error dialog. Control then resumes at
         ' ExitDoIt with the result still False, unless RowsDone had already set it.
         pOutReason = CommonM.Msg
-        CommonM.DoErrorsNoReturnCancelStop(CommonM.Msg, "ERROR" & vbTab & CommonM.Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        CommonM.DoErrorsNoReturnCancelStop(CommonM.Msg, "ERROR" & vbTab & CommonM.Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume ExitDoIt
 
     End Function

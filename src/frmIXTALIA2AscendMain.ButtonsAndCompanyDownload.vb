@@ -65,7 +65,7 @@ FormHouseKeeperErr:
       Resume
     End If
     pOutReason = Msg
-    DoErrorsNoReturnCancelStop(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+    DoErrorsNoReturnCancelStop(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     Exit Function
   End Function
 
@@ -616,7 +616,7 @@ DoLocalFileDispErr:
     Msg = "Do Local File Disp Err=" & Ern & Erd
     If Ern = 70 Then
       Msg = "File to be deleted locked by another program. Please YES after you release it to retry, No to terminate the program or Cancel to ignore" & vbCrLf & vbCrLf & pFFn & vbCrLf & vbCrLf & Msg
-      DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & Msg, , MsgBoxStyle.YesNo, 7, False, False, True, True)
+      DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & Msg, , MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
       ' When retB is Yes, Resume runs Kill again; any other answer goes to the exit, and the
       ' function returns False.
       If retB = MsgBoxResult.Yes Then Resume

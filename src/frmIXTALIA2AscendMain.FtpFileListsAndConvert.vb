@@ -76,7 +76,7 @@ L0:
             Stop
             Resume Next
         End If
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Call SetCtls(True)
 
     End Sub
@@ -137,7 +137,7 @@ L1:
             Stop
             Resume Next
         End If
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         ' Jumping back to L0 restores the default cursor after the error has been reported.
         Resume L0
 
@@ -214,7 +214,7 @@ L0:
         ' On error the message goes back through pOutReason and an empty list is returned, which
         ' the caller reports as no matching files.
         pOutReason = Msg
-        DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
         Return New List(Of String)
 

@@ -124,7 +124,7 @@ ErrorHandler:
             ' error is reported.
             Resume
         End If
-        DoErrorsNoReturn(Msg & vbCr & vbLf & " in " & conMthdNm, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, pTermOn:=(7))
+        DoErrorsNoReturn(Msg & vbCr & vbLf & " in " & conMthdNm, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, pTermOn:=MsgBoxResult.No)
         Exit Sub
     End Sub
     '								
