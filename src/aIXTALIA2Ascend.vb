@@ -326,7 +326,7 @@ DoErr:
         Dim month As Short = 0
         Dim FiscalYearYear As Short = 0
         Dim FiscalYearMo As Integer = 0
-        Dim FiscalYearDate As Date = CDate(#1/1/2000#)
+        Dim FiscalYearDate As Date = #1/1/2000#
         Dim SqlRec As Short = 0
         Dim periodNo As Short = 0
 

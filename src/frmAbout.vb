@@ -293,7 +293,7 @@ Partial Friend Class frmAbout
                             ' Size is shown in kilobytes: a 2,097,152-byte file gives 2048 and
                             ' displays as "2,048K". Above 1,000,000K (1,024,000,000 bytes) the
                             ' label turns red and a note is appended.
-                            D2 = CDbl(F1.Size / 1024)
+                            D2 = F1.Size / 1024
                             lblQBWSize.Text = Format(D2, "#,##0K")
                             If (D2 > 1000000) Then
                                 lblQBWSize.ForeColor = Drawing.Color.Red
@@ -303,7 +303,7 @@ Partial Friend Class frmAbout
                             ' it is not checked with FileExists first.
                             If (QBCompanyFileNameCurrTLG <> "") Then
                                 F1 = SysFileObj.GetFile(QBCompanyFileNameCurrTLG)
-                                D = CDbl(F1.Size / 1024)
+                                D = F1.Size / 1024
                                 lblQBTlgSize.Text = Format(D, "#,##0K")
                                 If (D > 1000000) Then
                                     lblQBTlgSize.ForeColor = Drawing.Color.Red
