@@ -109,7 +109,7 @@ Module IXTALIACommonHeadings
         Dim w As Object
         Dim TSub As Short
         Dim wm As String
-        Dim MissPgmNm As String
+        Dim MapLine As String
         Dim F4 As String
 
         ' Any runtime error jumps to EndIt, which reports it and ends with False through exitRtn.
@@ -216,10 +216,10 @@ DoMap:
         MapMax = 0 : MapKeyMax = 0
         ReDim MapFilesNdxAR(2)
         wm = ""
-        MissPgmNm = ""
+        MapLine = ""
         MiscCnt = 0
         For TSub = 0 To tMax
-            MissPgmNm = tFile(TSub)
+            MapLine = tFile(TSub)
             ' NdxRunning counts every line, comments included; going past 20000 reports an error
             ' and stops the loop.
             If NdxRunning > 20000 Then
@@ -228,11 +228,11 @@ DoMap:
                 Exit For
             End If
             NdxRunning += 1
-            If Left(MissPgmNm, 1) = ";" Then GoTo NexRec
-            MissPgmNm = Trim(MissPgmNm)
-            tFile(TSub) = MissPgmNm
+            If Left(MapLine, 1) = ";" Then GoTo NexRec
+            MapLine = Trim(MapLine)
+            tFile(TSub) = MapLine
             If PollingNowCycleBol = False Or DidOncePrint = False Then
-                fnDebug(Replace(MissPgmNm, vbTab, "|"), 5, True, True, True)
+                fnDebug(Replace(MapLine, vbTab, "|"), 5, True, True, True)
                 DidOncePrint = True
             End If
             If MapMax > UBound(PgmMapNmAR) Then
@@ -240,7 +240,7 @@ DoMap:
                 ReDim Preserve othMapNmAR(MapMax + 1)
             End If
 
-            w1 = Split(MissPgmNm, vbTab)
+            w1 = Split(MapLine, vbTab)
             iFlds = UBound(w1)
             w = w1
             For FF = 0 To iFlds
@@ -262,7 +262,7 @@ DoMap:
             End If
 
             ' Blank, "*" and ";" lines do not advance MapMax.
-            If Len(MissPgmNm) = 0 Or Left(MissPgmNm, 1) = "*" Or Left(MissPgmNm, 1) = ";" Then GoTo NexRec
+            If Len(MapLine) = 0 Or Left(MapLine, 1) = "*" Or Left(MapLine, 1) = ";" Then GoTo NexRec
             ' For DELIM="TAB", the keyword is DELIM and the value is TAB; for "SKIP=" with "5" in
             ' the next field, the value is "5" as written.
             X = InStr(w1(0), "=")

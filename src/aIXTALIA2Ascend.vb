@@ -221,7 +221,7 @@ EndRoutine:
         Dim rvt As Boolean = False
         Dim rd As Integer = 0
         Dim recCnt As Integer = 0
-        Dim strDataLine As String = ""
+        Dim Delimiter As String = ""
         Dim bAr() As String
         Dim s As String = ""
         Dim mx As Integer = 0
@@ -242,7 +242,7 @@ EndRoutine:
 
         ' File number 19 is closed in EndRoutine on the normal exits.
         FileOpen(19, TheFFN, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
-        strDataLine = ""
+        Delimiter = ""
         Do While EOF(19) = False
             s = LineInput(19)
             recCnt = recCnt + 1
@@ -256,15 +256,15 @@ EndRoutine:
 
             ' The delimiter is taken from the first line kept, with tab winning over comma. It is
             ' then used for every later line, even if those lines use the other one.
-            If strDataLine = "" Then
+            If Delimiter = "" Then
                 If s.Contains(vbTab) = True Then
-                    strDataLine = vbTab
+                    Delimiter = vbTab
                 ElseIf s.Contains(",") = True Then
-                    strDataLine = ","
+                    Delimiter = ","
                 End If
             End If
-            If strDataLine = "" Then Continue Do
-            bAr = Split(s, strDataLine)
+            If Delimiter = "" Then Continue Do
+            bAr = Split(s, Delimiter)
             mx = UBound(bAr)
 
             ' Field 0 is the key, field 1 the ID and field 3 the month-end; Val turns a
@@ -285,7 +285,7 @@ EndRoutine:
             End If
         Loop
         ' No kept line had a tab or comma, so the file is rejected with a reason.
-        If strDataLine = "" Then
+        If Delimiter = "" Then
             pOutReason = "companes format Invalid - delimiter tab or comma not found "
             GoTo EndRoutine
         End If
@@ -322,7 +322,7 @@ DoErr:
         Dim rv As Short = 0
         Dim SqlRecCnt As Integer = 0
         Dim SqlS As String = ""
-        Dim FiscalYear As Short = -3
+        Dim FiscalPeriod As Short = -3
         Dim month As Short = 0
         Dim FiscalYearYear As Short = 0
         Dim FiscalYearMo As Integer = 0
@@ -330,20 +330,20 @@ DoErr:
         Dim SqlRec As Short = 0
         Dim periodNo As Short = 0
 
-        FiscalYear = -3
+        FiscalPeriod = -3
         FiscalYearYear = pDate.Year
         month = pDate.Month
         ' Example with pMoEnd 6: August of year Y gives period 2 in year Y+1, March gives 3+12-6=9
         ' in year Y, and June itself gives 12. With pMoEnd 0 the period is the calendar month and
         ' the year is always Y+1.
         If month > pMoEnd Then
-            FiscalYear = month - pMoEnd
+            FiscalPeriod = month - pMoEnd
             pOutPeriodYear = FiscalYearYear + 1
         Else
-            FiscalYear = month + 12 - pMoEnd
+            FiscalPeriod = month + 12 - pMoEnd
             pOutPeriodYear = FiscalYearYear
         End If
-        rv = FiscalYear
+        rv = FiscalPeriod
         GetPeriod = rv
     End Function
 

@@ -12,7 +12,7 @@ Partial Public Class frmIXTALIA2AscendMain
     ''' after that does it call ReadIni and SetPVEnables, then hide non-production tabs and run
     ''' housekeeping.
     ''' </summary>
-    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmIXTALIA2AscendMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim LBnd As Integer = 0
         Dim i As Integer = 0
         Dim n As Integer = 0
