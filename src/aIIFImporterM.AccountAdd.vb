@@ -151,7 +151,7 @@ DoAdd:
         ' DoAccountCommonIIF fills in the rest of the request. Only a cancel (retB = 2) stops the
         ' send; any other failure still sends the request.
         If DoAccountCommonIIF(qbCommon.AccountAdd, pNdxAR, pName, pType, pAccNum, GetOut) = False Then
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 GoTo ExitFunction
             End If
         End If
@@ -242,8 +242,8 @@ lblNoAdd:
                 Msg = Msg & " Record#=" & InCntWorkingOn
                 ' The user picks whether to go on. Cancel (retB = 2) exits directly, which skips
                 ' the exit logging and the SkipSPLs reset.
-                DoErrorsNoReturn(Msg, AccountListID & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                If retB = 2 Then
+                DoErrorsNoReturn(Msg, AccountListID & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
+                If retB = MsgBoxResult.Cancel Then
                     My.Forms.frmMain.lblMsg.Text = "Operation Aborted (AASI20)"
                     ReStarted = ReStarted - 1
                     Exit Function
@@ -255,8 +255,8 @@ lblNoAdd:
                 fnDebug("RequestXML " & qbCommon.RequestMsgSetI.ToXMLString, 5)
 
                 ' The name specified is already in use; enter a different name. name = Asset
-                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7)
-                If retB = 2 Then
+                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No)
+                If retB = MsgBoxResult.Cancel Then
                     FormMain.lblMsg.Text = "Operation Aborted (AASI21)"
                     ReStarted = ReStarted - 1
                     Exit Function
@@ -270,8 +270,8 @@ lblNoAdd:
                 fnDebug(Msg, 5)
                 fnDebug("ResponseXML " & qbCommon.ResponseMsgSetI.ToXMLString, 5)
                 fnDebug("RequestXML " & qbCommon.RequestMsgSetI.ToXMLString, 5)
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7)
-                If retB = 2 Then
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No)
+                If retB = MsgBoxResult.Cancel Then
                     My.Forms.frmMain.lblMsg.Text = "Operation Aborted (AASI23)"
                     ReStarted = ReStarted - 1
                     Exit Function
@@ -344,7 +344,7 @@ ErrorHandler:
             fnDebug("Accnt add IIF Request is nothing", 5)
         End If
         ' An unexpected error is logged as CRITICAL and the user is offered only Yes or No.
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No)
 
         AccountAddSubIIF = False
         Resume ExitFunction

@@ -101,7 +101,7 @@ Partial Module aIIFImporterM
         ' LastOne is passed as pDontSetAccntNum, so on that level the account and bank numbers are
         ' left out; a failed common step with retB = 2 skips sending and returns False.
         If Not DoAccountCommonIIF(AccountMod, pNdxAR, pName, pType, pAccNum, LastOne, pOutReason) Then
-            If retB = 2 Then GoTo L2
+            If retB = MsgBoxResult.Cancel Then GoTo L2
         End If
 
         ' Sends the request set synchronously and returns one response per request.
@@ -131,10 +131,10 @@ Partial Module aIIFImporterM
                 ' compared with what came back.
                 fnDebug("ResponseXML " & ResponseMsgSetI.ToXMLString, 5, False, True, True)
                 fnDebug("RequestXML " & RequestMsgSetI.ToXMLString, 5, False, True, True)
-                DoErrorsNoReturn(Msg, lst & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, lst & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                 ' A retB of 2 after the dialog means the user cancelled, which aborts the import
                 ' and returns False.
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     frmMain.lblMsg.Text = "Operation Aborted (AASI20)"
                     j -= 1
                     Return False
@@ -144,8 +144,8 @@ Partial Module aIIFImporterM
                 fnDebug(Msg, 5, False, True, True)
                 fnDebug("ResponseXML " & ResponseMsgSetI.ToXMLString, 5, False, True, True)
                 fnDebug("RequestXML " & RequestMsgSetI.ToXMLString, 5, False, True, True)
-                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                If retB = 2 Then
+                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
+                If retB = MsgBoxResult.Cancel Then
                     frmMain.lblMsg.Text = "Operation Aborted (AASI21)"
                     j -= 1
                     Return False
@@ -155,8 +155,8 @@ Partial Module aIIFImporterM
                 fnDebug(Msg, 5, False, True, True)
                 fnDebug("ResponseXML " & ResponseMsgSetI.ToXMLString, 5, False, True, True)
                 fnDebug("RequestXML " & RequestMsgSetI.ToXMLString, 5, False, True, True)
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                If retB = 2 Then
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
+                If retB = MsgBoxResult.Cancel Then
                     frmMain.lblMsg.Text = "Operation Aborted (AASI23)"
                     j -= 1
                     Return False
@@ -199,7 +199,7 @@ L3:
             If QBOpened Then Resume L0      'try again
         End If
         'treat all other errors as critical for now
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         ' After the critical dialog the function exits through L2 with a False result.
         Resume L2
     End Function
@@ -256,8 +256,8 @@ L3:
                 ' Any unrecognised code is reported, then replaced with Bank unless the user
                 ' cancels, in which case the function exits returning False.
                 Msg = "Unknown Accnt Type " & pType & " using BANK Rec=" & InCntWorkingOn
-                DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                If retB = 2 Then Exit Function
+                DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                If retB = MsgBoxResult.Cancel Then Exit Function
                 tType = ENAccountType.atBank
         End Select
 
@@ -300,7 +300,7 @@ L4:
 
         ' The function result is never set on this path, so after the critical dialog the caller
         ' receives False.
-        DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 
 End Module

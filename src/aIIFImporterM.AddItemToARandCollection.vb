@@ -105,7 +105,7 @@ Partial Module aIIFImporterM
                     Msg = "Process it - bad Orir Type=" & tName
                     ' Whatever the operator answers, the label text is copied to pOutReason and
                     ' the method returns False. Cancel also replaces that text first.
-                    DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True)
+                    DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
                     If retB = vbCancel Then
                         .lblMsg.Text = "Operation canceled (AITC 120)"
                     End If
@@ -165,7 +165,7 @@ EH:
             Resume
         End If
         If Ern = 438 Or Ern = -2147220725 Then Resume Next
-        DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, 1, True)
     End Function
 
 End Module

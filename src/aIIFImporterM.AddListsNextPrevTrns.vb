@@ -347,7 +347,7 @@ ErrHand:
         End If
 
         Msg = "Error occurred attempting to add an item" & vbNewLine & Msg
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, 1, True)
         Exit Function
     End Function
 #End Region

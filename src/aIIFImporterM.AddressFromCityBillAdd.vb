@@ -76,7 +76,7 @@ Partial Module aIIFImporterM
                             ' setting City, PostalCode or State.
                             pFld4 = "Continue" : Msg = "program error CityIn=" & CityIn & "Rec=" & InCnt
                             DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & Msg _
-                            , "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False _
+                            , "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False _
                             , True, True)
                             Exit Sub
                     End Select
@@ -142,7 +142,7 @@ Partial Module aIIFImporterM
             ' field.
             Case Else
                 DoErrorsNoReturnStd("Invalid T/S in Set Address From CityIn " & pTorS, "CRITICAL" _
-                , "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True)
+                , "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, 1, True)
                 'For compiler only
                 Exit Sub
 
@@ -179,7 +179,7 @@ L1: 'Sept Update Changes
                 Resume
             Else
                 DoErrorsNoReturnStd(Msg, "CRITICAL" _
-                , "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True)
+                , "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, 1, True)
             End If
         End If
     End Sub     'SetAddressFromCityIn()

@@ -231,7 +231,7 @@ Partial Module aIIFImporterM
                                     Msg = "Customer/Job  (" & CustName & ") not found doing AUTOSTAX"
                                     ' Without the add-customer option, the missing customer/job is
                                     ' reported and the step ends with False.
-                                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7)
+                                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No)
                                     GoTo ExitDAS
                                 End If
 
@@ -245,7 +245,7 @@ Partial Module aIIFImporterM
                         WhereAT = "DAS, ASTAX 4444 "
                     Else
                         'THIS CODE VERY CLOSE TO ABOVE BUT NO ADDING NEW CUST
-                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7)
+                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No)
                         If retB = vbCancel Then
                             frmMain.lblMsg.Text = "Operation Canceled DAS7621"
                         End If
@@ -462,7 +462,7 @@ Gotit1:
             ErrMsg = ""
         End If
         If ErrMsg <> "" Then
-            DoErrorsNoReturn(Msg, ErrMsg & vbTab & InCntWorkingOn & vbTab & Msg, vbCrLf & "YES to continue, NO to terminate, Cancel to cancel operation" & vbCrLf & vbCrLf, vbYesNoCancel, 7)
+            DoErrorsNoReturn(Msg, ErrMsg & vbTab & InCntWorkingOn & vbTab & Msg, vbCrLf & "YES to continue, NO to terminate, Cancel to cancel operation" & vbCrLf & vbCrLf, vbYesNoCancel, MsgBoxResult.No)
             ' Cancel sets bStop and ends the step. Yes and No both fall through to Gotit and still
             ' try to add the line.
             If retB = vbCancel Then
@@ -523,7 +523,7 @@ Gotit:
         ' False.
         If Len(Item) = 0 Then
             Msg = "Sales tax but no sales item, rec#=" & InCnt
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No)
             GoTo ExitDAS
         End If
         fnDebug("Do Auto STAX - Force  Tax ")
@@ -615,7 +615,7 @@ ErrTrap:
         ' Otherwise the message is handed back in pOutReason and shown to the user.
         pOutReason = Msg
         'GUI ERROR - Has an option for YES (RETRY) and NO GO FORWARD and CNCEl to CancelTHe operation
-        DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1)
+        DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, 1)
         If retB = vbCancel Then
             frmMain.lblMsg.Text = "Canceled DAS008199"
         End If

@@ -20,7 +20,7 @@ Partial Module aIIFImporterM
         ' function leaves with its default False.
         If qbCommon.BillAdd Is Nothing Then
             Msg = "Unable to do Bill, Bill add was not set Rec# =" & InCnt
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             'next rec
             Exit Function
         Else
@@ -56,7 +56,7 @@ PROC_ERR:
         If Ern = -2147220725 Then Resume Next
         pOutReason = "Not able to process this trans rec#" & InCnt & vbNewLine & pOutReason
         DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCnt & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate",
-            MsgBoxStyle.YesNo, 7, False, False, True, True)
+            MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume ProcExit
     End Function
 
@@ -149,7 +149,7 @@ PROC_ERR:
                             'unless overrode
                             Msg = "non-numeric quantity " & pOut & " on row " & InCntWorkingOn & " name=" & TheName
                             DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation",
-                                                      MsgBoxStyle.YesNoCancel, 7,
+                                                      MsgBoxStyle.YesNoCancel, MsgBoxResult.No,
                                                       False, False, True, 1, True)
                             ' Return Nothing makes the Boolean result False, but the line already
                             ' appended stays in pObj's list.
@@ -177,7 +177,7 @@ PROC_ERR:
                     'unless overrode
                     Msg = "non-numeric cost " & pOut & " on row " & InCntWorkingOn & " name=" & TheName
                     DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation",
-                                              MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+                                              MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
                     Return Nothing
                 End If
                 ' The price is written to Cost, so when both fields are present it replaces the
@@ -233,7 +233,7 @@ PROC_ERR:
 
         pOutReason = "Not able to process this trans rec#" & InCnt & vbNewLine & pOutReason
         DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCnt & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate",
-                         MsgBoxStyle.YesNo, 7, False, False, True, True)
+                         MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         ' After the user answers, control goes to ProcExit, and the result stays False.
         Resume ProcExit
 

@@ -49,11 +49,11 @@ Partial Module aIIFImporterM
 
             If OrderCommonIIF(ChargeAdd, pCFAR, pOutReason) = False Then
 
-                If retB = 2 Then GoTo ExitFunction
+                If retB = MsgBoxResult.Cancel Then GoTo ExitFunction
 
             End If
             If DoTaxCodesOnTrns(ChargeAdd, False, pOutReason) = False Then
-                If retB = 2 Then GoTo ExitFunction
+                If retB = MsgBoxResult.Cancel Then GoTo ExitFunction
             End If
 
             Call DoTrnsAddr(CObj(ChargeAdd).BillAddress, pgmfADDR1, pgmfADDR2, pgmfADDR3, pgmfADDR4, pgmfADDR5)
@@ -114,9 +114,9 @@ TRYC:
                 Resume Next
             End If
 
-            DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+            DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
 
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 frmMain.lblMsg.Text = "Operation Canceled (IASI05097)"
             End If
             ' The function result stays False here, and the caller receives the error text in
@@ -181,7 +181,7 @@ TRYC:
             Call GetIfThere(StaxAmtExt, sNdxAR, pgmfAMOUNT, Flds, False, 0, False, True, True, True, True)
 
             If DoAutoStax(InvoiceAdd, orInvoiceLineAdd, InvoiceLineAdd, ChargeAmt, StaxAmtExt, FixAmt(TrnsFlds(tNdxAR(pgmfAMOUNT)), False, True, True, ""), ItOrIA, pOutReason) = False Then
-                If retB = 2 Then GoTo ExitFunction
+                If retB = MsgBoxResult.Cancel Then GoTo ExitFunction
             Else
                 InvoiceLineAddSubIIF = True
             End If
@@ -247,7 +247,7 @@ TRYC:
             ' ILA is late-bound, so one common routine fills either line kind.
             If DoSalesTrnsLineCommon(ILA, pCFAR, InvoiceAdd, pOutReason) = False Then
 
-                If retB = 2 Then GoTo ExitFunction
+                If retB = MsgBoxResult.Cancel Then GoTo ExitFunction
 
             End If
 
@@ -274,7 +274,7 @@ TRYA:
         End If
         ' Outside testing, the operator is prompted and the function exits with False, leaving
         ' pOutReason empty.
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         GoTo ExitFunction
 
     End Function

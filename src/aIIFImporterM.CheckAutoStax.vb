@@ -109,10 +109,10 @@ Partial Module aIIFImporterM
                     " DocNum=" & TheRefNo & _
                          " Record#=" & CommonM.InCntWorkingOn & vbCrLf
                     If FormMain.chkIgnoreTaxWarnings.Checked = False Then
-                        CommonM.DoErrorsNoReturnStdCancel(CommonM.Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+                        CommonM.DoErrorsNoReturnStdCancel(CommonM.Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
                         ' A value of 2 is MsgBoxResult.Cancel. It stops processing without setting
                         ' the tax reference.
-                        If CommonM.retB = 2 Then
+                        If CommonM.retB = MsgBoxResult.Cancel Then
                             FormMain.lblMsg.Text = "Canceled (DAS008062x)"
                             GoTo DoExit
                         End If
@@ -142,7 +142,7 @@ Partial Module aIIFImporterM
             ' selects the calculated amount. Neither 1 nor 6 reaches the calculated branch.
             CommonM.retB = 1
             If DontDispTaxMsgBol = True Then
-                CommonM.retB = 6
+                CommonM.retB = MsgBoxResult.Yes
                 CommonM.Msg = CommonM.Msg & vbCrLf & "Taxable not set on 1 or more SPL, using file tax amount" & vbCrLf
                 CommonM.WriteErr("WARNING" & vbTab & CommonM.InCntWorkingOn & vbTab & TheName & vbTab & CommonM.Msg, False, False) 'LOGGING
             ElseIf FormMain.chkIgnoreTaxWarnings.Checked = False Then
@@ -153,7 +153,7 @@ Partial Module aIIFImporterM
 
             ' Using the calculated amount sets the zero-tax item as the sales-tax reference and
             ' returns at once, without going to the tax-line step.
-            If CommonM.retB = 7 Then
+            If CommonM.retB = MsgBoxResult.No Then
                 useTaxAmt = VB6.Format(dItemTaxAmtCalc, "0.00")
                 If qbCommon.QBCountry <> "US" Then
                     CommonM.fnDebug("Do Auto Stax " & qbCommon.QBCountry & " Amt/Code=" & useTaxAmt & "/" & CustTaxCode, 5, False, True, True)
@@ -230,7 +230,7 @@ L3:
         If Len(FormMain.cboZeroTaxItem.Text) = 0 AndAlso FormMain.chkIgnoreTaxWarnings.Checked = False Then
             CommonM.Msg = "Zero Sales Tax Item Required" & ", Defaulting to QuickBooks Tax Calculations"
             pOutReason = CommonM.Msg
-            CommonM.DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            CommonM.DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             DoCheckAutoSTAX = "Exit False ZeroTax Item"
             GoTo DoExit
         End If
@@ -285,9 +285,9 @@ Erl:
         pOutReason = CommonM.Msg
         ' All other errors are shown to the user. The function returns "Exit False", and a Cancel
         ' answer is also reported on the form label.
-        CommonM.DoErrorsNoReturnStdCancel(CommonM.Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+        CommonM.DoErrorsNoReturnStdCancel(CommonM.Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
         DoCheckAutoSTAX = "Exit False"
-        If CommonM.retB = 2 Then
+        If CommonM.retB = MsgBoxResult.Cancel Then
             FormMain.lblMsg.Text = "Canceled DAS008199AA"
         End If
         ' Resuming at the exit label clears the error state and still writes the exit debug line.

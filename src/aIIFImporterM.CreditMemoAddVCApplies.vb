@@ -145,7 +145,7 @@ ErrorHandler:
         ' In testing mode, execution halts and then retries the failing line.
         If MyTesting Then Stop : Resume
         pOutReason = Msg
-        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         ' Other errors are reported and the function leaves through ExitCreditMemo, returning
         ' False because the success flag was never set.
         Resume ExitCreditMemo
@@ -263,7 +263,7 @@ ErrorHandler:
         If MyTesting Then Stop : Resume
         ' Other errors are reported with the InCnt value included in the logged text.
         Msg = "Unable (12) to process Bill Payment " & vbCrLf & vbCrLf & Msg
-        Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 
 End Module

@@ -76,7 +76,7 @@ Partial Module aIIFImporterM
                 GoTo L0
             ElseIf pAutoApply = True Then
                 Msg = "CM Auto Apply not supported "
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 GoTo L0
             End If
         End If
@@ -105,7 +105,7 @@ Partial Module aIIFImporterM
             ' record.
             WhereAT = "CMLAS, Do Auto Tax "
             If DoAutoStax(CreditMemoAdd, orCreditMemoLineAdd, CreditMemoLineAdd, TempA, Amount, TrnsFlds(tNdxAR(pgmfAmount)), InnerLoopCnt, "") = False Then
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     GoTo L0
                 End If
             End If
@@ -245,8 +245,8 @@ L1:
         Else
             Msg = "An Internal problem has prevented this transaction from being processed" & vbCrLf & vbCrLf & Msg
             pOutReason = Msg
-            DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
-            If retB = 2 Then
+            DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
+            If retB = MsgBoxResult.Cancel Then
                 frmMain.lblMsg.Text = "Cancelled (CMLASI06952)"
             End If
             Exit Function
@@ -304,7 +304,7 @@ L0:
             Resume Next
         End If
         Msg = "An internal error has prevented this JOURNAL from being created row=" & InCntWorkingOn & " " & Msg ''### 5900
-        DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Exit Function
 
     End Function

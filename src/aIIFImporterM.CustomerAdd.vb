@@ -107,8 +107,8 @@ Partial Module aIIFImporterM
             If iFlds < 0 Then
                 Msg = "Cust record has Blank name " & InCnt
                 pOutReason = Msg
-                DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                If retB = 2 Then
+                DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                If retB = MsgBoxResult.Cancel Then
                     frmMain.lblMsg.Text = "Importation Aborted (CASI2812)"
                 End If
             Else
@@ -140,7 +140,7 @@ Partial Module aIIFImporterM
                                 '**** CALL PARENT LEVEL
                                 '***** USING SAME pgmFName FOR 2 levels
                                 If CustomerAddSubIIF(pNdxAR, sParentList, "", False) = True Then
-                                ElseIf retB = 6 Then
+                                ElseIf retB = MsgBoxResult.Yes Then
                                     'skip set bY THE OTEHR LEVEL sINCE THIS ONE CALLEED THE OTHER
                                 Else
                                     ' Any other failure of the parent add ends this call without
@@ -171,7 +171,7 @@ Partial Module aIIFImporterM
                     CustomerAdd = RequestMsgSetC.AppendCustomerAddRq
                     ' A cancel answer while setting the name returns False straight away.
                     If QBSetVal(CustomerAdd.Name, mName, False, False, False, "", False, False, "") Then
-                        If retB = 2 Then Return False
+                        If retB = MsgBoxResult.Cancel Then Return False
                     End If
                     ' The outcome is ignored; an empty parent path leaves the customer at top
                     ' level.
@@ -184,7 +184,7 @@ Partial Module aIIFImporterM
                     'if there is a parent then add a fullname UpLine to the name
                     If DoCustomerAddModCommonIIF(CustomerAdd, pNdxAR, mName, sParentList, Flds, pOutReason) = False Then
                         pOutReason = "Do Customer Add Mod Common IIF failed " & pOutReason
-                        If retB = 2 Then GoTo xitiit
+                        If retB = MsgBoxResult.Cancel Then GoTo xitiit
                         'fall through as success so can work on PARENT
                     End If
                     ' bStop can be raised by the field helpers; the request is then never sent and
@@ -218,7 +218,7 @@ tryagain:
                         ' Preset to the Yes answer, so that the parent-level caller treats a
                         ' failure that returns from here without a new answer as one to continue
                         ' past.
-                        retB = 6
+                        retB = MsgBoxResult.Yes
                         StrPos = StatusMessage.IndexOf("to QuickBooks Customer Type """)  'special ALT to do add list
                         InStrPosition = InStr(StatusMessage, "to QuickBooks Customer Type """)
                         ' Only with the replace-lists or simulation option on is a name-in-use
@@ -235,10 +235,10 @@ tryagain:
                                         ' success so the import continues.
                                         If x <> ENOREntityRet.orerCustomerRet Then
                                             Msg = "Name (" & mName & ")already exists as a " & sNewChildElement & " cannot be added nor transactions applied to it"
-                                            DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True)
-                                            If retB = 2 Then
+                                            DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
+                                            If retB = MsgBoxResult.Cancel Then
                                                 frmMain.lblMsg.Text = "Canceled (CASI02952)"
-                                            ElseIf retB = 6 Then
+                                            ElseIf retB = MsgBoxResult.Yes Then
                                                 SkipSPLs = False
                                                 CustomerAddSubIIF = True
                                             End If
@@ -265,8 +265,8 @@ tryagain:
                                         fnDebug(Msg, 5)
                                         fnDebug(RequestMsgSetC.ToXMLString, 5)
                                         fnDebug(ResponseMsgSetC.ToXMLString, 5)
-                                        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & b & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                                        If retB = 2 Then
+                                        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & b & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                                        If retB = MsgBoxResult.Cancel Then
                                             frmMain.lblMsg.Text = "Import Aborted (CASI2895)"
                                         End If
                                         CustomerAddSubIIF = True
@@ -383,12 +383,12 @@ tryagain:
 
                         ' Cancel, or No under the Yes/No prompt, stops the import. Depth -1 makes
                         ' any outer level stop too.
-                        If retB = 2 Or (Styl = MsgBoxStyle.YesNo And retB = 7) Then
+                        If retB = MsgBoxResult.Cancel Or (Styl = MsgBoxStyle.YesNo And retB = MsgBoxResult.No) Then
                             frmMain.lblMsg.Text = "Operation Canceled (CASI23)"
 
                             CustomerAddSubIIF_Level = -1
                             GoTo xitiit
-                        ElseIf retB = 6 And Styl <> MsgBoxStyle.YesNo Then
+                        ElseIf retB = MsgBoxResult.Yes And Styl <> MsgBoxStyle.YesNo Then
                             SkipSPLs = False
                             GoTo tryagain
                         End If
@@ -424,7 +424,7 @@ aftercollection:
                     '=========================================================END ADD/MOD CUSTOMER, MODIFY CHILD PARENT  =========================================================
                     'Customer Data Ext
                     If DoCommonDataExtIIF(pNdxAR, ENListDataExtType.ldetCustomer, ListID, Flds, "") = False Then
-                        If retB = 2 Then Return False
+                        If retB = MsgBoxResult.Cancel Then Return False
                     End If
                 End If
             End If
@@ -483,13 +483,13 @@ ErrHandler:
         Msg = "Error occurred customer=" & mName & ",Parent=" & sParentList & " could not be imported, Rec#=" & InCnt & vbCrLf & _
             Msg
         'don stop on unimported parents as can import via tell the boss alert in a Q
-        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & mName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-        If retB = 2 Then
+        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & mName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+        If retB = MsgBoxResult.Cancel Then
             frmMain.lblMsg.Text = "Import Canceled (CASIERRX2962)"
         End If
         ' A Yes answer makes the failed record count as handled so the caller continues; depth is
         ' reset before the common exit lowers it again.
-        CustomerAddSubIIF = retB = 6
+        CustomerAddSubIIF = retB = MsgBoxResult.Yes
         CustomerAddSubIIF_Level = 0
         Resume xitiit
     End Function

@@ -174,7 +174,7 @@ Partial Module aIIFImporterM
         If saTaxCode <> "" Then S = saTaxCode  'Sales Tax Code overides above calculated
         ' If setting the code fails while retB, reset to 0 at entry, equals 2, the function exits
         ' with False.
-        If DoSalesTax Then B = QBSetVal(pObj.SalesTaxCodeRef.FullName, S) : If B = False Then If retB = 2 Then GoTo L1
+        If DoSalesTax Then B = QBSetVal(pObj.SalesTaxCodeRef.FullName, S) : If B = False Then If retB = MsgBoxResult.Cancel Then GoTo L1
 
         S = ""
         ' The limit is read only when its field is mapped (index above -1); otherwise an empty
@@ -232,8 +232,8 @@ Partial Module aIIFImporterM
                 QBSetVal(pObj.CreditCardInfo.ExpirationYear, TempB)
             Else
                 Msg = Msg & " for cust=" & pName & ", rec=" & InCnt - 1 & ",Exp=" & TempBal & TempB
-                DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                If retB = 2 Then
+                DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                If retB = MsgBoxResult.Cancel Then
                     frmMain.lblMsg.Text = "Canceled (DCAMCI03359)" : Return False
                 End If
             End If
@@ -255,7 +255,7 @@ L2:
             Resume
         End If
         If Ern = 438 Then fnDebug(Msg) : Resume Next 'Method or data member not found
-        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume L1
     End Function
 

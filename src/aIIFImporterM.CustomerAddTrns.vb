@@ -67,7 +67,7 @@ Partial Module aIIFImporterM
             Msg = "Blank row # " & InCnt
             pOutReason = Msg
             DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", _
-                MsgBoxStyle.YesNo, 7, False, False, True, True)
+                MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             GoTo NoAddExit
         End If
         ' The leaf is kept here because the recursive call below overwrites the shared mName.
@@ -91,7 +91,7 @@ Partial Module aIIFImporterM
                 If Not B Then
                     ' 2 matches MsgBoxResult.Cancel, so a cancel in a nested call stops the whole
                     ' chain.
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         pOutReason = "Canceled"
                         GoTo NoAddExit
                     End If
@@ -179,11 +179,11 @@ DoErr1:
         If Err.Number = -2147220725 Then Resume Next
 
         DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, " & _
-             "NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, _
+             "NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, _
              False, True, True)
         k = kIn
         ' True only when retB is 6 (MsgBoxResult.Yes), meaning the user chose to continue.
-        Return (retB = 6)
+        Return (retB = MsgBoxResult.Yes)
 
     End Function
 End Module

@@ -73,8 +73,8 @@ Partial Module aIIFImporterM
                 ' An unrecognised type is reported, retB is set to 2 and the function returns
                 ' False before any array is touched.
                 Msg = "Do Common Data Ext - invalid type " & pType
-                Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                retB = 2 ' I am assuming this can never happpen
+                Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                retB = MsgBoxResult.Cancel ' I am assuming this can never happpen
                 Exit Function
             End If
 
@@ -165,7 +165,7 @@ DoCommonCustomerExt_err:
 
         fnDebug(RequestMsgSetC.ToXMLString)
 
-        Call DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & InCnt & vbTab & mName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & InCnt & vbTab & mName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         If (MyTesting = True) Then Stop : Resume
         ' Leaves through the common exit so the exit line is still logged after the operator
         ' answers.
@@ -231,7 +231,7 @@ DoCommonCustomerExt_err:
         ' A False result aborts only on cancel (retB 2); other failures still send the request.
         B = DoCustomerAddModCommonIIF(CustomerMod, pNdxAR, pName, pParent, Flds, pOutReason)
         If B = False Then
-            If retB = 2 Then 'cancel
+            If retB = MsgBoxResult.Cancel Then 'cancel
                 GoTo L24
             End If
         End If
@@ -296,13 +296,13 @@ DoCommonCustomerExt_err:
 
         '=== status > 0 here
 
-        retB = 6 'mod data error
+        retB = MsgBoxResult.Yes 'mod data error
 
         ' The name shown comes from the record's own field via the map, not from pName.
         Msg = "Customer " & Flds(pNdxAR(pgmFName)) & " rec=" & InCnt & vbCrLf & Msg
-        Call DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Flds(pNdxAR(pgmFName)) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, False)
+        Call DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Flds(pNdxAR(pgmFName)) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, False)
         ' DoErrorsNoReturnCancel signals a cancel by setting retB to 2.
-        If retB = 2 Then 'cancel
+        If retB = MsgBoxResult.Cancel Then 'cancel
             frmMain.lblMsg.Text = "Canceled (CMSI03515)"
         End If
         GoTo L24
@@ -370,7 +370,7 @@ PriceLevelAdd_err:
 
         fnDebug(Msg)
         If Ern = -2147220725 Then Resume Next
-        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 
         GoTo PriceLevelAdd_bye
 
@@ -467,7 +467,7 @@ PriceLevelLineAdd_err:
         On Error GoTo 0
         MsgBox(Msg, MsgBoxStyle.Critical, "IIFImporter2")
         If MyTesting = True Then Stop : Resume
-        Call DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume L12
 
     End Function
@@ -502,7 +502,7 @@ PriceLevelLineAdd_err:
         If B = False Then
             '=== need to add this price level
             Msg = "Appened Price Level name not found, Continue to Add"
-            Call DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            Call DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Call PriceLevelAddSubIIF(pNdxAR)
 
         Else

@@ -73,7 +73,7 @@ Partial Module aIIFImporterM
             ' Custom fields are attached by the new ListID. A failure stops early only when retB
             ' is 2, and the function then returns False because DoEndAssembly was never assigned.
             If Not DoCommonDataExtIIF(CommonHeaderM.TrnsAssmNdxAR, ENListDataExtType.ldetItem, s1upd_CommonListID, CommonHeaderM.TrnsFlds) Then
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     Exit Function
                 End If
             End If
@@ -150,7 +150,7 @@ derr:
             Resume lExitFunction
         End If
         DoErrorsNoReturnCancel(Msg, pgmName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo)
-        If retB = 2 Then
+        If retB = MsgBoxResult.Cancel Then
             frmMain.lblMsg.Text = "Canceled (ab48475) " & Msg
         End If
     End Function
@@ -256,7 +256,7 @@ derr:
             Exit Function
         End If
         DoErrorsNoReturnCancel(Msg, pgmName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo)
-        If retB = 2 Then
+        If retB = MsgBoxResult.Cancel Then
             frmMain.lblMsg.Text = "Canceled (INI48475) " & Msg
         End If
     End Function

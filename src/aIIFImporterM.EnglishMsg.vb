@@ -96,7 +96,7 @@ Partial Module aIIFImporterM
                 If pDoMsg = True Then
                     ' This branch ignores pMsgYesNo, pVBYesNo and pTermOn and always uses the
                     ' fixed prompt, YesNo style and 7.
-                    DoErrorsNoReturnCancel(QBGetEnglishMsg, "ERROR" & vbTab & QBGetEnglishMsg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturnCancel(QBGetEnglishMsg, "ERROR" & vbTab & QBGetEnglishMsg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     If retB = vbYes Then
                         xOutQBO = ProgramData & "Intuit\QuickBooks\qboexmlrp.log"
                         If My.Computer.FileSystem.FileExists(xOutQBO) = False Then MsgBox("Not found " & xOutQBO) : GoTo bLog
@@ -201,7 +201,7 @@ PgmExit:
             pOutReason = "Replaced Unknown Type With Err=" & ex.Message
             If ex.InnerException IsNot Nothing Then pOutReason = pOutReason & " " & ex.InnerException.Message
             If MyTesting Then Stop
-            DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         End Try
 

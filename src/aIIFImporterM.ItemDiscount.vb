@@ -48,7 +48,7 @@ Partial Module aIIFImporterM
             iFlds = UBound(itmFlds)
             If iFlds < 0 Or Len(FullName) = 0 Then
                 Msg = "Blank row # " & InCnt
-                DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 Exit Function
             End If
 
@@ -196,8 +196,8 @@ Partial Module aIIFImporterM
                             ' the end.
                             If Not qbCommon.GetItemFromAR(s, ItemObj, ThisItemNdx) Then
                                 Msg = ModName & " Item Not found " & s
-                                DoErrorsNoReturn(Msg, "CRITICAL" & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                                retB = 2
+                                DoErrorsNoReturn(Msg, "CRITICAL" & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                                retB = MsgBoxResult.Cancel
                                 l = -111
                                 Exit Function
                             End If
@@ -215,7 +215,7 @@ Partial Module aIIFImporterM
                                 bAddedIt = True
                             End If
                         Else
-                            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         End If
                     End If
                 End If

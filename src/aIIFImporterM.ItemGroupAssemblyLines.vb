@@ -21,7 +21,7 @@ Partial Module aIIFImporterM
         ' The session is opened before On Error GoTo L1 is armed, so a failure in QBOpen is not
         ' caught by this function's handler and goes to the caller.
         qbCommon.QBOpen("", "", ENOpenMode.omDontCare, ENConnectionType.ctLocalQBD, True, "")
-        retB = 6
+        retB = MsgBoxResult.Yes
         On Error GoTo L1
 
         Dim tempName As Object
@@ -62,7 +62,7 @@ Partial Module aIIFImporterM
         ' function returns False without building any request.
         If iFlds < 0 OrElse Len(Trim(terms)) = 0 Then
             Msg = "Blank row # " & CStr(InCnt)
-            DoErrorsNoReturn(Msg, "WARNING" & vbTab & CStr(InCnt) & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "WARNING" & vbTab & CStr(InCnt) & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Return False
         End If
         termsMastARI = termsAR(iFlds)
@@ -114,11 +114,11 @@ L1:
             Dim ResponseStr As String
             ResponseStr = qbCommon.ResponseMsgSetI.ToXMLString
             fnDebug(ResponseStr, 5, False, True, True)
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCnt) & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCnt) & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Resume L0
         End If
 
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume L0
     End Function
 
@@ -180,7 +180,7 @@ L1:
             Return False
         End If
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume L0
     End Function
     ''' <summary>
@@ -218,7 +218,7 @@ L1:
             Return False
         End If
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume L0
     End Function
 
@@ -266,7 +266,7 @@ L1:
                     If qbCommon.Response.StatusCode = 3100 Then
                     End If
                 Else
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 End If
             End If
         End With
@@ -293,11 +293,11 @@ L1:
             Dim ResponseStr As String
             ResponseStr = qbCommon.ResponseMsgSetI.ToXMLString
             fnDebug(ResponseStr, 5, False, True, True)
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCnt) & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCnt) & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Resume L0
         End If
-        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-        If retB = 2 Then 'MsgBoxResult.Cancel=2 , MsgBoxResult.No) = 7  MsgBoxResult.Yes = 6
+        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+        If retB = MsgBoxResult.Cancel Then 'MsgBoxResult.Cancel=2 , MsgBoxResult.No) = 7  MsgBoxResult.Yes = 6
             frmMain.lblMsg.Text = "Canceled (ab48475) " & Msg
         End If
     End Function

@@ -69,7 +69,7 @@ Partial Module aIIFImporterM
         ' GoBackOK without sending any request.
         If x < 0 Then
             Msg = "Blank row # " & InCnt
-            DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             GoTo GoBackOK
         End If
         sNameToAdd = sAR.Last()
@@ -97,7 +97,7 @@ Partial Module aIIFImporterM
                     ' is reset and no request is sent.
                     If ORI <> Interop.QBFC13.ENORItemRet.orirItemInventoryRet Then
                         pOutReason = "Queried master item is not same type. This is inventory returned=" & Mid(ORI.ToString, 9, 9)
-                        DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & CommonM.InCntWorkingOn & vbTab & Item & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & CommonM.InCntWorkingOn & vbTab & Item & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         InCntWorkingOn = 0
                         GoTo GoBackOK
 
@@ -210,7 +210,7 @@ Partial Module aIIFImporterM
                             If retB = MsgBoxResult.Cancel Then GoTo GoBackOK
                             If ItemQuerySub(sAccntAsset, "", "", "", "", "", "", "", Nothing, Nothing, ItemObj, ORI, Nothing, Nothing, True, "") = False Then
                                 Msg = "Get Item failed after Get Item From AR failed " & sAccntAsset
-                                DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                                 retB = MsgBoxResult.Cancel
                                 GoTo GoBackOK
                             End If
@@ -247,7 +247,7 @@ Partial Module aIIFImporterM
                         End If
                     Else
 
-                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
                     End If
 
@@ -263,7 +263,7 @@ Partial Module aIIFImporterM
                 End If
 
 
-                DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 ' On Cancel, the status label is set and the function exits without passing
                 ' through GoBackOK, so the depth counter is reset to 0 instead of being
                 ' decremented.
@@ -309,7 +309,7 @@ oops:
             Else
                 Call CommonM.fnDebug("responseMsgSetI is nothing", 5, False, True, True)
             End If
-            DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             If retB = MsgBoxResult.Cancel Then
                 My.Forms.frmMain.lblMsg.Text = "Cancelled (IIASI001198) " & Msg
             End If
@@ -321,7 +321,7 @@ oops:
         ' Any other error is reported with the name and parent, and the function then leaves
         ' through GoBackOK.
         Msg = "Could not process Inventory type for name=" & pName & " parent=" & pParent & " record#=" & CommonM.InCntWorkingOn & vbCrLf & Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         Resume GoBackOK
     End Function

@@ -23,7 +23,7 @@ Partial Module aIIFImporterM
         ' The connection is opened before the error trap is armed two lines below, so an error
         ' raised here reaches the caller instead of ErrTrap.
         QBOpen("", "", ENOpenMode.omDontCare, ENConnectionType.ctLocalQBD, True, "")
-        CommonM.retB = 6
+        CommonM.retB = MsgBoxResult.Yes
         On Error GoTo ErrTrap
 
         pItemName = Trim(pName)
@@ -47,7 +47,7 @@ Partial Module aIIFImporterM
 
         If iFlds < 0 OrElse Len(NewName) = 0 Then
             Msg = "Blank row # " & InCnt
-            DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Else ' Not blank line that cause error
             Dim ChildName As String = ANDArray(iFlds) ' iFlds is the highest of the joined fields
 
@@ -95,7 +95,7 @@ Partial Module aIIFImporterM
                 ' continue, stop, or cancel the whole operation.
                 If Not pErrNum Then
                     pOutReason = "Unable to add Inventory Assembly Item " & vbCrLf & pName & vbCrLf & vbCrLf & pOutReason
-                    DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & pName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & pName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 End If
             Else
                 pErrNum = True
@@ -123,10 +123,10 @@ ErrTrap:
             Msg = "Unable to import record due to missing information - ie account" & vbCrLf & Msg
             fnDebug(Msg, 5, False, True, True)
             fnDebug(ResponseMsgSetI.ToXMLString, 5, False, True, True)
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Resume Special
         Else
-            DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+            DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         End If
         Resume Special
 
@@ -216,7 +216,7 @@ ErrTrap:
         If Err().Number = -2147220725 Then Resume Next
         If MyTesting Then Stop : Resume
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, 1, True)
         Return False
 
     End Function
@@ -277,7 +277,7 @@ ErrTrap:
         If MyTesting Then
             Stop : Resume
         End If
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, 1, True)
         ' Jumps to the exit, so the function returns whatever value was set before the error,
         ' normally False.
         GoTo Special

@@ -83,7 +83,7 @@ Partial Module aIIFImporterM
         ' the user.
         If iDx < 0 Then
             Msg = "Blank row # " & InCnt
-            DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             GoTo GetOut
         End If
 
@@ -222,11 +222,11 @@ Add2:
                             ' complicated by the different routines callable to get name plus direction.
                             If Not GetItemFromAR(AccntName, ItemObj, ThisItemNdx, False, True, True, "") Then
                                 fnDebug(ModName & " Item Not found " & AccntName, 5, False, True, True)
-                                If retB = 2 Then GoTo GetOut
+                                If retB = MsgBoxResult.Cancel Then GoTo GetOut
                                 If Not ItemQuerySub(AccntName, "", "", "", "", "", "", "", Nothing, Nothing, ItemObj, LocalItemORIRType, Nothing, Nothing, True, "") Then
                                     Msg = "Get Item failed after Get Item From AR failed " & AccntName
-                                    DoErrorsNoReturn(Msg, ("CRITICAL" & vbTab & Msg), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                                    retB = 2 'cancel
+                                    DoErrorsNoReturn(Msg, ("CRITICAL" & vbTab & Msg), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                                    retB = MsgBoxResult.Cancel 'cancel
                                     GoTo GetOut
                                 End If
                             Else
@@ -264,9 +264,9 @@ Add2:
                             ' or cancel.
                             If InvItemORIRType <> LocalItemORIRType Then
                                 Msg = "Different Item types. File=(" + InvItemType + "), QuickBooks=(" & QBItemType & ") Cannot modify item"
-                                DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+                                DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
 
-                                If retB = 2 Then frmMain.lblMsg.Text = "Operation canceled (IIASI1344)"
+                                If retB = MsgBoxResult.Cancel Then frmMain.lblMsg.Text = "Operation canceled (IIASI1344)"
                                 GoTo GetOut
                             End If
                             ListID = ItemObj.ListID.GetValue
@@ -277,7 +277,7 @@ Add2:
                         Else
                             ' With replacement turned off, the duplicate is reported and the row
                             ' is skipped.
-                            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         End If
                     End If
 
@@ -292,8 +292,8 @@ Add2:
                         End If
                     End If
 
-                    DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                    If retB = 2 Then
+                    DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                    If retB = MsgBoxResult.Cancel Then
                         frmMain.lblMsg.Text = "Canceled (IIASI01370)"
                         ' Cancelling resets the depth counter so the next row starts from zero.
                         g = 0
@@ -339,8 +339,8 @@ ErrorHandler:
             Else
                 fnDebug("responseMsgSetI is nothing", 5, False, True, True)
             End If
-            DoErrorsNoReturnCancel(Msg, ("ERROR" & vbTab & InCnt & vbTab & vbTab & Msg), "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-            If retB = 2 Then
+            DoErrorsNoReturnCancel(Msg, ("ERROR" & vbTab & InCnt & vbTab & vbTab & Msg), "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+            If retB = MsgBoxResult.Cancel Then
                 frmMain.lblMsg.Text = "Cancelled (IIASI001198) " & Msg
             End If
             ' After GetOut decrements it, the counter ends at -89, marking that a row failed for
@@ -353,7 +353,7 @@ ErrorHandler:
         ' stays 0, no exit line is logged and the return value stays as it was (False unless set
         ' earlier).
         Msg = "Could not process InventoryAssembly type record " & InCnt & vbCrLf & Msg
-        DoErrorsNoReturn(Msg, ("ERROR" & vbTab & InCnt & vbTab & vbTab & Msg), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, ("ERROR" & vbTab & InCnt & vbTab & vbTab & Msg), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 #End Region
 End Module

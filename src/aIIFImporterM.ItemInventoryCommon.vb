@@ -93,12 +93,12 @@ DoItemInventoryCommonIIF_Error:
             Resume Next
         Else
             Call DoErrorsNoReturnCancel(Msg, "CRITICAL" & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo _
-   , 7, , , True, True)
+   , MsgBoxResult.No, , , True, True)
 
 
             ' A retB of 2 writes a cancellation note to the main form's message label before
             ' exiting.
-            If retB = 2 Then frmMain.lblMsg.Text = "Cancelled (DIICI001272) " & Msg
+            If retB = MsgBoxResult.Cancel Then frmMain.lblMsg.Text = "Cancelled (DIICI001272) " & Msg
             Resume DoItemInventoryCommonIIF_Xit
         End If
 

@@ -133,7 +133,7 @@ Partial Module aIIFImporterM
                     If Not InventoryAdjustmentSub(RequestMsgSetC, ResponseMsgSetC, True, True, Nothing, Nothing, Nothing) Then
                         ' A failed adjustment aborts the modify only when retB is 2. In any other
                         ' case the modify is still sent.
-                        If retB = 2 Then GoTo ExitTime
+                        If retB = MsgBoxResult.Cancel Then GoTo ExitTime
                     End If
                 End If
             End If
@@ -176,7 +176,7 @@ ERet:
         ' The error text is handed back in pOutReason before the critical dialog, and Resume
         ' ExitTime clears the error state.
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume ExitTime
 
     End Function

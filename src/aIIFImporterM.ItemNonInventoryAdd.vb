@@ -86,7 +86,7 @@ Partial Module aIIFImporterM
         ' blank and nothing is sent.
         If iFlds < 0 Then
             Msg = "Blank row # " & InCnt
-            DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Return False
         End If
 
@@ -125,7 +125,7 @@ Partial Module aIIFImporterM
                     ' this import with a message.
                     If Status <> ENORItemRet.orirItemNonInventoryRet Then
                         pOutReason = "Queried master item is not same type. This is non-inventory returned=" & Mid(Status.ToString, 9)
-                        DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & Item & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & Item & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         f = 0
                         GoTo LastLine
                     End If
@@ -215,7 +215,7 @@ Partial Module aIIFImporterM
                             '#I use name more likely than fullname so redo the way it is done below world -- will probably need fullname too - so qbGetItemFromAR twice
                             If Not qbCommon.GetItemFromAR(tmpParent, ItemObj, ThisItemNdx, False, True, True, "") Then
                                 Msg = "Item Non Itemventory Add sub IIF -  Item Not found " & tmpParent
-                                DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                                 retB = vbCancel
                                 Exit Function
                             End If
@@ -228,7 +228,7 @@ Partial Module aIIFImporterM
                                 ItemNonInventoryAddSubIIF = True
                             End If
                         Else
-                            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         End If
                     End If
                 Else
@@ -239,7 +239,7 @@ Partial Module aIIFImporterM
                     If retryN < 4 Then
                         If AddListsFunctions(ItemNonInventoryAdd, Response.StatusMessage, Response.StatusCode, "", "") Then Continue Do
                     End If
-                    DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     ' Cancel is read from retB after the prompt. It shows the message on the main
                     ' form's status label and zeroes f.
                     If retB = vbCancel Then
@@ -273,13 +273,13 @@ ERRHAND:
             Else
                 fnDebug("Item Non Inventory add sub iif - responseMsgSetI is nothing", 5, False, True, True)
             End If
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             f = -99
             pOutReason = Msg
             Resume LastLine
         End If
         Msg = "An error occurred preventing the adding of the Non-inventory item" & vbCrLf & vbCrLf & Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         pOutReason = Msg
         ' Any other runtime error is reported generically. Its text is returned in pOutReason and
         ' the function returns False unless it was already set True.

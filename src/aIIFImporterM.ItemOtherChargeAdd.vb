@@ -51,7 +51,7 @@ Partial Module aIIFImporterM
             ' user chooses whether to go on.
             If iFlds < 0 Then
                 Msg = "Blank row # " & InCnt
-                DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 Return False
             End If
             sName = sNameAR(iFlds)
@@ -177,8 +177,8 @@ SkipParentCheck:
                             If GetItemFromAR(fName, ItemObj, ThisItemNdx, False, True, True, "") = False Then
                                 Msg = ModName & " Item Not found " & fName
                                 DoErrorsNoReturn(Msg, "CRITICAL" & Msg,
-                                "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                                retB = 2     'enduser stopped processing
+                                "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                                retB = MsgBoxResult.Cancel     'enduser stopped processing
                                 GoTo exitFunction
                             End If
 
@@ -196,12 +196,12 @@ SkipParentCheck:
 
                         Else        'Stop processing right now?
                             DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg,
-                            "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                            "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         End If
                     End If          'Ok is already in the QuickBooks
                 Else              'Another Error Type
                     DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg,
-                    "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 End If
             End If
         End With
@@ -243,7 +243,7 @@ ItemOtherChargeAddSubIIFErrorHandler:
         ' Any other error asks the user whether to continue, then exits with the current return
         ' value, which is False unless already set to True.
         Msg = "Cannot process record #" & InCnt & vbCrLf & Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume exitFunction
     End Function
 

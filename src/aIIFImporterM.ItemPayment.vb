@@ -126,8 +126,8 @@ Partial Module aIIFImporterM
                         locRetB = GetItemFromAR(MatchItemSt, ItemObj, ThisItemNdx, False, True, True, "")
                         If Not locRetB Then
                             Msg = ModName & " Item Not found " & MatchItemSt
-                            DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
-                            retB = 2
+                            DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
+                            retB = MsgBoxResult.Cancel
                             fretB = -123
                             Exit Function
                         End If
@@ -144,12 +144,12 @@ Partial Module aIIFImporterM
                             retval = True
                         End If
                     Else
-                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                     End If
 
                 End If
             Else
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
             End If
         End If
@@ -180,7 +180,7 @@ Err_:
             Resume
         End If
 
-        DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
         ' After the user answers the prompt, the function returns through Exit_, and retval is
         ' still whatever it was when the error occurred.
         Resume Exit_
@@ -285,7 +285,7 @@ Err_:
             fnDebug("ResponseXML " & ResponseMsgSetI.ToXMLString, 5, False, True, True)
             fnDebug("RequestXML " & RequestMsgSetI.ToXMLString, 5, False, True, True)
             retB = Response.StatusCode
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         End If
 
         ItemPaymentModSubIIF = ItemNotThere

@@ -176,7 +176,7 @@ DoError:                                '3/31/08 3/15/08
         ' Any other error is reported with the record counter, the user is asked whether to
         ' continue, and the function exits returning False.
         pOutReason = "Not able to process this trans rec#" & InCntWorkingOn & vbNewLine & pOutReason
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCntWorkingOn) & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCntWorkingOn) & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume Exit_Renamed
     End Function
     ''' <summary>
@@ -375,7 +375,7 @@ DoError:             '1/26/13 was just vb err no other tests
             Stop
         End If
 
-        DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & CStr(InCntWorkingOn) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & CStr(InCntWorkingOn) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         GoTo Exit_Renamed
     End Sub
     ''' <summary>
@@ -450,13 +450,13 @@ DoError:             '1/26/13 was just vb err no other tests
 
         If Not OrderCommonIIF(qbCommon.SalesReceiptAdd, pCFAR, pOutReason) Then
             ' A failure is ignored unless retB is 2, which skips the tax, memo and flag steps.
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 GoTo Exit_Renamed
             End If
         End If
         '2013-08-23 #344592
         If Not DoTaxCodesOnTrns(qbCommon.SalesReceiptAdd, False, pOutReason) Then
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 GoTo Exit_Renamed
             End If
         End If
@@ -517,7 +517,7 @@ DoError:                                '8/1/06 had reset Err and didn't get err
         ' exits through Exit_Renamed.
         Msg = "Sales Receipt Add Sub IIF Err=" & Ern & " " & Erd
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume Exit_Renamed
     End Function
 

@@ -93,7 +93,7 @@ nextItemSalesTaxadd:
             If ItemObj Is Nothing Then
                 Msg = "Item Sales Tax Add did not return a response " & "Rec#" & InCnt & _
                         ", Item=" & ItemName & vbCrLf & Msg
-                DoErrorsNoReturn(Msg, "WARNING" & vbTab & ItemName & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "WARNING" & vbTab & ItemName & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Else
                 ' The new item is stored in both collections, so later rows in the same import can
                 ' find it by name.
@@ -132,8 +132,8 @@ nextItemSalesTaxadd:
                     If Retried = False Then
                         If GetItemFromAR(prFound, ItemObj, ThisItemNdx, False, True, True, "") = False Then
                             Msg = OSCommon.ModName & " Item Not found " & prFound
-                            DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                            retB = 2
+                            DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                            retB = MsgBoxResult.Cancel
                             Cnt = -1
                             ' This exit returns False with retB set to 2. It skips NextRec, so Cnt
                             ' is not decremented here.
@@ -168,14 +168,14 @@ nextItemSalesTaxadd:
                         'just finished a mod - not an add
                         GoTo nextItemSalesTaxadd
                     Else
-                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     End If
                 Else
                     Msg = "Retried" & vbCrLf & Msg
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 End If
             Else
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             End If
         End If
 
@@ -197,7 +197,7 @@ ItemSalesTaxAddSubIIF_Error:
             Resume Next
         End If
         Msg = "Could not process sales tax record" & vbCrLf & Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         ' After the user is told about the error, control goes to NextRec, so the function returns
         ' False unless a success was already recorded.

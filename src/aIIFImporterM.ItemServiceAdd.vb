@@ -58,7 +58,7 @@ Partial Module aIIFImporterM
         ' adding anything.
         If iUbound < 0 OrElse Len(LongTransactionParentName) = 0 Then
             Msg = "Blank row # " & CStr(InCnt)
-            DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Exit Function ' Dont try to add a blank row
         End If
         ' The last level is the item's own short name; for "Labor:Install:Hourly" it is "Hourly".
@@ -85,7 +85,7 @@ Partial Module aIIFImporterM
                     ' "InventoryRet".
                     If ItemType <> ENORItemRet.orirItemServiceRet Then
                         pOutReason = "Queried master item is not same type. This is service returned=" & Mid(ItemType.ToString, 9)
-                        DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & Item & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & Item & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         c = 0 : GoTo ItemServiceAddSubIIFExit
                     End If
                 End If
@@ -131,7 +131,7 @@ Partial Module aIIFImporterM
         Else
             ' A pending stop request skips sending, resets the flag and sets retB to 2.
             If bStop Then
-                bStop = False : retB = 2
+                bStop = False : retB = MsgBoxResult.Cancel
             Else
                 ' The Do loop runs once unless Continue Do retries after AddListsFunctions
                 ' succeeds.
@@ -178,8 +178,8 @@ Partial Module aIIFImporterM
                                             pOutReason = pOutReason & Msg
                                             DoErrorsNoReturn(Msg, "ERROR" & vbTab & CStr(InCnt - 1) & vbTab & vbTab & Msg, _
                                                 "YES to continue, NO to terminate, Cancel to cancel operation", _
-                                                MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                                            If retB = 2 Then
+                                                MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
+                                            If retB = MsgBoxResult.Cancel Then
                                                 My.Forms.frmMain.lblMsg.Text = "Operation Termainted (ISASIX12)"
                                             End If
                                             Exit Do
@@ -192,10 +192,10 @@ Partial Module aIIFImporterM
                                         bAdded = ItemModSubIIF(Obj, pNdxAR, pFlds, ListID, EditSequence, c, "")
                                         Exit Do
                                     Else
-                                        DoErrorsNoReturnCancelStop(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                        DoErrorsNoReturnCancelStop(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                                         ' When the user chooses to terminate, c is set to -33
                                         ' before leaving the loop.
-                                        If retB = 2 Then c = -33 : Exit Do
+                                        If retB = MsgBoxResult.Cancel Then c = -33 : Exit Do
                                     End If
                                 End If
                                 Exit Do
@@ -212,8 +212,8 @@ Partial Module aIIFImporterM
                         End If
                         ' After retries run out, or if AddListsFunctions cannot help, the error is
                         ' shown. A retB of 2 is treated as terminate.
-                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                        If retB = 2 Then
+                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
+                        If retB = MsgBoxResult.Cancel Then
                             My.Forms.frmMain.lblMsg.Text = "Operation Terminated (ISASI11)"
                             c = -91
                         End If
@@ -263,7 +263,7 @@ ItemServiceAddSubIIFError:
             Else
                 fnDebug("responseMsgSetI is nothing", 5, False, True, True)
             End If
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             c = -199 : Exit Function
         End If
         ' Error 438, an unsupported property or method on a late-bound object, is only logged, and
@@ -276,7 +276,7 @@ ItemServiceAddSubIIFError:
 
         ' All other errors are reported as a failed add with c set to -99.
         Msg = "Unable to add the Service Item due to an error" & vbCrLf & vbCrLf & Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         c = -99
         If MyTesting Then
             Stop

@@ -132,10 +132,10 @@ Partial Module aIIFImporterM
                         ExistingItemName = pFlds(sNdxAR(pgmFName))
                         If Not qbCommon.GetItemFromAR(ExistingItemName, qbCommon.ItemObj, qbCommon.ThisItemNdx, False, True, True, "") Then
                             Msg = ModName & " Item Not found " & ExistingItemName
-                            DoErrorsNoReturn(Msg, "CRITICAL" & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                            DoErrorsNoReturn(Msg, "CRITICAL" & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                             ' A failed lookup sets retB to 2 and leaves with the function result
                             ' still False.
-                            retB = 2
+                            retB = MsgBoxResult.Cancel
                             N = -111
                             Exit Function
                         End If
@@ -154,12 +154,12 @@ Partial Module aIIFImporterM
                     Else
                         ' Without add-and-replace, a duplicate name is reported and the function
                         ' returns False.
-                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     End If
                 End If
 
             Else
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
             End If
         End If
@@ -419,7 +419,7 @@ ERROR_ROUTINE:
 
         If QBFileMode = CType(0, ENQBFileMode) Then
             Msg = "Inventory Adjustments require Single User Mode. "
-            DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             ' Bailed is module-level and is never reset in this module. Once single-user mode is
             ' refused, every later call exits at the next check with False.
             Bailed = True
@@ -500,7 +500,7 @@ ERROR_ROUTINE:
             Stop
             Resume
         Else
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             ' Outside testing, the error is reported and execution resumes at the exit, returning
             ' whatever rStatus held.
             Resume SKIPOUT

@@ -93,7 +93,7 @@ L2:
             Resume
         End If
         pOutReason = Msg
-        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume L1
     End Function
 
@@ -204,7 +204,7 @@ L2:
             Resume
         End If
         pOutReason = Msg
-        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume L1
     End Function
 
@@ -292,7 +292,7 @@ EH:
             Stop
             Resume
         End If
-        DoErrorsNoReturnStd(pOutReason, "ERROR", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(pOutReason, "ERROR", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume XIT
     End Function
 

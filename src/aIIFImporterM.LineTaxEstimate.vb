@@ -180,7 +180,7 @@ DoLineTaxError:
         End If
         pOutReason = Msg
         If Err.Number = -2147220725 Or Ern = 1030 Then Resume Next
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, 7, , , , 1)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, , , , 1)
 
         Resume DoLineTaxEx
     End Function
@@ -209,11 +209,11 @@ DoLineTaxError:
         ' Only retB = 2 from a helper skips the remaining steps; any other failure carries on to
         ' the next step.
         If Not OrderCommonIIF(EstimateAdd, pCFAR, pOutReason) Then
-            If retB = 2 Then GoTo EstimateAddSubIIFEx
+            If retB = MsgBoxResult.Cancel Then GoTo EstimateAddSubIIFEx
         End If
 
         If Not DoTaxCodesOnTrns(EstimateAdd, False, pOutReason) Then
-            If retB = 2 Then GoTo EstimateAddSubIIFEx
+            If retB = MsgBoxResult.Cancel Then GoTo EstimateAddSubIIFEx
         End If
 
         DoTrnsAddr(EstimateAdd.BillAddress, _
@@ -313,7 +313,7 @@ EstimateAddSubIIFErrorExit:
 
 
                 If Not DoSalesTrnsLineCommon(LineObj, pCFAR, , pOutReason) Then
-                    If retB = 2 Then GoTo EstimateLineAddSubIIFEx
+                    If retB = MsgBoxResult.Cancel Then GoTo EstimateLineAddSubIIFEx
 
                 End If
 
@@ -361,7 +361,7 @@ EstimateLineAddSubIIFErrorExit:
             If MyTesting Then Stop
             If MyTesting Then Resume
             pOutReason = Msg
-            DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, , , , 1)
+            DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, , , , 1)
 
             Resume EstimateLineAddSubIIFEx
 

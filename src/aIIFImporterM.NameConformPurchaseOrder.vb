@@ -168,7 +168,7 @@ PurchaseOrderAddErr:
         If Ern = -2147220725 Then
             Resume Next
         End If
-        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True)
+        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True)
         Exit Function
 
     End Function
@@ -240,7 +240,7 @@ PurchaseOrderLineAddErr:
 
         Msg = "PurchaseOrder(2) Line Add Sub IIF err=" & Ern & " " & Erd & ", Rec#=" & InCnt
         fnDebug(Msg, 5, False, True, True)
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1)
         Exit Function
 
     End Function

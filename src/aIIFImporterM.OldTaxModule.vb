@@ -57,7 +57,7 @@ Partial Module aIIFImporterM
                     ' is reported and the record gets no tax line.
                     If Len(Item) = 0 Then
                         pOutReason = "Sales tax but no sales item, rec#=" & InCnt
-                        DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                        DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                         GoTo SkipIt
                     End If
                     ' The document's type name chooses which line list receives the new tax line;
@@ -118,7 +118,7 @@ EE:
         If Err.Number = -2147220725 Then Resume Next
         pOutReason = "Use Old Tax Module err=" & Ern & " " & Erd & ", Rec#=" & InCnt
         fnDebug(pOutReason, 5, False, True, True)
-        DoErrorsNoReturnStd(pOutReason, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(pOutReason, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, 1, True)
         ' After the error is reported, control returns through SkipIt, so the result stays False
         ' and the exit is still logged.
         Resume SkipIt

@@ -60,7 +60,7 @@ chk4:
             ' TxnDate is still set from tMemo.
             If Not FixDate(tMemo, tDate, False, pOutReason) Then
                 pOutReason &= "Invalid date " & tDate
-                DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 If retB = vbCancel Then GoTo getouttahere
                 fnDebug("Order Common IIF DateAft=" & tMemo, 5, False, True, True)
             End If
@@ -98,7 +98,7 @@ chk4:
                     If Not IsDate(tMemo) Then
                         Msg = "Invalid Due Date (" & tMemo & ") Rec#=" & InCnt & " data in file=" & tData
                         pOutReason = Msg
-                        DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         If retB = vbCancel Then GoTo getouttahere
                     End If
                 End If
@@ -136,7 +136,7 @@ chk4:
                     If Not IsDate(tMemo) Then
                         Msg = "Invalid Ship Date Rec#=" & InCnt
                         pOutReason = Msg
-                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
                         GoTo getouttahere
                     End If
@@ -187,7 +187,7 @@ ErrorHandler:
         pOutReason = Msg
         ' Any other error is reported, and the function exits returning False, because
         ' OrderCommonIIF was not yet set to True.
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume getouttahere
 
     End Function

@@ -151,7 +151,7 @@ Partial Module aIIFImporterM
                 RequestMsgSet.ClearRequests()
                 ' When retB equals 2 after a failed link, the function leaves at once and returns
                 ' False. Otherwise it carries on to mark the transaction done.
-                If retB = 2 Then GoTo Routine_Exit
+                If retB = MsgBoxResult.Cancel Then GoTo Routine_Exit
             Else
                 'PostCreditToInvoice already counts and logs the changed invoice 
                 N2 = N2
@@ -183,7 +183,7 @@ Err_Renamed:
             Stop : Resume 'during development only 
         End If
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume Routine_Exit
 Routine_Exit:
         fnDebug(pgm + "Exit " + CStr(i) + " " + pOutReason, 5, False, True, True)
@@ -234,7 +234,7 @@ Routine_Exit:
                 N2 = N2
                 pOutReason = "Do Credit Memos failed " + pOutReason
                 RequestMsgSet.ClearRequests()
-                If retB = 2 Then GoTo Routine_Exit
+                If retB = MsgBoxResult.Cancel Then GoTo Routine_Exit
             Else
                 TheCountsAR(16) = TheCountsAR(16) + 1
                 InvoiceRet = DirectCast(Response.Detail, IInvoiceRet)
@@ -298,7 +298,7 @@ Err_Renamed:
             Stop : Resume 'during development only 
         End If
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume Routine_Exit
     End Function
     ''' <summary>
@@ -395,7 +395,7 @@ Err_Renamed:
             pOutReason = "Get Auto STAX From In TRNS Err=" + ex.Message
             If ex.InnerException IsNot Nothing Then pOutReason += " " + ex.InnerException.Message
             If MyTesting Then Stop
-            DoErrorsNoReturn(pOutReason, "CRITICAL" + vbTab + CStr(InCntWorkingOn) + vbTab + TheName + vbTab + pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(pOutReason, "CRITICAL" + vbTab + CStr(InCntWorkingOn) + vbTab + TheName + vbTab + pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         End Try
 Routine_Exit:
         If MyTesting Then

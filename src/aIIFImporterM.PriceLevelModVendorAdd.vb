@@ -36,7 +36,7 @@ ErrorRoutine:
         ' that failed.
         If Ern = -2147220725 Then fnDebug(Msg, 5, False, True, True) : Resume Next
         ' Any other error goes to the critical-error dialog, and the function then exits.
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, 1, True)
         GoTo ErrorRoutineResume
     End Function
 
@@ -91,7 +91,7 @@ ErrorRoutine:
         Msg = "Price Level Line Mod Sub IIF err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
         If Ern = -2147220725 Then fnDebug(Msg, 5, False, True, True) : Resume Next
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         GoTo ErrorRoutineResume
     End Function
 #End Region
@@ -154,7 +154,7 @@ VendorAddM1:
                     fnDebug(Msg, 5, False, True, True)
                     fnDebug("ResponseXML " & ResponseMsgSetV.ToXMLString, 5, False, True, True)
                     fnDebug("RequestXML " & requestMsgSetV.ToXMLString, 5, False, True, True)
-                    retB = 6
+                    retB = MsgBoxResult.Yes
                     If StatusCode = 3100 Then
                         If .chkAddAndReplaceLists.Checked Then
                             ' Both checks are made on the upper-cased message, so they match
@@ -170,7 +170,7 @@ VendorAddM1:
                                 If Not myResult2 Then
                                     Msg = "Vendor Could not be added " & Flds(pNdxAR(pgmFName)) & " rec=" & InCnt & _
                                         " " & Msg & " " & pOutReason
-                                    DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+                                    DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
                                     GoTo ErrorRoutineResume
                                 End If
                                 ListID = vendorRet.ListID.GetValue
@@ -196,11 +196,11 @@ VendorAddM1:
                         If AddListsFunctions(argreturnResults, StatusMessage, StatusCode, "", pOutReason) Then GoTo VendorAddM1
                     End If
                     Msg = "Vendor " & Flds(pNdxAR(pgmFName)) & " rec=" & InCnt & " " & Msg
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, True)
-                    If retB = 2 Then frmMain.lblMsg.Text = "Operation Canceled (VASI39):level=-2:exit function"
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, True)
+                    If retB = MsgBoxResult.Cancel Then frmMain.lblMsg.Text = "Operation Canceled (VASI39):level=-2:exit function"
                     ' If retB is still 6 after the dialog, the failure counts as handled: the
                     ' function returns True and VASI39 is set to -5.
-                    If retB = 6 Then VASI39 = -5 : VendorAddSubIIF = True
+                    If retB = MsgBoxResult.Yes Then VASI39 = -5 : VendorAddSubIIF = True
                     GoTo ErrorRoutineResume
                 End If
             End If
@@ -220,7 +220,7 @@ VendorAddM2:
             If Not DoCommonDataExtIIF(pNdxAR, ENListDataExtType.ldetVendor, ListID, Flds, "") Then
                 ' A data-ext failure aborts only when retB is 2; otherwise the vendor add still
                 ' counts as success.
-                If retB = 2 Then : Exit Function : End If
+                If retB = MsgBoxResult.Cancel Then : Exit Function : End If
             End If
             VendorAddSubIIF = True
         End With
@@ -241,7 +241,7 @@ ErrorRoutine2:
         If MyTesting Then Stop
         pOutReason = Msg
         VASI39 = -3
-        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
         ' Resuming at ErrorRoutineResume clears the error and runs the common cleanup. The
         ' function returns False unless it was set True earlier.
         Resume ErrorRoutineResume

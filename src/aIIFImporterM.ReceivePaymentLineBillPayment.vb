@@ -109,7 +109,7 @@ Partial Module aIIFImporterM
                             If "" = TermsDiscountCMTxnID Then
                                 Msg = "Unable to apply Credit for the invoice, TxnID is blank "
                                 DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel)
-                                If retB = 2 Then
+                                If retB = MsgBoxResult.Cancel Then
                                     frmMain.lblMsg.Text = "Canceled (RPLAS06443)"
                                 End If
                                 GoTo PEP

@@ -61,7 +61,7 @@ Partial Module aIIFImporterM
                 pOutReason = Msg
                 DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, _
                                  "YES to continue, NO to terminate", _
-                                 MsgBoxStyle.YesNo, 7)
+                                 MsgBoxStyle.YesNo, MsgBoxResult.No)
                 GoTo Bail2
             End If
             QBSetValS(SalesOrderAdd.IsManuallyClosed, _
@@ -72,12 +72,12 @@ Partial Module aIIFImporterM
         ' same request object.
         MyReturn = OrderCommonIIF(SalesOrderAdd, pCFAR, pOutReason)
         If MyReturn = False Then
-            If retB = 2 Then GoTo Bail2
+            If retB = MsgBoxResult.Cancel Then GoTo Bail2
         End If
 
         MyReturn = DoTaxCodesOnTrns(SalesOrderAdd, False, pOutReason)
         If MyReturn = False Then
-            If retB = 2 Then GoTo Bail2
+            If retB = MsgBoxResult.Cancel Then GoTo Bail2
         End If
 
         Call DoTrnsAddr(SalesOrderAdd.BillAddress, _
@@ -156,7 +156,7 @@ ErrorHandler:
         pOutReason = Msg
         DoErrorsNoReturnStd(Msg, "CRITICAL", _
                     "YES to continue, NO to terminate", _
-                     MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+                     MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume Bail2
     End Function
 
@@ -204,7 +204,7 @@ ErrorHandler:
             MyAmount, TrnsFlds(tNdxAR(pgmfAMOUNT)), i, pOutReason)
 
             If MyRet = False Then
-                If retB = 2 Then GoTo Bail2
+                If retB = MsgBoxResult.Cancel Then GoTo Bail2
             End If
             SalesOrderLineAddSubIIF = True
         Else
@@ -240,7 +240,7 @@ ErrorHandler:
             MyRet = DoSalesTrnsLineCommon(LineObj, pCFAR, , pOutReason)
 
             If MyRet = False Then
-                If retB = 2 Then GoTo Bail2
+                If retB = MsgBoxResult.Cancel Then GoTo Bail2
             End If
             SalesOrderLineAddSubIIF = True
         End If
@@ -267,7 +267,7 @@ ErrorHandler:
         pOutReason = Msg
         DoErrorsNoReturnStd(Msg, "CRITICAL", _
                     "YES to continue, NO to terminate", _
-                     MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+                     MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume Bail2
     End Function
 End Module

@@ -276,12 +276,12 @@ Partial Module aIIFImporterM
                             FormMain.lblMsg.Text = pOutReason
                             FormMain.lblMsg.Refresh()
                             'DoErrors also calls display status
-                            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & Item & vbTab & pOutReason, "Fix in " & AccntAP & " then YES to Ignore UOM, NO to terminate, Cancel to abort import", vbYesNoCancel, 7, False, False, True, False)
+                            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & Item & vbTab & pOutReason, "Fix in " & AccntAP & " then YES to Ignore UOM, NO to terminate, Cancel to abort import", vbYesNoCancel, MsgBoxResult.No, False, False, True, False)
                             If retB = vbCancel Then
                                 GoTo SkipDone
-                            ElseIf retB = 6 Then
+                            ElseIf retB = MsgBoxResult.Yes Then
                                 UOM = ""
-                            ElseIf retB = 7 Then
+                            ElseIf retB = MsgBoxResult.No Then
                                 'no
                                 DoSalesTrnsLineCommon = True
                                 pOutReason = pOutReason & " skipping item "
@@ -306,7 +306,7 @@ Partial Module aIIFImporterM
                                 FormMain.lblMsg.Text = pOutReason
                                 FormMain.lblMsg.Refresh()
                                 'DoErrors also calls display status
-                                DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & Item & vbTab & pOutReason, "YES to Ignore UOM, NO to Terminate, Cancel to abort import", vbYesNoCancel, 7, False, False, True, False)
+                                DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & Item & vbTab & pOutReason, "YES to Ignore UOM, NO to Terminate, Cancel to abort import", vbYesNoCancel, MsgBoxResult.No, False, False, True, False)
                                 If retB = vbCancel Then
                                     GoTo SkipDone
                                 End If
@@ -583,7 +583,7 @@ QtyErrorIgnore:
         End If
         pOutReason = Msg
 
-        DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
 
         Resume SkipDone
 
@@ -599,7 +599,7 @@ QtyError:  ' Set up the error handler.
         If MyTesting Then
         End If
 
-        DoErrorsNoReturn(Msg, "WARNING" & vbTab & CStr(InCnt) & vbTab & Msg & " will retry?", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "WARNING" & vbTab & CStr(InCnt) & vbTab & Msg & " will retry?", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
         If Not TmpB Then
             TmpB = True

@@ -98,7 +98,7 @@ err_Renamed:
 			Stop
 			Resume
 		End If
-		DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+		DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 		' Errors show a dialog and leave through exit_Renamed, so the result is False.
 		Resume exit_Renamed
 	End Function
@@ -206,7 +206,7 @@ NotBlankItem:
 			If Not DoSalesTrnsLineCommon(LineObj, pCFAR, Nothing, pOutReason) Then
 				' Only retB = 2 from the common routine aborts with False. Other failures still
 				' end with True.
-				If retB = 2 Then GoTo exit_Renamed
+				If retB = MsgBoxResult.Cancel Then GoTo exit_Renamed
 			End If
 
 			If ItemExtra <= 0 Then
@@ -232,7 +232,7 @@ err_Renamed:
 		If Err.Number = -2147220725 Then Resume Next
 		Msg = "Sales Receipt Line Add Sub IIF Err=" & Ern & " " & Erd
 		pOutReason = Msg
-		DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+		DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 		Resume exit_Renamed
 	End Function
 
@@ -301,7 +301,7 @@ LOOPBACK:
 			AmtStr = PayAmtStr
 			If Not IsNumeric(AmtStr) Then
 				Msg = "Receive Payment Add sub IIF - amount not numeric (" & TrnsFlds(tNdxAR(pgmfAMOUNT)) & " row=" & InCntWorkingOn
-				DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+				DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
 				GoTo exit_Renamed
 			End If
 			ReceivePaymentAdd.TotalAmount.SetValue(CDbl(VB6.Format(AmtStr, "0.00")))
@@ -384,7 +384,7 @@ err_Renamed:
 		' Unless the error is that number, the dialog is shown and the function ends returning
 		' False, without the exit log.
 		If Err.Number = -2147220725 Then Resume Next
-		DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+		DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 	End Function
 
 #End Region

@@ -44,7 +44,7 @@ Partial Module aIIFImporterM
         If 0 > iFlds Then
             Msg = "Blank row # " & InCnt
             pOutReason = Msg
-            DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             GoTo ExitRtn
         End If
         ' A name with colons is only logged. The whole name is still sent as one vendor name.
@@ -90,7 +90,7 @@ Partial Module aIIFImporterM
 
             '3100=Name duplicates a Name in this list.
 
-            retB = 6
+            retB = MsgBoxResult.Yes
             ' Duplicates are handled only for code 3100, with the replace option checked and
             ' "ALREADY IN" in the message. UCase makes that text match case-insensitive.
             If StatusCode = 3100 AndAlso FormMain.chkAddAndReplaceLists.Checked AndAlso InStr(UCase(StatusMessage), "ALREADY IN") > 0 Then
@@ -105,8 +105,8 @@ Partial Module aIIFImporterM
                     If q.EndsWith("Ret") Then q = Left(q, q.Length - 3)
                     If entRetType <> 3 Then
                         Msg = "Name (" & mName & ") already is defined as a " & q & " cannot add nor use it on a transaction "
-                        DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
-                        If retB = 2 Then
+                        DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
+                        If retB = MsgBoxResult.Cancel Then
                             frmMain.lblMsg.Text = "Canceled (CASI02952B)"
                             GoTo ExitRtn
                         End If
@@ -141,9 +141,9 @@ Partial Module aIIFImporterM
                 ' Other failures are reported with the vendor name from the row's field prefixed
                 ' to the status text.
                 Msg = "Vendor " & Flds(pNdxAR(pgmFName)) & " " & Msg
-                DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Flds(pNdxAR(pgmFName)) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Flds(pNdxAR(pgmFName)) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 ' A retB of 2 means the user aborted, so bStop stops the whole import.
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     bStop = True
                     frmMain.lblMsg.Text = "Import Aborted (CASIT3050)"
                 End If
@@ -198,9 +198,9 @@ Err_Renamed:
         ' This COM error code is skipped, and execution continues with the next statement.
         If Err.Number = -2147220725 Then Resume Next
 
-        DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         ' The function returns True only if the user answered YES (6) to the error dialog.
-        VendorAddSubIIFTrns = retB = 6
+        VendorAddSubIIFTrns = retB = MsgBoxResult.Yes
         Resume ExitRtn
 
     End Function

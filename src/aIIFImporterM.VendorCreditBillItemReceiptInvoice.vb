@@ -78,7 +78,7 @@ ErrHap:
         If Ern = 438 Then Resume Next
         ' All other errors are reported as critical with a Yes/No choice, then the function
         ' returns False.
-        DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
         Resume ErrExit
     End Function
@@ -105,7 +105,7 @@ ErrHap:
         ' The error is reported and the function returns False.
         If VendorCreditAdd Is Nothing Then
             CommonM.Msg = "Unable to do VendorCredit, VendorCredit add was not set Rec# =" & CommonM.InCnt
-            DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & CommonM.InCnt & vbTab & vbTab & CommonM.Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & CommonM.InCnt & vbTab & vbTab & CommonM.Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
             Exit Function
         End If
         ' The sign flip is done only when the amount column exists.
@@ -136,7 +136,7 @@ ErrHap:
         If Ern = -2147220725 Then Resume Next
 
         CommonM.Msg = "Not able to process this trans rec#" & CommonM.InCnt & vbCrLf & pOutReason
-        DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & CommonM.InCnt & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & CommonM.InCnt & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Resume ErrExit
 
     End Function
@@ -228,7 +228,7 @@ ErrHap:
 
         ' pOutReason is filled only for errors that are not skipped with Resume Next.
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume ErrExit
     End Function
     ''' <summary>
@@ -291,7 +291,7 @@ ErrHap:
         End If
         If Err.Number = -2147220725 Then Resume Next
 
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume ErrExit
 
     End Function
@@ -395,7 +395,7 @@ ErrHap:
             Resume
         End If
 
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, 1, True)
 
         Resume ErrExit
     End Function
@@ -447,14 +447,14 @@ ErrHap:
             ' If the header fails, the rest is skipped and the function returns False, whether or
             ' not the user canceled.
             If OrderCommonIIF(InvoiceAdd, pCFAR, pOutReason) = False Then
-                If retB = 2 Then GoTo ErrExit
+                If retB = MsgBoxResult.Cancel Then GoTo ErrExit
             Else
 
 
                 ' A tax-code failure stops the invoice only when the user canceled. Otherwise the
                 ' invoice continues without it.
                 If DoTaxCodesOnTrns(InvoiceAdd, False, pOutReason) = False Then
-                    If retB = 2 Then GoTo ErrExit
+                    If retB = MsgBoxResult.Cancel Then GoTo ErrExit
                 End If
 
                 DoTrnsAddr(InvoiceAdd.BillAddress, pgmfADDR1, pgmfADDR2, pgmfADDR3, pgmfADDR4, pgmfADDR5)
@@ -516,10 +516,10 @@ ErrHap:
 
             ' Yes continues, No terminates, and Cancel sets retB to 2. The cancel is then shown in
             ' lblMsg and the function returns False.
-            DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True)
+            DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
 
 
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 frmMain.lblMsg.Text = "Operation Canceled (IASI05097)"
             End If
 

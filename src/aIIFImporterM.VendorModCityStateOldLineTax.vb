@@ -62,7 +62,7 @@ Partial Module aIIFImporterM
                 Call fnDebug("ResponseXML " & ResponseMsgSet.ToXMLString(), 5, False, True, True)
                 Call fnDebug("RequestXML " & RequestMsgSet.ToXMLString(), 5, False, True, True)
                 Msg = "Vendor " & Flds(pNdxAR(pgmFName)) & " rec=" & InCnt & " " & Msg
-                Call DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                Call DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Else
                 Reply = True
             End If
@@ -77,7 +77,7 @@ L1:         Ern = Err.Number : Erd = Err.Description
             ' continues instead of being reported as critical.
             If Ern = -2147220725 Or Ern = 1030 Then Resume Next
             pOutReason = Msg
-            Call DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            Call DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Resume L0
         End With
     End Function
@@ -246,7 +246,7 @@ L1:     Ern = Err.Number : Erd = Err.Description
         ' it.
         pOutReason = Msg
         If Err.Number = -2147220725 Or Ern = 1030 Then Resume Next
-        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume L0
     End Function
 

@@ -554,7 +554,7 @@ Partial Module aIIFImporterM
             ' The reason becomes the message. The second argument is a tab-separated CRITICAL
             ' record made of the current input count, the current name and the reason, and the
             ' user is offered Yes to continue or No to terminate.
-            CommonM.DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & CommonM.InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            CommonM.DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & CommonM.InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         End Try
 
         CommonM.fnDebug("Do Auto Inc Advanced Exit " & NewDocNum & ", Reason=" & pOutReason, 5, False, True, True)
@@ -635,7 +635,7 @@ Err_Handler:
             ' passed.
             Resume
         End If
-        CommonM.DoErrorsNoReturnStd(pOutReason, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        CommonM.DoErrorsNoReturnStd(pOutReason, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume ExitRtn
     End Function
 
