@@ -59,7 +59,6 @@ Partial Module aIIFImporterM
         ' pAmtHack is a String, so the negated number is stored as text: pAmt "-7" gives Val -7,
         ' negated to "7". This text is the value later written as the tax line's Amount.
         pAmtHack = -Val(pAmt)
-        '#154 
         If FormMain.chkUseOldTaxModule.Checked = True Then
             ' The old tax module takes over completely, and its result becomes this function's
             ' result.

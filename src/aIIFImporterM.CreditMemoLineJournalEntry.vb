@@ -45,7 +45,7 @@ Partial Module aIIFImporterM
         fnDebug("Credit Memo Line Add Sub IIF Entered " & pAmt & "," & pTxnID & "," & pAutoApply & " //" & pItem & "//" & pQty, 5, False, True, True)
         ' The record's price is read first and then replaced by pPrice when one is given. Item and
         ' quantity below follow the same read-then-override order.
-        GetFldSNdxIfThere(PriceIN, pgmfPRICE, False, False, True) ''### 7723 rare condition where line also entered as a RATE for the previous line, did not ignore
+        GetFldSNdxIfThere(PriceIN, pgmfPRICE, False, False, True) ''rare condition where line also entered as a RATE for the previous line, did not ignore
         If pPrice <> "" Then PriceIN = pPrice
         GetIfThere(Item, sNdxAR, pgmFInvItem, Flds, False, 0, False, True, True, True, True) 'Item can be blank if service 
         If pItem <> "" Then Item = pItem
@@ -156,7 +156,7 @@ Partial Module aIIFImporterM
         orCreditMemoLineAdd = CreditMemoAdd.ORCreditMemoLineAddList.Append()
         CreditMemoLineAdd = orCreditMemoLineAdd.CreditMemoLineAdd
         'Enter the Item line ref
-        QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.ItemRef.FullName, Item, False, False, False, "", False, False, "") '### 6390a
+        QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.ItemRef.FullName, Item, False, False, False, "", False, False, "")
 
         QBSetValS(orCreditMemoLineAdd.CreditMemoLineAdd.Desc, pgmFMemo, False, False, Nothing, Nothing, False, False)
 
@@ -179,7 +179,7 @@ Partial Module aIIFImporterM
         ' A passed amount is run through FixVal before it is set. Otherwise the record's amount
         ' field is used as read.
         If pAmt <> "" Then
-            QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.Amount, FixVal(pAmt, False, True), True, False, False, "", False, False, "") ''### 6693 Process A Credit if negative
+            QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.Amount, FixVal(pAmt, False, True), True, False, False, "", False, False, "") ''Process A Credit if negative
         Else
             GetFldSNdxIfThere(TempS, pgmfAMOUNT, False, False, True)
             QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.Amount, TempS, True, False, False, "", False, False, "")
@@ -303,7 +303,7 @@ L0:
         If Err.Number = -2147220725 Then
             Resume Next
         End If
-        Msg = "An internal error has prevented this JOURNAL from being created row=" & InCntWorkingOn & " " & Msg ''### 5900
+        Msg = "An internal error has prevented this JOURNAL from being created row=" & InCntWorkingOn & " " & Msg
         DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Exit Function
 

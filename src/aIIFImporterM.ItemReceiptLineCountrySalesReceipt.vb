@@ -454,7 +454,6 @@ DoError:             '1/26/13 was just vb err no other tests
                 GoTo Exit_Renamed
             End If
         End If
-        '2013-08-23 #344592
         If Not DoTaxCodesOnTrns(qbCommon.SalesReceiptAdd, False, pOutReason) Then
             If retB = MsgBoxResult.Cancel Then
                 GoTo Exit_Renamed

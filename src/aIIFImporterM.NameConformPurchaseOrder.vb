@@ -156,7 +156,7 @@ Partial Module aIIFImporterM
 PurchaseOrderAddErr:
         Ern = Err.Number
         Erd = Err.Description
-        '# 703 sales rep not found - ignore it
+        'sales rep not found - ignore it
         Msg = "Purchase Order Add Sub IIF err=" & Ern & " " & Erd
         If MyTesting Then
             If Ern = -2147220725 Then
@@ -235,7 +235,7 @@ PurchaseOrderLineAddErr:
             Stop
         End If
         If Err.Number = -2147220725 Then
-            Resume Next '#703 ignore an invalid sales rep
+            Resume Next 'ignore an invalid sales rep
         End If
 
         Msg = "PurchaseOrder(2) Line Add Sub IIF err=" & Ern & " " & Erd & ", Rec#=" & InCnt
