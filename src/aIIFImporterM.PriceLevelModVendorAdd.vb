@@ -104,7 +104,7 @@ ErrorRoutine:
     ''' error dialog leaves retB at 6.
     ''' </summary>
     Public Function VendorAddSubIIF(ByRef pNdxAR() As Short, Optional ByRef pName As String = "", Optional ByRef pOutReason As String = "") As Boolean
-        Dim VASI39 As Short
+        Dim VendorAddSubIIF_Level As Short
         On Error GoTo ErrorRoutine2
         ' retB is shared state that later checks compare with 2 and 6, so it is reset before use.
         retB = 0
@@ -199,8 +199,8 @@ VendorAddM1:
                     DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, True)
                     If retB = MsgBoxResult.Cancel Then frmMain.lblMsg.Text = "Operation Canceled (VASI39):level=-2:exit function"
                     ' If retB is still 6 after the dialog, the failure counts as handled: the
-                    ' function returns True and VASI39 is set to -5.
-                    If retB = MsgBoxResult.Yes Then VASI39 = -5 : VendorAddSubIIF = True
+                    ' function returns True and VendorAddSubIIF_Level is set to -5.
+                    If retB = MsgBoxResult.Yes Then VendorAddSubIIF_Level = -5 : VendorAddSubIIF = True
                     GoTo ErrorRoutineResume
                 End If
             End If
@@ -227,9 +227,9 @@ VendorAddM2:
 ErrorRoutineResume:
         ' Clearing requestMsgSetV on every exit path leaves it empty for the next call.
         requestMsgSetV.ClearRequests()
-        fnDebug("Vendor Add Sub IIF Exit " & VendorAddSubIIF & " " & pOutReason & " level=" & VASI39, 5, False, True, True)
-        ' VASI39 is logged before it is decremented.
-        VASI39 = VASI39 - 1
+        fnDebug("Vendor Add Sub IIF Exit " & VendorAddSubIIF & " " & pOutReason & " level=" & VendorAddSubIIF_Level, 5, False, True, True)
+        ' VendorAddSubIIF_Level is logged before it is decremented.
+        VendorAddSubIIF_Level = VendorAddSubIIF_Level - 1
         Exit Function
 
 ErrorRoutine2:
@@ -240,7 +240,7 @@ ErrorRoutine2:
         If Ern = -2147220725 Then Resume Next
         If MyTesting Then Stop
         pOutReason = Msg
-        VASI39 = -3
+        VendorAddSubIIF_Level = -3
         DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
         ' Resuming at ErrorRoutineResume clears the error and runs the common cleanup. The
         ' function returns False unless it was set True earlier.
