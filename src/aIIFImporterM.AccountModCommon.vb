@@ -194,8 +194,7 @@ L3:
             word = ""
             QBClose(word)
             word = ""
-            Dim reopenName As String = ""
-            QBOpen(word, reopenName, ENOpenMode.omDontCare, ENConnectionType.ctLocalQBD, True, "")
+            QBOpen(word, "", ENOpenMode.omDontCare, ENConnectionType.ctLocalQBD, True, "")
             If QBOpened Then Resume L0      'try again
         End If
         'treat all other errors as critical for now

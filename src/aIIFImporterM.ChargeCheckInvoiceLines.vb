@@ -18,14 +18,7 @@ Partial Module aIIFImporterM
 
             pOutReason = ""
 
-            Dim AEFlag As String = ""
-
-            Dim PassPhrase As String = ""
-            Dim AccessMode As Interop.QBFC13.ENOpenMode = Interop.QBFC13.ENOpenMode.omDontCare
-            Dim ConnectionType As Interop.QBFC13.ENConnectionType = Interop.QBFC13.ENConnectionType.ctLocalQBD
-            Dim DoQBXMLVersCheck As Boolean = True
-            Dim pStrStat As String = ""
-            QBOpen(AEFlag, PassPhrase, AccessMode, ConnectionType, DoQBXMLVersCheck, pStrStat)
+            QBOpen("", "", Interop.QBFC13.ENOpenMode.omDontCare, Interop.QBFC13.ENConnectionType.ctLocalQBD, True, "")
 
             If .optAddEachCustomer.Checked = True Then
 

@@ -12,9 +12,7 @@ Partial Module aIIFImporterM
     Public Function NameConform(ByRef pName As Object) As String
 
         Dim myName As String = pName
-        Dim myMsg As String = "Name Conform function entered "
-        Dim myErr As Short = 5
-        fnDebug(myMsg, myErr)
+        fnDebug("Name Conform function entered ", 5)
         Dim pValue As Object = pName
         If Len(pValue) = 0 Then
             Return myName

@@ -166,8 +166,7 @@ VendorAddM1:
                                 ' The lookup covers both active and inactive vendors. On success,
                                 ' the existing ListID and EditSequence are read from the shared
                                 ' vendorRet.
-                                Dim myResult2 As Boolean = VendorQuerySub(myName1, "", "", ENActiveStatus.asAll, Nothing, Nothing, "", "", "", "", pOutReason)
-                                If Not myResult2 Then
+                                If Not VendorQuerySub(myName1, "", "", ENActiveStatus.asAll, Nothing, Nothing, "", "", "", "", pOutReason) Then
                                     Msg = "Vendor Could not be added " & Flds(pNdxAR(pgmFName)) & " rec=" & InCnt & _
                                         " " & Msg & " " & pOutReason
                                     DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
@@ -179,8 +178,7 @@ VendorAddM1:
                                 vendorRet = vendorRetList.GetAt(0)
                                 ' The existing record is updated with this record's fields. If the
                                 ' modification fails, the function exits without returning True.
-                                Dim myResult3 = VendorModSubIIF(pNdxAR, ListID, EditSequence, pOutReason)
-                                If Not myResult3 Then : GoTo ErrorRoutineResume : End If
+                                If Not VendorModSubIIF(pNdxAR, ListID, EditSequence, pOutReason) Then : GoTo ErrorRoutineResume : End If
                                 ListID = vendorRet.ListID.GetValue
                                 EditSequence = vendorRet.EditSequence.GetValue
                                 ' Jumping to VendorAddM2 with ListID already set makes the
@@ -192,8 +190,7 @@ VendorAddM1:
                     ' Simulation mode lets AddListsFunctions react to the status; a True result
                     ' resends the request.
                     If frmMain.chkQBIIFSimulation.Checked Then
-                        Dim argreturnResults As Object = Nothing
-                        If AddListsFunctions(argreturnResults, StatusMessage, StatusCode, "", pOutReason) Then GoTo VendorAddM1
+                        If AddListsFunctions(Nothing, StatusMessage, StatusCode, "", pOutReason) Then GoTo VendorAddM1
                     End If
                     Msg = "Vendor " & Flds(pNdxAR(pgmFName)) & " rec=" & InCnt & " " & Msg
                     DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, True)

@@ -52,9 +52,6 @@ Partial Module aIIFImporterM
             fnDebug("Vendor Add Sub IIF Trans Vendor names contains colons " & pName, 5, False, True, True)
         End If
 
-        Dim s1 As String = mName
-        mName = s1
-
         '
 
         RequestMsgSetV.ClearRequests()

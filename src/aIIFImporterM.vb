@@ -456,8 +456,7 @@ Partial Module aIIFImporterM
     Public Sub Resetflds()
         ReDim sNdxAR(230)
 
-        Dim x As Integer = 0
-        For papp As Short = x To UBound(sNdxAR)
+        For papp As Short = 0 To UBound(sNdxAR)
             sNdxAR(papp) = -7
         Next
     End Sub
