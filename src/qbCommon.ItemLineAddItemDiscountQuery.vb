@@ -254,24 +254,24 @@ ERH:
 
         Dim r = pAccnt
         Dim ctr = ""
-        Dim a_ As String
-        Dim b_ As String = ""
-        Dim col__ As Object = Nothing
+        Dim acctBeforeDlm As String
+        Dim afterDlm As String = ""
+        Dim isGroup As Object = Nothing
 
         'B4DLM(Field1, Fieldx, Value1, Collection, ValueArray)
 
-        a_ = B4DLM(r, ctr, b_, col__, "")
-        FixAccnt = a_
+        acctBeforeDlm = B4DLM(r, ctr, afterDlm, isGroup, "")
+        FixAccnt = acctBeforeDlm
 
         ' Without the delimiter, both output parameters stay empty and the function returns the
         ' B4DLM result unchanged.
-        i = InStr(a_, "·") ' delim char
+        i = InStr(acctBeforeDlm, "·") ' delim char
 
         If i > 0 Then
             ' For example, "1000 · Checking" gives pOutNo "1000" and pOutName "Checking", and with
             ' the default pGet the function returns "1000".
-            pOutNo = Trim(Left(a_, i - 1))
-            pOutName = Trim(Mid(a_, i + 1))
+            pOutNo = Trim(Left(acctBeforeDlm, i - 1))
+            pOutName = Trim(Mid(acctBeforeDlm, i + 1))
             If UCase(pGet) = "NUM" Then
                 FixAccnt = pOutNo
             Else

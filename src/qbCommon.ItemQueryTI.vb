@@ -34,11 +34,11 @@ Partial Module qbCommon
         Dim iRemain As Integer
         Dim iRetCount As Integer
         Dim iTotal As Integer
-        Dim e As Boolean
+        Dim UsingIterateMode As Boolean
         Dim t As Boolean
         Dim ct As Integer
-        Dim cw As Boolean
-        Dim ce As String
+        Dim gotFirstPage As Boolean
+        Dim sIteratorID As String
         Dim ck As String
 
         On Error GoTo ErrorRtn
@@ -56,13 +56,13 @@ Partial Module qbCommon
         pOutListID = ""
         pOutEditSequence = ""
         CollectionClear(pCol)
-        e = False
+        UsingIterateMode = False
 
         ' Paging applies only to desktop queries with no name and no single ListID. A name or ID
         ' lookup returns few rows, and the online edition turns paging off anyway when the first
         ' response arrives.
         If pUseIteration AndAlso Not DoingQBOE AndAlso pName = "" AndAlso pListID = "" Then
-            e = True
+            UsingIterateMode = True
         End If
         Call fnDebug("Item QuerySub TI entered " & pName, 5, False, True, True)
         AddColBol = False
@@ -143,7 +143,7 @@ Partial Module qbCommon
         ' Ern is cleared before the iterator is set. If this SDK version rejects the iterator, the
         ' error handler resumes at the next line with Ern set to qbErrNotInVer. The check below
         ' then turns paging off and the query runs as a single request.
-        If e = True Then
+        If UsingIterateMode = True Then
             Ern = 0
             ItemQuery.iterator.SetValue(ENiterator.itStart)
             If Ern = 0 Then
@@ -153,11 +153,11 @@ Partial Module qbCommon
                     ItemQuery.ORListQuery.ListFilter.MaxReturned.SetValue(pIterationMax)
                 End If
             Else
-                e = False
+                UsingIterateMode = False
             End If
         End If
 
-        ce = ""
+        sIteratorID = ""
         ' iRemain starts at 1 only so that the loop body runs at least once. After that it is
         ' replaced by the remaining count of each paged response.
         iRemain = 1
@@ -201,13 +201,13 @@ Partial Module qbCommon
             ' The iterator ID and remaining count come from each paged response. The loop ends
             ' when the remaining count reaches 0. For example, 250 items at 100 per page come back
             ' as 100, 100 and 50, with remaining counts of 150, 50 and 0.
-            If e Then
+            If UsingIterateMode Then
                 If Not DoingQBOE Then
-                    ce = Response.iteratorID
+                    sIteratorID = Response.iteratorID
                     iRemain = Response.iteratorRemainingCount
                     ior = ior
                 Else
-                    e = False
+                    UsingIterateMode = False
                 End If
             End If
 
@@ -240,8 +240,8 @@ Partial Module qbCommon
             If Not ORItemRetList Is Nothing Then
                 t = True
                 ck = ""
-                If Not cw Then
-                    cw = True
+                If Not gotFirstPage Then
+                    gotFirstPage = True
                     ior = ORItemRetList.Count
                 Else
                     iTotal = ct + ORItemRetList.Count
@@ -544,9 +544,9 @@ NextOR:
             End If
             ' The next page reuses the same request, switched to itContinue with the iterator ID
             ' from the last response. A non-paged query leaves the loop after its single response.
-            If e Then
+            If UsingIterateMode Then
                 ItemQuery.iterator.SetValue(ENiterator.itContinue)
-                ItemQuery.iteratorID.SetValue(ce)
+                ItemQuery.iteratorID.SetValue(sIteratorID)
                 ItemQuery.ORListQuery.ListFilter.MaxReturned.SetValue(pIterationMax)
                 FormMain.lblMsg.Text = "Getting Items, Done=" + Format(ct, FormatLarge)
                 Call FormMain.lblMsg.Refresh()

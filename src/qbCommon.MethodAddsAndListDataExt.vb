@@ -31,9 +31,9 @@ Partial Module qbCommon
         CostStr = ""
         LineAmtStr = ""
 
-        Dim Q
-        Dim V
-        Dim InvoiceRet As Interop.QBFC13.IInvoiceAdd
+        Dim RqDetail
+        Dim LineAddList
+        Dim InvoiceAddRq As Interop.QBFC13.IInvoiceAdd
         Dim ORInvoiceLineAddList As Interop.QBFC13.IORInvoiceLineAddList
         Dim ORInvoiceLineAddItem As Object
         Dim ORInvoiceLineAdd As Object
@@ -48,27 +48,27 @@ Partial Module qbCommon
         TheResponseType = pResponse.Type.GetAsString
         ' Only request 0 in the set is examined, so the transaction add must be the first request
         ' appended.
-        Q = pRequestMsgSet.RequestList.GetAt(0).Detail
+        RqDetail = pRequestMsgSet.RequestList.GetAt(0).Detail
         If Left(TheResponseType, 7) = "Invoice" Then
-            InvoiceRet = pRequestMsgSet.RequestList.GetAt(0).Detail
-            ORInvoiceLineAddList = Q.ORInvoiceLineAddList
-            V = Q.ORInvoiceLineAddList
+            InvoiceAddRq = pRequestMsgSet.RequestList.GetAt(0).Detail
+            ORInvoiceLineAddList = RqDetail.ORInvoiceLineAddList
+            LineAddList = RqDetail.ORInvoiceLineAddList
         ElseIf Left(TheResponseType, 1) = "E" Then
-            V = Q.OREstimateLineAddList
+            LineAddList = RqDetail.OREstimateLineAddList
         ElseIf Left(TheResponseType, 6) = "SalesR" Then
-            V = Q.ORSalesReceiptLineAddList
+            LineAddList = RqDetail.ORSalesReceiptLineAddList
         ElseIf Left(TheResponseType, 6) = "SalesO" Then
-            V = Q.ORSalesOrderLineAddList
+            LineAddList = RqDetail.ORSalesOrderLineAddList
         ElseIf Left(TheResponseType, 1) = "P" Then
-            V = Q.ORPurchaseOrderLineAddList
+            LineAddList = RqDetail.ORPurchaseOrderLineAddList
         ElseIf Left(TheResponseType, 5) = "BillP" Then
-            V = Q.ORItemLineAddList
+            LineAddList = RqDetail.ORItemLineAddList
         ElseIf Left(TheResponseType, 4) = "Bill" Then
-            V = Q.ORItemLineAddList
+            LineAddList = RqDetail.ORItemLineAddList
         ElseIf Left(TheResponseType, 5) = "ItemR" Then
-            V = Q.ORItemLineAddList
+            LineAddList = RqDetail.ORItemLineAddList
         ElseIf Left(TheResponseType, 5) = "Check" Then
-            V = Q.ORItemLineAddList
+            LineAddList = RqDetail.ORItemLineAddList
         Else
             InvLineCnt = InvLineCnt
             ' An unknown type is logged, and the function leaves through DoExit still returning
@@ -77,9 +77,9 @@ Partial Module qbCommon
             fnDebug(Msg, 5, False, True, True)
             GoTo DoExit
         End If
-        InvLineCnt = V.count
-        For i = 0 To V.count - 1
-            ORInvoiceLineAddItem = V.GetAt(i)
+        InvLineCnt = LineAddList.count
+        For i = 0 To LineAddList.count - 1
+            ORInvoiceLineAddItem = LineAddList.GetAt(i)
             ORInvoiceLineAdd = Nothing
             ' Each probe below raises an error when the line object lacks that property. Resume
             ' Next skips the error and leaves ORInvoiceLineAdd as Nothing, so the next line type

@@ -136,7 +136,7 @@ Partial Module qbCommon
         End If
 
         '-----------------------------------------------
-        Dim xxy As Object = RequestMsgSetQ.ToXMLString()
+        Dim reqXml As Object = RequestMsgSetQ.ToXMLString()
 
         ' Sends every request in the set in one call. Only the first response is examined, because
         ' only one request was appended.

@@ -7,7 +7,7 @@ Partial Module qbCommon
     ''' Length of RequestMsgSetC's XML right after it was last cleared. DataExtModTxnSub sends only
     ''' when the current XML is longer. The value carries over between calls made with pClear False.
     ''' </summary>
-    Private bu As Integer
+    Private clearedXMLLen As Integer
 
     ''' <summary>
     ''' Adds one custom field value to a transaction or line, and returns before opening QuickBooks
@@ -122,15 +122,15 @@ DataExtAddTxnSub_OptionalError:
     ''' <summary>
     ''' Modifies a custom field value, or deletes it when pData is empty. Mods accumulate in
     ''' RequestMsgSetC, so calls with pDONow False can queue several mods, and a later call with
-    ''' pDONow True and pClear False sends them as one batch that stops at the first error. AA is an
-    ''' Integer, so assigning True stores -1, and the result is AA &lt;&gt; 0.
+    ''' pDONow True and pClear False sends them as one batch that stops at the first error. modResult is an
+    ''' Integer, so assigning True stores -1, and the result is modResult &lt;&gt; 0.
     ''' </summary>
     Public Function DataExtModTxnSub(ByVal pField As String, ByVal pData As String, ByVal pTxnID As String, Optional ByVal pLineTxnID As String = "", Optional ByVal pTxnType As Interop.QBFC13.ENTxnType = 13, Optional ByVal pOwner As String = "0", Optional ByVal pDONow As Boolean = True, Optional ByVal pClear As Boolean = True, Optional ByVal pDoAddIfFails As Boolean = False) As Boolean
         On Error GoTo DataExtModTxnSub_OptionalError
 
         DataExtModTxnSub = False
-        Dim AA As Integer
-        Dim CC As Integer
+        Dim modResult As Integer
+        Dim xmlLen As Integer
         fnDebug("Data Ext Mod Txn Sub " & pField & "," & pData & "," & pTxnID & "," & pLineTxnID, 5, False, True, True)
 
         QBOpen("", "", Interop.QBFC13.ENOpenMode.omDontCare, Interop.QBFC13.ENConnectionType.ctLocalQBD, True, "")
@@ -139,13 +139,13 @@ DataExtAddTxnSub_OptionalError:
             RequestMsgSetC.ClearRequests()
             RequestMsgSetC.Attributes.OnError = Interop.QBFC13.ENRqOnError.roeStop
             ' Records the size of the empty request set for the growth check below.
-            bu = Len(RequestMsgSetC.ToXMLString())
+            clearedXMLLen = Len(RequestMsgSetC.ToXMLString())
         End If
 
         ' The delete goes through RequestMsgSetD, so RequestMsgSetC does not grow, the send below
-        ' is skipped, and this path ends with the delete result in AA.
+        ' is skipped, and this path ends with the delete result in modResult.
         If Len(pData) = 0 Then
-            AA = DataExtDelTxnSub(pField, pTxnID, pLineTxnID, pTxnType, pOwner)
+            modResult = DataExtDelTxnSub(pField, pTxnID, pLineTxnID, pTxnType, pOwner)
         Else
             DataExtMod = RequestMsgSetC.AppendDataExtModRq
             DataExtMod.OwnerID.SetValue(pOwner)
@@ -155,20 +155,20 @@ DataExtAddTxnSub_OptionalError:
             DataExtMod.ORListTxn.TxnDataExt.TxnDataExtType.SetValue(pTxnType)
             QBSetVal(DataExtMod.ORListTxn.TxnDataExt.TxnLineID, pLineTxnID, False, False, False, "", False, False, "")
             DataExtMod.DataExtValue.SetValue(pData)
-            AA = True
+            modResult = True
         End If
         ' Example: a baseline of 200 characters that grows to 450 after one appended mod gives 450
         ' > 200, so the batch is sent when pDONow is True.
-        CC = Len(RequestMsgSetC.ToXMLString())
+        xmlLen = Len(RequestMsgSetC.ToXMLString())
 
-        If pDONow AndAlso CC > bu Then
-            AA = 0
+        If pDONow AndAlso xmlLen > clearedXMLLen Then
+            modResult = 0
 
             If qbDoRequest("Data Ext Mod", False, RequestMsgSetC, ResponseMsgSetC, False, False, Nothing, False, False, False, "", "", "", True, "", "") Then
-                AA = True
+                modResult = True
             Else
                 ' On failure, only StatusCode 3120 with pDoAddIfFails True tries the add. Any
-                ' other code leaves AA at 0, so the method returns False.
+                ' other code leaves modResult at 0, so the method returns False.
                 If DoingQBOE AndAlso StatusCode = 1030 Then Exit Function
                 If pDoAddIfFails Then
                     If StatusCode = 3120 Then
@@ -176,7 +176,7 @@ DataExtAddTxnSub_OptionalError:
                         ' back into this method. If the add fails and retB is not 2, a
                         ' continue-or-stop warning is shown.
                         If DataExtAddTxnSub(pField, pData, pTxnID, pLineTxnID, pTxnType, pOwner) Then
-                            AA = True
+                            modResult = True
                         Else
                             If retB = 2 Then
                                 Exit Function
@@ -188,15 +188,15 @@ DataExtAddTxnSub_OptionalError:
                         End If
                     End If
                 Else
-                    AA = 0
+                    modResult = 0
                 End If
             End If
         Else
             ' Either nothing new was queued or sending was deferred with pDONow False. A queued
             ' mod counts as success, and a delete keeps its own result.
-            If Len(pData) > 0 Then AA = True
+            If Len(pData) > 0 Then modResult = True
         End If
-        DataExtModTxnSub = (AA <> 0)
+        DataExtModTxnSub = (modResult <> 0)
         Exit Function
 
 DataExtModTxnSub_OptionalError:
