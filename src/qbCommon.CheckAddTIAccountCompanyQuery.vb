@@ -25,13 +25,7 @@ Partial Module qbCommon
         On Error GoTo L2
         Dim frmMainRef As frmMain = FormMain
 LimitExceed:
-        Dim JnkS As String = ""
-        Dim JnkS2 As String = ""
-        Dim JnkI4 As ENOpenMode = ENOpenMode.omDontCare
-        Dim JnkI4B As ENConnectionType = ENConnectionType.ctLocalQBD
-        Dim JnkL As Boolean = True
-        Dim JnkS3 As String = ""
-        QBOpen(JnkS, JnkS2, JnkI4, JnkI4B, JnkL, JnkS3)
+        QBOpen("", "", ENOpenMode.omDontCare, ENConnectionType.ctLocalQBD, True, "")
 
         ' Dropping earlier requests leaves this cheque as the only request in the purchase set.
         RequestMsgSetPurchase.ClearRequests()
@@ -195,8 +189,6 @@ L2:
         fnDebug("Account Query Sub Entered " & pAccnt & " type=" & pType, 5, False, True, True)
         On Error GoTo L4
 
-        ' The split below uses this copy of the include list.
-        Dim pIncludedElementsLCl0 As String = pIncludedElements
 
 restart:
         ' QBOpen runs before RequestMsgSetQ is cleared.
@@ -237,7 +229,7 @@ L2:
         If pIncludedElements <> "" Then
             ' ActiveStatus should be used here
             If pUseIncludedElements AndAlso Not IncludeRetElNOTSupported Then
-                sElements = Split(pIncludedElementsLCl0, ",")
+                sElements = Split(pIncludedElements, ",")
                 capturedA = UBound(sElements)
                 Ern = 0
                 For idx = 0 To capturedA

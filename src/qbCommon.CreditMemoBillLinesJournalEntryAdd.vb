@@ -31,8 +31,7 @@ Partial Module qbCommon
         ' The override account is the return value of GetAccntFnFrom, looked up with the shared
         ' sNdxAR, pgmFAccnt and Flds values.
         Dim dummy As String = GetAccntFnFrom(acctFrom, sNdxAR, pgmFAccnt, Flds, indx1)
-        Dim stv As String = dummy
-        QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.OverrideItemAccountRef.FullName, stv)
+        QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.OverrideItemAccountRef.FullName, dummy)
 
         ' Reached only when every step succeeded or was skipped through Resume Next; the error
         ' path below leaves the result False.

@@ -135,10 +135,7 @@ Partial Module qbCommon
         End If
         fLogCounter += 1
         If MyTesting Then
-            Dim zz As String = "Z:\Temp\QBReq"
-            Dim z23 As String = zz & CStr(fLogCounter)
-            Dim qq As String = tmlMsgSet.ToXMLString
-            XMLDeb(qq, False, "", z23)
+            XMLDeb(tmlMsgSet.ToXMLString, False, "", "Z:\Temp\QBReq" & CStr(fLogCounter))
         End If
 
         fnDebug("QuickBooks Do Request entered " & pID & tmp, 5, False, True, True)

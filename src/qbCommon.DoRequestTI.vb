@@ -728,8 +728,7 @@ lblDo:
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & Row & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, True)
         If retB = MsgBoxResult.Cancel Then
             FormMain.lblMsg.Text = "Operation Canceled (QBDERRX)"
-            Dim ff As frmMain = FormMain
-            ff.SetCtls(True)
+            FormMain.SetCtls(True)
             GoTo ExitProc
         End If
 

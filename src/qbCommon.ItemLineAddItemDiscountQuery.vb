@@ -252,15 +252,13 @@ ERH:
         pOutName = ""
 
 
-        Dim r = pAccnt
-        Dim ctr = ""
         Dim acctBeforeDlm As String
         Dim afterDlm As String = ""
         Dim isGroup As Object = Nothing
 
         'B4DLM(Field1, Fieldx, Value1, Collection, ValueArray)
 
-        acctBeforeDlm = B4DLM(r, ctr, afterDlm, isGroup, "")
+        acctBeforeDlm = B4DLM(pAccnt, "", afterDlm, isGroup, "")
         FixAccnt = acctBeforeDlm
 
         ' Without the delimiter, both output parameters stay empty and the function returns the
