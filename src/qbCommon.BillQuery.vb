@@ -156,10 +156,10 @@ Partial Module qbCommon
                     Msg = "Error occurred.  Status Code = " & Response.StatusCode & ", Status Message = " & Response.StatusMessage & ", Status Severity = " & Response.StatusSeverity
                     If LCase(Response.StatusSeverity) <> "warn" Then
                         MsgBox(Msg, MsgBoxStyle.Exclamation, "Message from QuickBooks")
-                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                         ' retB = 2 skips the assignment to False, so the function keeps whatever
                         ' value an earlier page gave it.
-                        If retB = 2 Then
+                        If retB = MsgBoxResult.Cancel Then
                             aIIFImporterM.FormMain.lblMsg.Text = "Operation Stopped (A2938)"
                             pOutReason = aIIFImporterM.FormMain.lblMsg.Text
                             GoTo SkipNRetEnd
@@ -268,7 +268,7 @@ ErrorExit:
         ' SkipNRetEnd, so the function returns whatever value it held when the error occurred.
         pOutReason = Msg
         Msg = "An error has prevented this operation" & vbCrLf & Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume SkipNRetEnd
 
     End Function

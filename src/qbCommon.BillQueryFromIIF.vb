@@ -160,7 +160,7 @@ Partial Module qbCommon
                         pOutReason = Msg
                         If LCase(Response.StatusSeverity) = "warn" Then
                         Else
-                            Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                            Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                             ' Cancel leaves at once with the result still False. Yes or No falls
                             ' through to end the loop, and the function returns b.
                             If retB = vbCancel Then
@@ -301,7 +301,7 @@ ERH:
         ' then resumes at ContinuePoint and returns whatever b held when the error occurred.
         Msg = "An error has prevented this operation" & vbCrLf & Msg
         pOutReason = Msg
-        Call DoErrorsNoReturn(Msg, ("ERROR" & vbTab & vbTab & Msg), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, ("ERROR" & vbTab & vbTab & Msg), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume ContinuePoint
 
     End Function

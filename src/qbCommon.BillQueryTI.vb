@@ -355,7 +355,7 @@ vbBillQuerySubTIErr:
         ' When MyTesting is set, Stop breaks into the debugger and Resume retries the failing
         ' statement.
         If MyTesting Then Stop : Resume
-        CommonM.DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        CommonM.DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
 
         MsgBox("Bill Query Sub " & Err.Description, MsgBoxStyle.Exclamation, "Error")

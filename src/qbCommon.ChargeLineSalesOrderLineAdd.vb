@@ -95,7 +95,7 @@ EH:
 
         ' The user chooses to continue or terminate; if control comes back, the function ends with
         ' whatever value it holds, False unless already assigned.
-        DoErrorsNoReturn(Msg, ErrorToString(), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True) '[19.0]
+        DoErrorsNoReturn(Msg, ErrorToString(), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True) '[19.0]
     End Function
 
     ''' <summary>
@@ -150,7 +150,7 @@ EH:
             If Err.Number = qbErrNotInVer Then Resume Next
 
             ' If the user continues, the function returns Nothing rather than True.
-            DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True) '[19.0]
+            DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True) '[19.0]
 
         End With
     End Function

@@ -182,7 +182,7 @@ ErrHandler:
             ' When MyTesting is set, execution breaks into the debugger and then retries the
             ' statement that failed.
             If MyTesting Then Stop : Resume
-            DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         End With
         Exit Function
     End Function

@@ -44,7 +44,7 @@ LimitExceed:
                 , "ERROR" & vbTab & ExcelStub.Row & vbTab & vbTab _
                 & Msg, _
                 "YES to continue, NO to terminate", _
-                vbYesNo, 7, False, False, True, True)
+                vbYesNo, MsgBoxResult.No, False, False, True, True)
                 ' Only a flag is raised here; the same pDate is still handed to QBSetVal below.
                 SkipSPLs = True
             End If
@@ -160,7 +160,7 @@ L2:
         Msg = "An internal errors has prevented this check from being imported " & vbCrLf & vbCrLf & Msg
         DoErrorsNoReturnCancel(Msg _
         , "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", _
-        vbYesNo, 7, False, False, True, True)
+        vbYesNo, MsgBoxResult.No, False, False, True, True)
         ' retB is read right after the dialog; Cancel only writes the message to lblMsg.
         If retB = DialogResult.Cancel Then
             FormMain.lblMsg.Text = "Canceled (CAS008421) " & Msg
@@ -288,7 +288,7 @@ L2:
                 If Not pReportErr Then
                     DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, _
                     "YES to continue, NO to terminate, Cancel to cancel operation", _
-                    vbYesNo, 7, False, False, True, True)
+                    vbYesNo, MsgBoxResult.No, False, False, True, True)
                 Else
                     fnDebug(Msg, 5, False, True, True)
                 End If
@@ -357,7 +357,7 @@ L4:
         End If
         If Ern = qbErrNotInVer Then Resume Next
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Resume L3
     End Function
 

@@ -252,7 +252,7 @@ BCDRRET_Error:
         ' statement.
         If MyTesting Then Stop : Resume
         ' After the message, the function exits with its return value still False.
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Exit Function
     End Function
 

@@ -67,14 +67,14 @@ Partial Module qbCommon
                             fnDebug(ResponseMsgSet.ToXMLString(), 5, False, True, True)
                             ' After the dialog the function exits with False, so later responses
                             ' are not read.
-                            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                             Exit Function
                         End If
                     End If
                 Next
             Else
                 Msg = "Customer Msg Query, Response is nothing"
-                DoErrorsNoReturn(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 Exit Function
             End If
 
@@ -92,7 +92,7 @@ DoErr1:
         ' Resume Next skips only the failing statement, and the query goes on from there.
         If Ern = qbErrNotInVer Or Ern = 438 Then Resume Next
         ' Unless the handler resumes, the function ends with the False set on entry.
-        DoErrorsNoReturnStdCancel(Msg, ErrorToString(), "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStdCancel(Msg, ErrorToString(), "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
     End Function 'CustomerMsgQuerySub
 
 
@@ -221,7 +221,7 @@ DoErr1:
             pOutReason = Msg
             ' After the dialog, Resume DoExit logs and returns with pOutReason set. The result
             ' stays as it was, so it is True if a vendor had already been stored.
-            DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Resume DoExit
         End With
     End Function 'VendorQuerySub
@@ -343,7 +343,7 @@ DoErr1:
         Msg = "Check Item Err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
         ' After the dialog the function ends with -8 unless the handler resumes.
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 
     End Function 'CheckRegItem
 
@@ -393,7 +393,7 @@ DoErr1:
             If CBool(CommonM.chkBypassItemQueryLogical) Then
                 If pItem = "" Then
                     Msg = "Check Reg Item - pItem is blank err"
-                    DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, True, False, True, 1, True)
+                    DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, True, False, True, 1, True)
                 End If
             End If
 
@@ -409,6 +409,6 @@ DoErr1:
         Msg = "Check Item Err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
         ' After the dialog the function ends with the -8 set on entry.
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function 'CheckRegItemTI
 End Module

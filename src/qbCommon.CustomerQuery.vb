@@ -459,7 +459,7 @@ ErrorHandler:
                                         1, _
                                         True)
         ' A retB of 2 after the dialog is reported on the main form as an abort.
-        If retB = 2 Then
+        If retB = MsgBoxResult.Cancel Then
             FormMain.lblMsg.Text = "Operation aborted (CUQ38)"
         End If
         ' Clears the error state and leaves through the exit label, so the function returns

@@ -185,7 +185,7 @@ L1:
         If MyTesting Then Stop : Resume
         retB = 0
         Msg = "The program had an error getting the customer fields. This cannot be used " & vbCrLf & Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Sub
 
     ''' <summary>
@@ -249,7 +249,7 @@ L0:
         Msg = "Parse Company Query Rs err=" & Err.Number & " " & Erd
 
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 
@@ -484,7 +484,7 @@ L2:
         ' the rest of the parse.
         If Ern = 438 Or Ern = qbErrNotInVer Then Resume Next
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         ' After a reported error, control goes to L1, so the exit log line is always written.
         Resume L1

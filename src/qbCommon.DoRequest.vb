@@ -273,7 +273,7 @@ Partial Module qbCommon
                 If StatusCode = 3175 Then
                     Msg = "There is a lock on a transaction trying to be updated. Please release free the resource then YES" & vbCrLf & Msg
                     pOutReason = Msg
-                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to skip update", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to skip update", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                     If retB = 2 Or retB = 0 Or retB = 1 Then
                         GoTo ErrorExit
                     End If
@@ -363,9 +363,9 @@ Partial Module qbCommon
                     pOutReason = Msg
                     DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, ty2, MsgBoxStyle.YesNoCancel, -99, False, False, True, True)
 
-                    If retB = 6 Then
+                    If retB = MsgBoxResult.Yes Then
                         GoTo 2201
-                    ElseIf retB = 2 Then
+                    ElseIf retB = MsgBoxResult.Cancel Then
                         GoTo ErrorExit
                     End If
 
@@ -389,7 +389,7 @@ Partial Module qbCommon
                             If DoEmailFixRetry(tmlMsgSet.ToXMLString, CommonM.Msg, tmpXML, ErrField, pOutReason) Then
                                 GoTo 2701
                             Else
-                                If retB = 2 Then
+                                If retB = MsgBoxResult.Cancel Then
                                     aIIFImporterM.FormMain.lblMsg.Text = "Import Terminated (QDR2274C)"
                                     GoTo ErrorExit
                                 End If
@@ -399,8 +399,8 @@ Partial Module qbCommon
 
                     ' Responses of type 1062 skip this prompt and end silently with False.
                     If Response.Type.GetValue() <> CType(1062, ENResponseType) Then
-                        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                        If retB = 2 Then
+                        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                        If retB = MsgBoxResult.Cancel Then
                             aIIFImporterM.FormMain.lblMsg.Text = "Import Terminated (QDR2274)"
                             GoTo ErrorExit
                         End If
@@ -595,18 +595,18 @@ ErrExit:
         ' With reporting on, the user is prompted and the call returns False; a retB of 2 sets the
         ' terminated label. Otherwise the message is only logged.
         If pReportErr Then
-            DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             If MyTesting Then
                 System.Diagnostics.Debugger.Break()
             End If
             qbDoRequest = False
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 aIIFImporterM.FormMain.lblMsg.Text = "Canceled (QDR002343"
             End If
             ' Leaves the handler, so the normal exit logging and the clearing of queued XML still
             ' happen.
             Resume ErrorExit
-            DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+            DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Else
             fnDebug(pOutReason, 5, False, True, True)
         End If

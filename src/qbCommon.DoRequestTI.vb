@@ -341,7 +341,7 @@ L_0000_0:
                                     End If
                                     ' Same choices as the other prompts: Cancel exits, Yes
                                     ' resends, No sets SkipSPLs through NotSame.
-                                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg & vbTab & EntityType, "YES to Fix, NO to Skip, Cancel to STOP Import", vbYesNoCancel, 7, False, False, True, True)
+                                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg & vbTab & EntityType, "YES to Fix, NO to Skip, Cancel to STOP Import", vbYesNoCancel, MsgBoxResult.No, False, False, True, True)
                                     If retB = MsgBoxResult.Cancel Then
                                         frmm.SetCtls(True)
                                         frmm.lblMsg.Text = "Operation Stopped (221)"
@@ -371,7 +371,7 @@ L_0000_0:
                                         My.Computer.Clipboard.Clear()
                                         My.Computer.Clipboard.SetText(EntityType)
                                     End If
-                                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg & vbTab & EntityType, "YES to Fix, NO to Skip, Cancel to STOP Import", vbYesNoCancel, 7, False, False, True, True)
+                                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg & vbTab & EntityType, "YES to Fix, NO to Skip, Cancel to STOP Import", vbYesNoCancel, MsgBoxResult.No, False, False, True, True)
                                     If retB = MsgBoxResult.Cancel Then
                                         frmm.SetCtls(True)
                                         frmm.lblMsg.Text = "Operation Stopped (221)"
@@ -413,7 +413,7 @@ L_0000_0:
                                         My.Computer.Clipboard.Clear()
                                         My.Computer.Clipboard.SetText(EntityType)
                                     End If
-                                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg & vbTab & EntityType, "YES to Fix, NO to Skip, Cancel to STOP Import", vbYesNoCancel, 7, False, False, True, True)
+                                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg & vbTab & EntityType, "YES to Fix, NO to Skip, Cancel to STOP Import", vbYesNoCancel, MsgBoxResult.No, False, False, True, True)
                                     ' Here Cancel, like No, goes to NotSame, so SkipSPLs is set
                                     ' along with the stop message.
                                     If retB = MsgBoxResult.Cancel Then
@@ -456,7 +456,7 @@ L_0000_0:
                                         My.Computer.Clipboard.Clear()
                                         My.Computer.Clipboard.SetText(EntityType)
                                     End If
-                                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg & vbTab & EntityType, "YES to Fix, NO to Skip, Cancel to STOP Import", vbYesNoCancel, 7, False, False, True, True)
+                                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg & vbTab & EntityType, "YES to Fix, NO to Skip, Cancel to STOP Import", vbYesNoCancel, MsgBoxResult.No, False, False, True, True)
                                     ' As with ship method, Cancel also goes through NotSame and
                                     ' sets SkipSPLs.
                                     If retB = MsgBoxResult.Cancel Then
@@ -501,7 +501,7 @@ L_0000_0:
                                 ' General prompt for any error not settled above. Cancel sets the
                                 ' terminated label and exits; Yes and No both fall through to the
                                 ' exit with the result False.
-                                DoErrorsNoReturn(Msg, UCase(Response.StatusSeverity) & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, True)
+                                DoErrorsNoReturn(Msg, UCase(Response.StatusSeverity) & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, True)
                                 If retB = MsgBoxResult.Cancel Then
                                     FormMain.lblMsg.Text = "Operation Terminated (QBD9393)"
                                     GoTo ExitProc
@@ -698,7 +698,7 @@ GotAProblem:
 		' Cancel also sets the canceled label and resets the form controls.
 		If ((Ern = -2147220729)) Then
 			msg = "There was not enough info to complete the transaction, row=" & Row & vbCrLf & vbCrLf & msg
-			DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Row & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, True)
+			DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Row & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, True)
 			If retB = MsgBoxResult.Cancel Then
 
 				FormMain.lblMsg.Text = "Operation Canceled (QBD729)"
@@ -725,7 +725,7 @@ lblDo:
 		End If
 
         ' Cancel sets the canceled label, resets the form controls and exits.
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Row & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Row & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, True)
         If retB = MsgBoxResult.Cancel Then
             FormMain.lblMsg.Text = "Operation Canceled (QBDERRX)"
             FormMain.SetCtls(True)

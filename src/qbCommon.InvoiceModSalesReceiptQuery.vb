@@ -138,7 +138,7 @@ ErrHandler:
 		End If
 		' Outside testing, the operator sees the error dialog, and the function then returns
 		' False.
-		DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+		DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 		If MyTesting Then
 			Stop
 			Resume
@@ -322,7 +322,7 @@ Loop1:
                     GoTo Loop1
                 End If
 
-                DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 ' If retB holds Cancel at this point, the label reports the cancel and the query
                 ' returns FoundIt.
                 If retB = MsgBoxResult.Cancel Then
@@ -383,7 +383,7 @@ ErrHandler:
 
 
 		Msg = "Sales receipt Query err " & Ern & " " & Erd
-		DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+		DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 		frm = Nothing
 	End Function
 

@@ -143,7 +143,7 @@ Partial Module qbCommon
 							fnDebug(Msg, 5, False, True, True)
 							retB = MsgBox(Msg & "YES to continue, NO to terminate", vbYesNo, "IIFImporter2")
 							' 7 is the value of MsgBoxResult.No.
-							If retB = 7 Then
+							If retB = MsgBoxResult.No Then
 								CloseEnd()
 							End If
 							pToTxnDate = pFromTxnDate
@@ -507,7 +507,7 @@ subErr:
 			fnDebug("Request Msg Set Q is nothing ", 5, False, True, True)
 		End If
 
-		DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+		DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 
 		' After the user has been notified, the method exits through Finsub2, so a failure returns
 		' False.

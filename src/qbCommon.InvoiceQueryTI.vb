@@ -111,8 +111,8 @@ Partial Module qbCommon
                     fnDebug(Msg, 5, False, True, True)
                     DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, _
                                            "YES to continue, NO to terminate, Cancel to cancel operation", _
-                                           MsgBoxStyle.YesNo, 7, False, False, True, True)
-                    If retB = 2 Then FormMain.lblMsg.Text = "Cancelled (IQS03887):exit function"
+                                           MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                    If retB = MsgBoxResult.Cancel Then FormMain.lblMsg.Text = "Cancelled (IQS03887):exit function"
                     pToTxnDate = pFromTxnDate
                 End If
 
@@ -366,7 +366,7 @@ L1:
         ' statement that failed.
         If MyTesting Then Stop : Resume
         DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg,
-                               "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7,
+                               "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No,
                                False, False, True, True)
         ' After the error dialog, the function returns whatever value it had already set: False if
         ' no invoice had been accepted yet, True otherwise.

@@ -82,7 +82,7 @@ ErrHandler:
             ' before the error.
             Stop : Resume
         End If
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 
     ''' <summary>
@@ -180,10 +180,10 @@ ErrHandler:
                         Return False
                     End If
                 End If
-                DoErrorsNoReturnStdCancel(msg, ErrorToString(), "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+                DoErrorsNoReturnStdCancel(msg, ErrorToString(), "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
                 ' retB 2 marks cancel. Any other answer falls through to logging both XML
                 ' documents and returns False.
-                If retB = 2 Then 'cancel
+                If retB = MsgBoxResult.Cancel Then 'cancel
                     FormMain.lblMsg.Text = "Operation Aborted (IIAAS6057)"
                     Return False
                 End If
@@ -212,8 +212,8 @@ ErrHandler:
             ' the raw error text.
             If Ern < 0 Then msg2 = "There was an error with the data and the item could not be added. Something may be missing item=" & pName & vbCrLf & msg2
             If Err.Number = qbErrNotInVer Then Resume Next
-            DoErrorsNoReturnStdCancel(msg2, ErrorToString(), "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
-            If retB = 2 Then 'cancel
+            DoErrorsNoReturnStdCancel(msg2, ErrorToString(), "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
+            If retB = MsgBoxResult.Cancel Then 'cancel
                 FormMain.lblMsg.Text = "Operation Aborted (IIAAS11765)"
             End If
             Return False
@@ -267,8 +267,8 @@ ErrHandler:
         ' field leaves no reason behind.
         If Err.Number = qbErrNotInVer Then Resume Next
         pOutReason = Msg
-        DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
-        If retB = 2 Then 'cancel
+        DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
+        If retB = MsgBoxResult.Cancel Then 'cancel
             FormMain.lblMsg.Text = "Operation Aborted (IIAAS11765)"
         End If
         ' Rejoins the exit logging after the prompt, whatever the user chose, so the return
@@ -348,7 +348,7 @@ ErrHandler:
                             Exit Function 'do cont
                         End If
                     End If
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 End If
             End If
             ItemNonInventoryAddSub = True

@@ -108,7 +108,7 @@ ERH:
 
         ' The error is sent through DoErrorsNoReturn with a Yes/No prompt to continue or
         ' terminate, and the function then returns False.
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
         frmMain = Nothing
         Exit Function
@@ -235,7 +235,7 @@ ERH:
             Resume Next
         End If
 
-        DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 

@@ -176,7 +176,7 @@ ItemOtherChargeQuerySubErr:
         Call fnDebug(Msg, 5, False, True, True)
         Call MyMsgBox(Msg, vbCritical + vbOKOnly, "IIFImporter2", Nothing, Nothing)
 
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 

@@ -553,7 +553,7 @@ OnError:
         End If
         pOutReason = Msg
 
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         GoTo EndItemQuerySub
 
 OnErrGoTo:
@@ -586,7 +586,7 @@ OnErrGoTo:
         ' happened.
         Msg = "Could not complete Item Query Row=" & CommonM.InCntWorkingOn & vbCrLf & Msg & " ndx=" & j
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         If MyTesting Then
             Debugger.Break()
             Resume

@@ -273,7 +273,7 @@ Partial Module qbCommon
             If DoingQBOE = True Then
                 If StatusCode = QBErrOETooMany Then ' too many
                     Msg = "Too many Items to get - only these will be used" & vbCrLf & Msg
-                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 Else
                     If StatusCode <> 530 Then
                         If StatusCode > 0 Then
@@ -645,7 +645,7 @@ GetOut1:
                 End If
             Else
                 If pReportErr Then
-                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 End If
             End If
             ItemQuerySubNew = False

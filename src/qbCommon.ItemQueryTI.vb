@@ -573,7 +573,7 @@ DoErr:
         Call fnDebug(Msg, 5, False, True, True)
         Call fnDebug(RequestMsgSetI.ToXMLString(), 5, False, True, True)
         Call fnDebug(ResponseMsgSetI.ToXMLString(), 5, False, True, True)
-        Call DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
         GoTo DoExit
 ErrorRtn:
         Ern = Err.Number
@@ -593,7 +593,7 @@ ErrorRtn:
         Msg = "A problem with the Item Query is preventing this from being imported" & vbCrLf & Msg & "row=" & ExcelStub.Row & " " & WhereAT
         ' Any other error is reported with the import row and the WhereAT stage. retB is set to 2,
         ' and the function returns the current t through DoExit.
-        Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & ExcelStub.Row & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & ExcelStub.Row & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         retB = 2
         Resume DoExit
         frm_MainF = Nothing

@@ -293,7 +293,7 @@ ErrorHandler1:
         End If
         fnDebug(Msg, 5, False, True, True)
         ' The user is told the error and offered a choice to continue or to terminate.
-        DoErrorsNoReturn(Msg, "INFO" & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "INFO" & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         frmMain = Nothing
     End Function
     ''' <summary>
@@ -424,7 +424,7 @@ ErrorHandler1:
             Resume Next ' handled further below
             ' QBOE warning 1030
         End If
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         ' After the prompt, Resume ExitRtn clears the error and logs the exit, returning the
         ' result set so far.
         Resume ExitRtn

@@ -61,7 +61,7 @@ Partial Module qbCommon
                     ' Logs and shows an INFO prompt with the row count and the tab-joined fields,
                     ' so the user sees each defaulted name and can stop the import.
                     DoErrorsNoReturn(Msg, "INFO" & vbTab & InCnt & vbTab & Msg & vbCrLf & Join(Flds, vbTab),
-                                     "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                     "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     GoTo ContinueD
                 End If
             Next i
@@ -70,7 +70,7 @@ Partial Module qbCommon
                     tName = (frmSettings.txtVendorIfNeeded.Text)
                     Msg = "JE AP name missing using " & tName
                     DoErrorsNoReturn(Msg, "INFO" & vbTab & InCnt & vbTab & Msg & vbCrLf & Join(Flds, vbTab),
-                                     "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                     "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     GoTo ContinueD
                 End If
             Next i
@@ -124,7 +124,7 @@ Err01:
         ' Other errors raise a CRITICAL prompt; the function then returns whatever result was set
         ' before the error, False if none.
         DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate",
-                            MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+                            MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         FormMain1 = Nothing
     End Function
 
@@ -182,7 +182,7 @@ Err0:
         ' The message text carries the row number and the error details.
         Msg = "Unable to process JE row#=" & InCnt & vbCrLf & Msg
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate",
-                         MsgBoxStyle.YesNo, 7, False, False, True, True)
+                         MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 
@@ -229,7 +229,7 @@ Err0:
         Msg = "Unable to process JE Debit Line row#=" & InCnt & vbCrLf & Msg
 
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate",
-                         MsgBoxStyle.YesNo, 7, False, False, True, True)
+                         MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 
@@ -276,7 +276,7 @@ Err0:
         Msg = "Unable to process JE Credit Line row#=" & InCnt & vbCrLf & Msg
 
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate",
-                         MsgBoxStyle.YesNo, 7, False, False, True, True)
+                         MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 

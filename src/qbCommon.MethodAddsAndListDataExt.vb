@@ -191,7 +191,7 @@ DoErr:
             Msg = "PaymentMethod Add Status: Code = " & CStr(Response.StatusCode) & ", Message = " & Response.StatusMessage & ", Severity = " & Response.StatusSeverity & vbCrLf & "Rec#=" & CStr(InCntWorkingOn) & vbCrLf
             ' Any other positive status of 2 or more, for example 3100, prompts the user, stores
             ' the code in retB, logs it, and returns False.
-            DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+            DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
             retB = Response.StatusCode
             fnDebug(Msg, 5, False, True, True)
             Exit Function
@@ -232,7 +232,7 @@ DoErr:
             Resume
         End If
         ' After the user prompt, the function ends returning its default of False.
-        DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
     End Function
 
     ''' <summary>
@@ -279,7 +279,7 @@ DoErr:
             Resume
         End If
         ' Reaching this point leaves ShipMethodAddSub as False unless it was set before the error.
-        DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
     End Function
 
     ' \FN_____________________________________________________________________
@@ -454,7 +454,7 @@ DoErr:
         End If
         ' Any other error prompts the user and then resumes at DoExit, so the failure is logged
         ' there and bolResult is returned.
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume DoExit '*These errors are when none is found so that very important
     End Function
 

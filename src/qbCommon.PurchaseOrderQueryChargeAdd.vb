@@ -203,7 +203,7 @@ bye:
         Msg = "Purchase Order Query Sub err=" & Err.Number & " " & Erd
         If MyTesting Then Stop : Resume
         If Ern = qbErrNotInVer Then Resume Next
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 
@@ -307,7 +307,7 @@ bye:
         If MyTesting Then Stop : Resume
         ' Any other error is shown as a Yes/No message through DoErrorsNoReturn, and the function
         ' returns False.
-        DoErrorsNoReturn(Msg, ErrorToString(), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, _
+        DoErrorsNoReturn(Msg, ErrorToString(), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, _
                          False, True, True)
 
     End Function

@@ -150,7 +150,7 @@ Partial Module qbCommon
                 Msg = "Truncating " & lAltDat & " to " & lpDat & " max QuickBooks len is " & lPMaxLen & " was " & Len(lAltDat)
                 DoErrorsNoReturnCancelStop(Msg,
                     "INFO" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & Msg,
-                      "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                      "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 If retB = vbCancel Then
                     bStop = True
                     GoTo L3
@@ -194,7 +194,7 @@ L4:
         End If
 
         Msg = "There was a problem with the data on row#= " & ExcelStub.Row & ", data=" & lpDat & vbNewLine & "It will be ignored " & vbNewLine & Msg
-        DoErrorsNoReturn(Msg, "WARNING" & vbTab & ExcelStub.Row & vbTab & TheName & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "WARNING" & vbTab & ExcelStub.Row & vbTab & TheName & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume L3
      
     End Function
@@ -276,7 +276,7 @@ L1:
             Resume
         End If
 
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         If MyTesting Then
             Stop
@@ -353,7 +353,7 @@ L1:
             Stop
         End If
 
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
     End Sub
 
@@ -375,7 +375,7 @@ L1:
             Resume
         End If
 
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         retB = vbCancel
         Resume L0
         oBp = Nothing

@@ -172,7 +172,7 @@ ErrorHandler:
         pOutReason = Msg
 
 
-        DoErrorsNoReturn(Msg, "INFO" & vbTab & CStr(ExcelStub.Row) & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "INFO" & vbTab & CStr(ExcelStub.Row) & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume exitFunction
 
     End Function
@@ -260,7 +260,7 @@ ErrorHandler:
             Resume
 
         Else
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         End If
 
         ' SkipSPLs is reset only on this error path. Because there is no Resume, the function
@@ -374,7 +374,7 @@ ErrorHandler:
         Else
             ' Because there is no Resume, an error returns False after the operator chooses to
             ' continue, stop or cancel.
-            DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+            DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
         End If
 
     End Function
@@ -493,7 +493,7 @@ ErrorHandler:
             ' function then returns True only if a class had already been read before the error.
             Msg = "The program had an error get the lists from QuickBooks " & vbCrLf & Msg
 
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         End If
     End Function
 

@@ -126,7 +126,7 @@ Partial Module qbCommon
 					fnDebug(Msg, 5, False, True, True)
 					fnDebug("ResponseXML " & ResponseMsgSet.ToXMLString(), 5, False, True, True)
 					fnDebug("RequestXML " & RequestMsgSet.ToXMLString(), 5, False, True, True)
-					DoErrorsNoReturn(Msg & vbCrLf & "YES to continue, NO to terminate", "ERROR" & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+					DoErrorsNoReturn(Msg & vbCrLf & "YES to continue, NO to terminate", "ERROR" & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 				End If
 			End If
 		End If
@@ -192,7 +192,7 @@ ErrorHandler:
 		
 		'faApr2808: moved to the end because of whatlistid bug.. most batches can get errors but continue
 		'these are ones where you manually add some entries before the bacth.. and it contains missing lists etc
-		DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+		DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 		Resume Cleanup
 	End Function
 	
@@ -256,7 +256,7 @@ ErrorHandler:
 			' An empty date skips FixDate, so TxnDate is passed an empty string.
 			If Dat <> "" Then
 				If Not FixDate(strTheDate, Dat, False, sDateMsg) Then
-					DoErrorsNoReturnCancelStop(sDateMsg, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & sDateMsg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+					DoErrorsNoReturnCancelStop(sDateMsg, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & sDateMsg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 					' If retB holds Cancel after the prompt, the function returns True and leaves
 					' the request with only the customer filled in.
 					If retB = MsgBoxResult.Cancel Then Return True
@@ -358,7 +358,7 @@ CreditMemoAddSubErr:
 			Resume
 		End If
 		' Any other error is shown to the user with Yes, No and Cancel choices.
-		DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+		DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
 	End Function
 	
 	''' <summary>

@@ -53,8 +53,8 @@ Partial Module qbCommon
             ' Ldate.
             If Not FixDate(Ldate, GotDate, False, BadType) Then
                 Msg2 = "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & BadType
-                DoErrorsNoReturnCancelStop(BadType, Msg2, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                If retB = 2 Then
+                DoErrorsNoReturnCancelStop(BadType, Msg2, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                If retB = MsgBoxResult.Cancel Then
                     Exit Sub
                 End If
             End If
@@ -83,12 +83,12 @@ L1:
         End If
         retB = MsgBox("Error during UpdateQBInv - Quickbooks may not be up. Continue" & vbCrLf &
               "Yes to Continue after you restart QuickBooks, otherwise to terminate", MsgBoxStyle.YesNo)
-        If retB = 2 Then
+        If retB = MsgBoxResult.Cancel Then
             System.Diagnostics.Debugger.Break()
         End If
         ' MsgBox with YesNo returns 7 for No, which ends the program; a Yes falls through and retB
         ' is forced to 2 before the sub exits without building the request.
-        If retB = 7 Then
+        If retB = MsgBoxResult.No Then
             End
         End If
         retB = 2
@@ -258,7 +258,7 @@ L0:
         Else
             fnDebug(RequestMsgSet.ToXMLString(), 5, False, True, True)
         End If
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         retB = 2
         Exit Function
 
@@ -327,8 +327,8 @@ L1:
                 If Not FixDate(Ldate, GotDate, False, BadType) Then
                     Dim Msg2 As String
                     Msg2 = "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & BadType
-                    DoErrorsNoReturnCancelStop(BadType, Msg2, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                    If retB = 2 Then
+                    DoErrorsNoReturnCancelStop(BadType, Msg2, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
+                    If retB = MsgBoxResult.Cancel Then
                         Exit Sub
                     End If
                 End If

@@ -97,7 +97,7 @@ Partial Module qbCommon
                         ", only From Date used. Click YES to Continue NO to terminate. "
                     fnDebug(Msg, 5, False, True, True)
                     retB = MyMsgBox(Msg & "YES to continue, NO to terminate", MsgBoxStyle.YesNo, "IIFImporter2", Nothing, Nothing)
-                    If retB = 7 Then CloseEnd()
+                    If retB = MsgBoxResult.No Then CloseEnd()
                     pToDate = pFromDate
                 End If
             End If
@@ -363,10 +363,10 @@ ErrRtn:
 
         Msg = "Unable to complete transaction " & vbCrLf & Msg
 
-        DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
         ' 2 is MsgBoxResult.Cancel. Both this branch and the fall-through exit with the return
         ' value as it stood when the error happened.
-        If retB = 2 Then
+        If retB = MsgBoxResult.Cancel Then
             FormMain.lblMsg.Text = "Operation aborted (UUE38)"
             Exit Function
         End If
@@ -456,7 +456,7 @@ ErrRtn:
         End If
         ' Error 438 is not special here. Every error is reported, and the function then ends,
         ' returning False.
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 
 End Module

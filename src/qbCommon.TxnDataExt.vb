@@ -33,7 +33,7 @@ Partial Module qbCommon
         dataExtAdd.DataExtValue.SetValue(pData)
 
         If qbDoRequest("Data Ext Add", False, RequestMsgSetDE, ResponseMsgSetD, False, True, Nothing, False, False, False, "", "", "", True, "", "") Then
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 Exit Function
             Else
                 If pDoModIfFails Then
@@ -85,7 +85,7 @@ Partial Module qbCommon
             Return True
         Else
             ' When retB is 2 the method returns False at once and skips the fallback.
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 Exit Function
             Else
                 If pDoModIfFails Then
@@ -116,7 +116,7 @@ DataExtAddTxnSub_OptionalError:
         Msg = "Data Ext Mod Txn Sub err " & [eNum] & " " & eDesc
         fnDebug(Msg, 5, False, True, True)
         If [eNum] = qbErrNotInVer Then DataExtAddTxnSub = False : Exit Function
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 
     ''' <summary>
@@ -178,11 +178,11 @@ DataExtAddTxnSub_OptionalError:
                         If DataExtAddTxnSub(pField, pData, pTxnID, pLineTxnID, pTxnType, pOwner) Then
                             modResult = True
                         Else
-                            If retB = 2 Then
+                            If retB = MsgBoxResult.Cancel Then
                                 Exit Function
                             Else
                                 Msg = "Failed to mod the data extend " & pField & " with " & pData & " rec#" & InCnt & vbCrLf & StatusCode & " " & StatusMessage
-                                DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                             End If
 
                         End If
@@ -206,7 +206,7 @@ DataExtModTxnSub_OptionalError:
         ' With MyTesting set, the debugger stops and Resume retries the failing statement.
         ' Otherwise the user is prompted and the function returns False.
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
     End Function
 
     ''' <summary>
@@ -241,7 +241,7 @@ DataExtDelTxnSub_OptionalError:
         Erd = Err.Description
         Msg = "Data Ext del Txn err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
     End Function
     ''' <summary>
     ''' Modifies a single custom field in its own cleared RequestMsgSetDE batch and sends it at
@@ -273,7 +273,7 @@ DataExtDelTxnSub_OptionalError:
         Else
             ' When retB is 2, the method returns False before any fallback. Without pDoAddIfFails,
             ' a failed mod also returns False.
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 Exit Function
             Else
                 If pDoAddIfFails Then
@@ -282,7 +282,7 @@ DataExtDelTxnSub_OptionalError:
                     If DataExtAddTxnSub(pField, pData, pTxnID, pLineTxnID, pTxnType, pOwner) Then
                         DataExtModTxnSubTI = True
                     Else
-                        If retB = 2 Then
+                        If retB = MsgBoxResult.Cancel Then
                             Exit Function
                         Else
                             DataExtModTxnSubTI = False
@@ -303,7 +303,7 @@ DataExtModTxnSubTI_OptionalError:
         ' A qbErrNotInVer error returns False without prompting. Resuming at the Done label clears
         ' the error state before the function exits.
         If Ern = qbErrNotInVer Then DataExtModTxnSubTI = False : Resume DataExtModTxnSubTI_Done
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume DataExtModTxnSubTI_Done
     End Function
 
