@@ -179,9 +179,9 @@ L2:
         Dim rAcctRL As IAccountRetList
         Dim CurrentAcctName As String
         Dim fullname As String
-        Dim capturedA As Integer, mAcctQI7 As IResponseList
+        Dim capturedA As Integer, respList As IResponseList
         Dim idx As Integer
-        Dim sCapML2I As Short
+        Dim respType As Short
         Dim sAcctType As String
         Dim sElements() As String
         Dim JnkS As String
@@ -297,13 +297,13 @@ L2:
 
             ' Each response is checked on its own. Status 530 is accepted only when DoingQBOE, and
             ' responses with no detail or of another type are skipped.
-            mAcctQI7 = ResponseMsgSetQ.ResponseList
-            For idx = 0 To mAcctQI7.Count - 1
-                Response = mAcctQI7.GetAt(idx)
+            respList = ResponseMsgSetQ.ResponseList
+            For idx = 0 To respList.Count - 1
+                Response = respList.GetAt(idx)
                 If Not (Response.StatusCode = 0 OrElse (Response.StatusCode = 530 AndAlso DoingQBOE)) Then Continue For
                 If Response.Detail Is Nothing Then Continue For
-                sCapML2I = Response.Type.GetValue
-                If sCapML2I <> ENResponseType.rtAccountQueryRs Then Continue For
+                respType = Response.Type.GetValue
+                If respType <> ENResponseType.rtAccountQueryRs Then Continue For
 
                 rAcctRL = Response.Detail
                 For i2 = 0 To rAcctRL.Count - 1

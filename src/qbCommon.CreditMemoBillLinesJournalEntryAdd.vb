@@ -30,8 +30,8 @@ Partial Module qbCommon
         Dim indx1 As Integer
         ' The override account is the return value of GetAccntFnFrom, looked up with the shared
         ' sNdxAR, pgmFAccnt and Flds values.
-        Dim dummy As String = GetAccntFnFrom(acctFrom, sNdxAR, pgmFAccnt, Flds, indx1)
-        QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.OverrideItemAccountRef.FullName, dummy)
+        Dim overrideAccnt As String = GetAccntFnFrom(acctFrom, sNdxAR, pgmFAccnt, Flds, indx1)
+        QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.OverrideItemAccountRef.FullName, overrideAccnt)
 
         ' Reached only when every step succeeded or was skipped through Resume Next; the error
         ' path below leaves the result False.
