@@ -114,10 +114,9 @@ ProcErr:
         On Error GoTo ProcErr
 
         Doing = "L"
-        Dim dummy As String = "", dummy2 As String = ""
         ' Opens the QuickBooks connection in omDontCare mode before the shared request set is
         ' used.
-        Call QBOpen(dummy, dummy2, ENOpenMode.omDontCare)
+        Call QBOpen("", "", ENOpenMode.omDontCare)
         RequestMsgSetI.ClearRequests()
         ' With roeStop, QuickBooks stops at the first failing request in the set.
         RequestMsgSetI.Attributes.OnError = ENRqOnError.roeStop
@@ -179,8 +178,7 @@ ProcErr:
         Dim tOut As String
         On Error GoTo ProcErr
         Doing = "L"
-        Dim dummy As String = "", dummy2 As String = ""
-        Call QBOpen(dummy, dummy2, ENOpenMode.omDontCare)
+        Call QBOpen("", "", ENOpenMode.omDontCare)
         RequestMsgSetI.ClearRequests()
         RequestMsgSetI.Attributes.OnError = ENRqOnError.roeStop
         JournalEntryAdd = RequestMsgSetI.AppendJournalEntryAddRq

@@ -277,7 +277,6 @@ ErrorHandler:
         Dim Val As String
         Dim ClassName As String
         Dim ActiveStatus As String
-        Dim OK1 As Boolean
 
 
         GetFldSNdxIfThere(Val, CommonHeaderM.pgmfHidden, False, False, True)  ' inactive toc
@@ -296,9 +295,7 @@ ErrorHandler:
         End Select
 
 
-        OK1 = ClassModSub(pListID, pEditSequenece, ClassName, "", ActiveStatus, pOutReason)
-
-        ClassModSubIIF = OK1
+        ClassModSubIIF = ClassModSub(pListID, pEditSequenece, ClassName, "", ActiveStatus, pOutReason)
     End Function
 
 
