@@ -17,14 +17,14 @@ Partial Friend Class frmMain
         Dim ErCt As Integer
         Dim ErCtr As Integer
         Dim ArryCt As Integer
-        Dim sm3() As String
+        Dim TxnRefNo() As String
         Dim StrTmp As String
         Dim sdt As String
         Dim sLogT As String
         Dim itemp As Integer
         Dim itemp1 As Integer
         Dim itemp2 As Integer
-        ' entT, sm3, TxnDelType, TxnTmpType and TxnAmt are parallel arrays, and ErCt is the next
+        ' entT, TxnRefNo, TxnDelType, TxnTmpType and TxnAmt are parallel arrays, and ErCt is the next
         ' free index shared by all five, so they must always be resized together.
         Dim entT() As String
         Dim TxnDelType() As ENTxnDelType
@@ -94,7 +94,7 @@ Partial Friend Class frmMain
                         ' slots).
                         If entT Is Nothing Then
                             ReDim entT(ErCt + 500)
-                            ReDim sm3(ErCt + 500)
+                            ReDim TxnRefNo(ErCt + 500)
                             ReDim TxnDelType(ErCt + 500)
                             ReDim TxnTmpType(ErCt + 500)
                             ReDim TxnAmt(ErCt + 500)
@@ -103,7 +103,7 @@ Partial Friend Class frmMain
                         ' length 501, ErCt = 500 triggers a ReDim to upper bound 1000.
                         If ErCt >= entT.Length - 1 Then
                             ReDim Preserve entT(ErCt + 500)
-                            ReDim Preserve sm3(ErCt + 500)
+                            ReDim Preserve TxnRefNo(ErCt + 500)
                             ReDim Preserve TxnDelType(ErCt + 500)
                             ReDim Preserve TxnTmpType(ErCt + 500)
                             ReDim Preserve TxnAmt(ErCt + 500)
@@ -160,12 +160,12 @@ Partial Friend Class frmMain
                             itemp = itemp
                         Else
                             entT(ErCt) = TxnID
-                            itemp = Array.IndexOf(sm3, sRefNo) 'Array.IndexOf(SrchArray, SrchValue)
+                            itemp = Array.IndexOf(TxnRefNo, sRefNo) 'Array.IndexOf(SrchArray, SrchValue)
                             If itemp > -1 Then
                                 itemp = itemp
                                 entT(itemp) = TxnID
                             Else
-                                sm3(ErCt) = sRefNo
+                                TxnRefNo(ErCt) = sRefNo
                                 TxnTmpType(ErCt) = sType
                                 ' The type text picks the delete type, with both joined and spaced
                                 ' spellings accepted. An unmatched type leaves the enum at its
@@ -237,7 +237,7 @@ Partial Friend Class frmMain
             ' transaction across them.
             If Not entT Is Nothing Then
                 ReDim Preserve entT(ErCt)
-                ReDim Preserve sm3(ErCt)
+                ReDim Preserve TxnRefNo(ErCt)
                 ReDim Preserve TxnDelType(ErCt)
                 ReDim Preserve TxnTmpType(ErCt)
                 ReDim Preserve TxnAmt(ErCt)
@@ -245,7 +245,7 @@ Partial Friend Class frmMain
                 ' This builds one tab-separated row per index in the order RefNo, Type, Amt,
                 ' TxnID, matching the header written with it.
                 For itemp = 0 To entT.Length - 1
-                    sLogT = sLogT & sm3(itemp) & vbTab & TxnTmpType(itemp) & vbTab & TxnAmt(itemp) & vbTab & entT(itemp) & vbCrLf ' RefNo,Type,Amt,TxnID
+                    sLogT = sLogT & TxnRefNo(itemp) & vbTab & TxnTmpType(itemp) & vbTab & TxnAmt(itemp) & vbTab & entT(itemp) & vbCrLf ' RefNo,Type,Amt,TxnID
                 Next
                 WriteLog("INFO" & vbTab & vbTab & vbTab & "Transactions to be deleted " & vbCrLf & Replace("RefNo,Type,Amt,TxnID", ",", vbTab) & vbCrLf & sLogT, False, False, "", "", "", "", "", "")
 
@@ -270,7 +270,7 @@ Partial Friend Class frmMain
                         If StatusCode <> 0 Then
                             ErCtr = ErCtr + 1
 
-                            sLogT = sLogT & sm3(itemp) & vbTab & TxnTmpType(itemp) & vbTab & StatusCode & StatusMessage & vbTab & TxnAmt(itemp) & vbTab & entT(itemp)
+                            sLogT = sLogT & TxnRefNo(itemp) & vbTab & TxnTmpType(itemp) & vbTab & StatusCode & StatusMessage & vbTab & TxnAmt(itemp) & vbTab & entT(itemp)
                         End If
                     Next
                     WriteLog("INFO" & vbTab & vbTab & vbTab & "Transactions that failed " & vbCrLf & Replace("RefNo,Type,Error,Amt,TxnID", ",", vbTab) & vbCrLf & sLogT, False, False, "", "", "", "", "", "")
@@ -283,7 +283,7 @@ Partial Friend Class frmMain
                         StatusMessage = Response.StatusMessage
                         If StatusCode <> 0 Then
                             ErCtr = ErCtr + 1
-                            sLogT = sLogT & sm3(itemp) & vbTab & TxnTmpType(itemp) & vbTab & StatusCode & StatusMessage & vbTab & TxnAmt(itemp) & vbTab & entT(itemp) & vbCrLf ' RefNo,Type,Error,Amt,TxnID
+                            sLogT = sLogT & TxnRefNo(itemp) & vbTab & TxnTmpType(itemp) & vbTab & StatusCode & StatusMessage & vbTab & TxnAmt(itemp) & vbTab & entT(itemp) & vbCrLf ' RefNo,Type,Error,Amt,TxnID
                         End If
                     Next
                 Else

@@ -25,7 +25,7 @@ Partial Friend Class frmMain
         Dim TheVar As Object
         Dim VCStr As String
         Dim MyRequestset As IMsgSetRequest
-        Dim RefNUml As Integer
+        Dim ReqXmlLen As Integer
         Dim retries As Short, ErrsBefore As Integer
         Dim TotSplAmt, TotalSplAmtSplword, TotAmtDbl As Double
         Dim FoundStr, SubStr, FoundLines As String
@@ -221,9 +221,9 @@ Partial Friend Class frmMain
             MyRequestset = qbCommon.WhichRequestMsgSet
         End If
 
-        ' RefNUml is measured once, before the retry loop, so resends do not change it.
+        ' ReqXmlLen is measured once, before the retry loop, so resends do not change it.
         ' Further down it decides whether an unrecognised error gets the general prompt.
-        RefNUml = Len(MyRequestset.ToXMLString())
+        ReqXmlLen = Len(MyRequestset.ToXMLString())
 ' Retry point: every handler that adds a missing list element, or gets a Yes answer, comes back
 ' here and resends the same request. retries rises by one per failed response, and past 20 the
 ' record is skipped through Jump1.
@@ -1068,7 +1068,7 @@ Jump2:
                     ' Errors still unhandled reach the general prompt only when the request
                     ' XML measured before TryIt was longer than MinReqSize. Otherwise this
                     ' response is passed over and the loop moves to the next one.
-                    If RefNUml > qbCommon.MinReqSize Then
+                    If ReqXmlLen > qbCommon.MinReqSize Then
                         FoundThere = ""
                         ' A status of 3120 whose message contains cannot be found gets an
                         ' extra hint line in the prompt.

@@ -11,7 +11,7 @@ Imports IIFImporter2.aIIFImporterM
 Partial Friend Class frmMain
 	Inherits System.Windows.Forms.Form
 
-	Private bb As Object
+	Private StepThruBackColorOle As Object
 	
 	
 	''' <summary>
@@ -665,16 +665,16 @@ Partial Friend Class frmMain
 		retB = ShellExecute(0, Nothing, SFFN, Nothing, LorveTorPath, 1)
 	End Sub
 	''' <summary>
-	''' The original back color is saved in bb as an OLE color when checked and restored from it
-	''' when unchecked. Unchecking before any check would restore from an unset bb.
+	''' The original back color is saved in StepThruBackColorOle as an OLE color when checked and restored from it
+	''' when unchecked. Unchecking before any check would restore from an unset StepThruBackColorOle.
 	''' </summary>
 	Private Sub chkStepThru_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkStepThru.CheckStateChanged
 		If chkStepThru.Checked Then
-			bb = System.Drawing.ColorTranslator.ToOle(chkStepThru.BackColor)
+			StepThruBackColorOle = System.Drawing.ColorTranslator.ToOle(chkStepThru.BackColor)
 			chkStepThru.BackColor = System.Drawing.Color.Red
 			chkStepThru.Font = VB6.FontChangeBold(chkStepThru.Font, True)
 		Else
-			chkStepThru.BackColor = System.Drawing.ColorTranslator.FromOle(bb)
+			chkStepThru.BackColor = System.Drawing.ColorTranslator.FromOle(StepThruBackColorOle)
 			chkStepThru.Font = VB6.FontChangeBold(chkStepThru.Font, False)
 		End If
 	End Sub

@@ -16,8 +16,8 @@ Partial Friend Class frmMain
 
     ' The trimmed copy is used only for the enumeration. Kill appends the pattern straight onto
     ' ProdPath, so ProdPath is expected to end with a backslash.
-    Dim WCQ as String = ProdPath: If WCQ.EndsWith("\") Then WCQ = Strings.Left(WCQ, Len(WCQ) - 1)
-        If IO.Directory.EnumerateFiles(WCQ, "~*.*", IO.SearchOption.TopDirectoryOnly).Any() Then
+    Dim ProdPathNoSlash as String = ProdPath: If ProdPathNoSlash.EndsWith("\") Then ProdPathNoSlash = Strings.Left(ProdPathNoSlash, Len(ProdPathNoSlash) - 1)
+        If IO.Directory.EnumerateFiles(ProdPathNoSlash, "~*.*", IO.SearchOption.TopDirectoryOnly).Any() Then
             ' A file that cannot be deleted is ignored here. The next line re-arms the real
             ' handler.
             On Error Resume Next

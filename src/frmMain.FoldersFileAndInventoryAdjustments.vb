@@ -478,11 +478,11 @@ ErrHandler:
 
         If RequestMsgSet Is Nothing Then Exit Sub
 
-        Dim iaq As IInventoryAdjustmentQuery = RequestMsgSet.AppendInventoryAdjustmentQueryRq()
+        Dim InventoryAdjustmentQuery As IInventoryAdjustmentQuery = RequestMsgSet.AppendInventoryAdjustmentQueryRq()
 
-        With iaq
-            Dim orz As IORInventoryAdjustmentQuery = .ORInventoryAdjustmentQuery
-            With orz
+        With InventoryAdjustmentQuery
+            Dim ORQuery As IORInventoryAdjustmentQuery = .ORInventoryAdjustmentQuery
+            With ORQuery
                 ' The query is limited to adjustments whose lines use the item with full name
                 ' "2208".
                 .TxnFilterWithItemFilter.ItemFilter.ORItemFilter.FullNameList.Add("2208")

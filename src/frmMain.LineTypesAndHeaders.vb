@@ -262,22 +262,22 @@ ErrorHandler:
         'for detail, header and intermediate lines in MEMO to purge pgm chars
         retB = 0
 
-        Dim pub As String
+        Dim MemoStr As String
         Dim n As String
         If Not (frmSettingsBase.chkDontConvertPgmChars.Checked) Then
             'only convert MEMO field
             'convert program chars to normal
-            GetIfThere(pub, tNdxAR, pgmFMemo, pFlds, False, 0, False, True, True, True, True)
-            n = pub
+            GetIfThere(MemoStr, tNdxAR, pgmFMemo, pFlds, False, 0, False, True, True, True, True)
+            n = MemoStr
             ' Maps each program marker for newline, tab, CR and LF back to the accounting
             ' package's own character form, with the newline marker replaced first.
-            pub = Replace(Replace(Replace(Replace(pub, NLc, QBNL), Tabc, QBTab), CRc, QBCR), LFc, _
+            MemoStr = Replace(Replace(Replace(Replace(MemoStr, NLc, QBNL), Tabc, QBTab), CRc, QBCR), LFc, _
                            QBLF)
             ' Writing back only on change leaves the row untouched when the memo is empty or has
             ' no markers.
-            If pub <> n Then
+            If MemoStr <> n Then
                 'only put back if a change was made
-                PutIfThere(pub, tNdxAR, pgmFMemo, pFlds, False)
+                PutIfThere(MemoStr, tNdxAR, pgmFMemo, pFlds, False)
             End If
         End If
 

@@ -396,9 +396,9 @@ Partial Friend Class frmMain
         ' with qbCommon.CustomerCollection as its target list.
         If chkRemoveExtraWhiteSpacesIfErr.Checked AndAlso qbCommon.QBOpened Then
             Dim pIC As Interop.QBFC13.ICustomerRet = Nothing
-            Dim ST5 As String = ""
-            Dim ST5D As String = ""
-            CustomerQuerySub(pIC, ST5, ST5D, qbCommon.CustomerCollection, Nothing, Nothing, Nothing, "", "", "", "", "", "", True, 500, 0, False, False, "")
+            Dim CustNameStr As String = ""
+            Dim CustActiveStr As String = ""
+            CustomerQuerySub(pIC, CustNameStr, CustActiveStr, qbCommon.CustomerCollection, Nothing, Nothing, Nothing, "", "", "", "", "", "", True, 500, 0, False, False, "")
 
         End If
         CommonM.SplashSetCtl("Setting Level", Nothing)

@@ -17,9 +17,9 @@ Partial Friend Class frmMain
     ''' for the transaction or split row type. Warnings are gathered into Msg so that one prompt
     ''' covers the whole row. The row type in pFlds(0) picks which clearing routine runs and which
     ''' custom-field arrays are filled. doInvItemHdr separately renames the second QNTY heading,
-    ''' counting through the form field az.
+    ''' counting through the form field QntyHdrCnt.
     ''' </summary>
-    Private az As Object
+    Private QntyHdrCnt As Object
 
 #Region "Name Functions"
 
@@ -133,11 +133,11 @@ ERROR_HANDLER:
     Sub doInvItemHdr()
         Dim i As Integer
         For i = 0 To CommonM.iFlds
-            ' az is not reset here, so the count carries across calls, and only the second QNTY
+            ' QntyHdrCnt is not reset here, so the count carries across calls, and only the second QNTY
             ' heading seen is renamed, not a third.
             If UCase(CommonM.Flds(i)) = "QNTY" Then
-                az = az + 1
-                If az = 2 Then
+                QntyHdrCnt = QntyHdrCnt + 1
+                If QntyHdrCnt = 2 Then
                     CommonM.Flds(i) = "QNTYVAL"
                 End If
             End If

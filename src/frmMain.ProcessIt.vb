@@ -40,7 +40,7 @@ Partial Friend Class frmMain
         AccntNumberSplit = ""
 
         Dim currRec1 As String = pRecord
-        Static bh As Short
+        Static LabelRefreshCnt As Short
         If currRec1 <> "" Then
             If currRec1.StartsWith("ENDCUSTNAMEDICT") Then L = L
         End If
@@ -141,18 +141,18 @@ FoundParsingDlm:
             bDoQBDo = False
         End If
         WhereAT = "PIT, 3892  "
-        ' bh throttles the status label to every fifth call, and only once a name column has been
+        ' LabelRefreshCnt throttles the status label to every fifth call, and only once a name column has been
         ' mapped; until then it keeps counting. The current transaction's date (TrnsFlds via
         ' tNdxAR) is loaded into currRec1 for the label, so from here on currRec1 no longer holds
         ' the raw record.
-        bh += 1
-        If bh >= 5 Then
+        LabelRefreshCnt += 1
+        If LabelRefreshCnt >= 5 Then
             If sNdxAR(pgmFName) > -1 Then
                 GetIfThere(currRec1, tNdxAR, pgmFDate, TrnsFlds, False, 0, False, True, True, True, True)
                 L = UBound(TrnsRecsAR)
                 Fn = filIIF.Items(TheFilePtr)
                 lblMsg.Text = "Doing Rec#=" & InCnt & " out of " & L & " file=" & Fn & ", Trns=" & TheCountsAR(2) & ", errs=" & TheCountsAR(0) & ", date=" & currRec1 & ", warnings=" & TheCountsAR(1) & ", Items = " & TheCountsAR(3) & ", Trans =" & TheCountsAR(2) & ", Not Modified = " & TheCountsAR(5) & ", Any Type Cnt=" & TheCountsAR(7) & ", Total Amt=" & VB6.Format(dTotaAmtThisRun, "$#,##0.00")
-                bh = 0
+                LabelRefreshCnt = 0
                 Me.Refresh()   'force screen update
             End If
         End If
@@ -981,14 +981,14 @@ L10:
             End If
             GoTo L9
         Else
-            ' Log status and summary rows are skipped silently. Here bh counts skipped rows and
+            ' Log status and summary rows are skipped silently. Here LabelRefreshCnt counts skipped rows and
             ' refreshes the label on every eleventh one, sharing the counter with the progress
             ' display above.
             If FExt = "log" AndAlso iFlds > 0 AndAlso (Flds(1) = "INFO" OrElse Flds(1) = "WARNING" OrElse Flds(1) = "ERROR" OrElse Flds(1) = "Severiry" OrElse Flds(0) = "DATETIME" OrElse UCase(Microsoft.VisualBasic.Left(Flds(1), 9)) = "COMPLETE " OrElse UCase(Microsoft.VisualBasic.Left(Flds(1), 6)) = "THERE ") Then
                 L = L
-                bh += 1
-                If bh > 10 Then
-                    bh = 0
+                LabelRefreshCnt += 1
+                If LabelRefreshCnt > 10 Then
+                    LabelRefreshCnt = 0
                     lblMsg.Text = "Skipping log entry rec=" & InCntWorkingOn
                     lblMsg.Refresh()
                 End If

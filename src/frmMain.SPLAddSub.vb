@@ -14,8 +14,8 @@ Partial Friend Class frmMain
         Dim FoundIt As Boolean
         Dim CntNdx As Integer
         Dim ERNTmp As Integer
-        Dim I04 As ENORItemRet
-        Dim I05 As IORItemRet
+        Dim ItemTypeOrir As ENORItemRet
+        Dim ItemORObj As IORItemRet
         Dim St As String
         Dim QNTY As String
         Dim AMT As String
@@ -395,7 +395,7 @@ dontCache:
                                     ItemSalesTaxRet = Response.Detail
 
                                     q = ItemSalesTaxRet
-                                    I04 = ENORItemRet.orItemSalesTaxRet
+                                    ItemTypeOrir = ENORItemRet.orItemSalesTaxRet
 
                                     ' On success, the new tax item is added to the collection
                                     ' and to three parallel arrays that share SalesTaxNdx as
@@ -454,13 +454,13 @@ dontCache:
                                                 Item = StQB
 
                                                 If CntNdx >= 0 Then
-                                                    I04 = ItemXTypeOrirAR(CntNdx)
+                                                    ItemTypeOrir = ItemXTypeOrirAR(CntNdx)
                                                 Else
-                                                    I04 = CType(-1, ENORItemRet)
+                                                    ItemTypeOrir = CType(-1, ENORItemRet)
                                                     If TrnsType = "ITEMRECEIPT" Then
                                                     End If
                                                 End If
-                                                Select Case I04
+                                                Select Case ItemTypeOrir
                                                     Case ENORItemRet.orItemServiceRet
                                                         dummblnR = ItemServiceAddSubIIF(sNdxAR, Flds, StQB, "", MEMO, ItemPrice, "", "", "", sTemp, True, False, pOutReason)
                                                     Case ENORItemRet.orItemInventoryAssemblyRet
@@ -507,7 +507,7 @@ dontCache:
                                         End If
 
                                         ' q receives the response detail of the new item. It
-                                        ' is passed with I04 when the item is added to the
+                                        ' is passed with ItemTypeOrir when the item is added to the
                                         ' shared item arrays and collection.
                                         If dummblnR AndAlso (Response IsNot Nothing) Then
                                             q = Response.Detail
@@ -535,7 +535,7 @@ dontCache:
                                     ' The new item is registered, so later lines of this
                                     ' import find it in the cache loop above without another
                                     ' query.
-                                    AddItemToARandCollection(Item, I05, I04, q, -9999, "")
+                                    AddItemToARandCollection(Item, ItemORObj, ItemTypeOrir, q, -9999, "")
 
                                 Else
                                     If retB = 2 Then

@@ -11,7 +11,7 @@ Partial Friend Class frmMain
     ''' Set True for the length of cmdSaveSettings_Click, so a second click that arrives before
     ''' DoSaveSettings returns exits at once.
     ''' </summary>
-    Private bc As Boolean
+    Private SavingSettings As Boolean
 
     ''' <summary>
     ''' Empties the vendor-credit cache, then fills it from VendorCreditsTxn.Dat in ProdPath, but
@@ -461,14 +461,14 @@ ErrExit:
     End Sub
     Private Sub cmdSaveSettings_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSaveSettings.Click
         If Not MainComplete Then Exit Sub
-        ' While bc is True and the button is disabled, further clicks do nothing until
+        ' While SavingSettings is True and the button is disabled, further clicks do nothing until
         ' DoSaveSettings returns.
-        If bc Then Exit Sub
-        bc = True
+        If SavingSettings Then Exit Sub
+        SavingSettings = True
         Me.cmdSaveSettings.Enabled = False
         DoSaveSettings(Me)
         Me.lblMsg.Text = "Settings Saved"
         Me.cmdSaveSettings.Enabled = True
-        bc = False
+        SavingSettings = False
     End Sub
 End Class
