@@ -195,7 +195,7 @@ Partial Friend Class frmMain
 
             ' The whole file is read once as ANSI text (TristateFalse), so its line ending can be
             ' detected and FixFileDLM can inspect it.
-            Dim trx As Scripting.TextStream = CType(SysFileObj.GetFile(TheFFN).OpenAsTextStream(Scripting.IOMode.ForReading, Scripting.Tristate.TristateFalse), Scripting.TextStream)
+            Dim trx As Scripting.TextStream = SysFileObj.GetFile(TheFFN).OpenAsTextStream(Scripting.IOMode.ForReading, Scripting.Tristate.TristateFalse)
             pTextAll = trx.ReadAll
             ' If the first character is above 128, the file is flagged and read again with
             ' ReadAllText, which detects the encoding itself.
@@ -260,7 +260,7 @@ Partial Friend Class frmMain
                     If FileEncodeWrong = True Then
                         AllRecsAR = Split(My.Computer.FileSystem.ReadAllText(TheFFN), pCRLF)
                     Else
-                        GenTextStream = CType(SysFileObj.GetFile(TheFFN).OpenAsTextStream(Scripting.IOMode.ForReading, Scripting.Tristate.TristateFalse), Scripting.TextStream)
+                        GenTextStream = SysFileObj.GetFile(TheFFN).OpenAsTextStream(Scripting.IOMode.ForReading, Scripting.Tristate.TristateFalse)
                         AllRecsAR = Split(GenTextStream.ReadAll, vbCrLf)
                     End If
                     AllRecsNdx = UBound(AllRecsAR)
@@ -278,7 +278,7 @@ Partial Friend Class frmMain
                 FileOpen(1, TheFFN, OpenMode.Input, , )
             ElseIf Not pFixed Then
                 If Not FileEncodeWrong Then
-                    GenTextStream = CType(SysFileObj.GetFile(TheFFN).OpenAsTextStream(Scripting.IOMode.ForReading, Scripting.Tristate.TristateFalse), Scripting.TextStream)
+                    GenTextStream = SysFileObj.GetFile(TheFFN).OpenAsTextStream(Scripting.IOMode.ForReading, Scripting.Tristate.TristateFalse)
                 End If
                 PB.Visible = True
                 Dim pFqAA As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(TheFFN)

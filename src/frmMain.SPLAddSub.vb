@@ -406,9 +406,9 @@ dontCache:
                                     ' always addresses the name, full name and rate of the
                                     ' same tax item.
                                     If SalesTaxNdx >= SalesTaxItemsAR.Length Then
-                                        ReDim Preserve SalesTaxItemsAR(CType(SalesTaxNdx + 10, Integer))
-                                        ReDim Preserve SalesTaxItemAllAR(CType(SalesTaxNdx + 10, Integer))
-                                        ReDim Preserve dSalesTaxItemsRateAR(CType(SalesTaxNdx + 10, Integer))
+                                        ReDim Preserve SalesTaxItemsAR(SalesTaxNdx + 10)
+                                        ReDim Preserve SalesTaxItemAllAR(SalesTaxNdx + 10)
+                                        ReDim Preserve dSalesTaxItemsRateAR(SalesTaxNdx + 10)
 
                                     End If
                                     SalesTaxItemsAR(SalesTaxNdx) = UCase(Item)

@@ -70,13 +70,13 @@ Partial Friend Class frmMain
             iFlds = UBound(Flds)
             If iFlds < 5 Then Continue Do
 
-            VendorCreditCacheRefNoAR(VendorCreditCachePtr) = CStr(Flds(0))
-            VendorCreditCacheDateAR(VendorCreditCachePtr) = CStr(Flds(1))
-            VendorCreditCacheTxnNOAR(VendorCreditCachePtr) = CStr(Flds(2))
+            VendorCreditCacheRefNoAR(VendorCreditCachePtr) = Flds(0)
+            VendorCreditCacheDateAR(VendorCreditCachePtr) = Flds(1)
+            VendorCreditCacheTxnNOAR(VendorCreditCachePtr) = Flds(2)
 
-            VendorCreditCacheNameAR(VendorCreditCachePtr) = CStr(Flds(3))
-            VendorCreditCacheListIDAR(VendorCreditCachePtr) = CStr(Flds(4))
-            VendorCreditCacheAmtAR(VendorCreditCachePtr) = CStr(Flds(5))
+            VendorCreditCacheNameAR(VendorCreditCachePtr) = Flds(3)
+            VendorCreditCacheListIDAR(VendorCreditCachePtr) = Flds(4)
+            VendorCreditCacheAmtAR(VendorCreditCachePtr) = Flds(5)
 
             VendorCreditCachePtr = VendorCreditCachePtr + 1
         Loop

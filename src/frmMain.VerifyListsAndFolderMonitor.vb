@@ -404,7 +404,7 @@ ErrGoTop:
         If IsNumeric(txtAutoIncInvoices.Text) Then GoTo EventExitSub
         Dim k As Integer
         Dim s As String
-        s = CStr(txtAutoIncInvoices.Text)
+        s = txtAutoIncInvoices.Text
         For k = Len(s) To 0 Step -1
             If Not IsNumeric(Mid(s, k, 1)) Then Exit For
         Next k
@@ -432,7 +432,7 @@ EventExitSub:
         If IsNumeric(txtAutoIncEstimates.Text) Then GoTo EventExitSub
         Dim k As Integer
         Dim s As String
-        s = CStr(txtAutoIncEstimates.Text)
+        s = txtAutoIncEstimates.Text
         For k = Len(s) To 0 Step -1
             If Not IsNumeric(Mid(s, k, 1)) Then Exit For
         Next k
@@ -460,7 +460,7 @@ EventExitSub:
         If IsNumeric(txtAutoIncSalesReceipts.Text) Then GoTo EventExitSub
         Dim k As Integer
         Dim s As String
-        s = CStr(txtAutoIncSalesReceipts.Text)
+        s = txtAutoIncSalesReceipts.Text
         For k = Len(s) To 0 Step -1
             If Not IsNumeric(Mid(s, k, 1)) Then Exit For
         Next k
@@ -488,7 +488,7 @@ EventExitSub:
         If IsNumeric(txtAutoIncSalesOrders.Text) Then GoTo EventExitSub
         Dim k As Integer
         Dim s As String
-        s = CStr(txtAutoIncSalesOrders.Text)
+        s = txtAutoIncSalesOrders.Text
         For k = Len(s) To 0 Step -1
             If Not IsNumeric(Mid(s, k, 1)) Then Exit For
         Next k
