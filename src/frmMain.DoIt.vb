@@ -281,11 +281,10 @@ Partial Friend Class frmMain
                     GenTextStream = SysFileObj.GetFile(TheFFN).OpenAsTextStream(Scripting.IOMode.ForReading, Scripting.Tristate.TristateFalse)
                 End If
                 PB.Visible = True
-                Dim pFqAA As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(TheFFN)
 
                 ' The bar's maximum is the file length in bytes, and i below adds up the
                 ' characters read against it.
-                PB.Maximum = CInt(pFqAA.Length)
+                PB.Maximum = CInt(My.Computer.FileSystem.GetFileInfo(TheFFN).Length)
                 PB.Value = 0
                 ToolTip1.SetToolTip(PB, "Started ")
                 On Error GoTo L5
