@@ -39,7 +39,7 @@ Partial Friend Class frmMain
         Dim WhichRowTrns, FullnameStr, FoundAdrs2, FoundAdrs As String
         Dim Ern, X, X1, IBa As Short
         Dim CustNotDefinedStr, EndTrnsAddSubRow, sInfoLine, FoundTrans, CheckRefNo As String
-        Dim DoTotAmtCheck, bk, ax As Boolean
+        Dim DoTotAmtCheck As Boolean
         Dim TheVarTrnsType As Object
 
         ' Passed to qbDoRequest as the name of this caller.
@@ -67,8 +67,6 @@ Partial Friend Class frmMain
         bInTrns = False
         aIIFImporterM.IX = 0
         aIIFImporterM.RPDoing = ""
-        bk = False
-        ax = False
         aIIFImporterM.CMDoing = ""
         retries = 0 : ErrsBefore = CommonM.TheCountsAR(0)
 

@@ -9,8 +9,6 @@ Imports Interop.QBFC13
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private be As String
-
     ''' <summary>
     ''' Opens the company file, either the one named by the path and file-name boxes when file
     ''' mapping is on, or whatever QBOpen picks when QBCompFile stays empty. It then writes the
