@@ -317,7 +317,7 @@ TransQuerySub_Error:
 				Msg = "Duplicate " & tType & " Number " & pNo & ", Name=" & Name & ", rec#=" & InCnt - 1
 				DupTxt = SeverityTxt & vbTab & pNo & vbTab & vbTab & Msg
 				DoErrorsNoReturn(msg, DupTxt, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-				If retB = 2 Then 'Cancel 'no return b/c I want to save the button click to globals to handle
+				If retB = MsgBoxResult.Cancel Then 'Cancel 'no return b/c I want to save the button click to globals to handle
 					lblMsg.Text = "Operation Canceled (DDC123)"
 					SetCtls(1)
 				ElseIf SeverityTxt = "ERROR" Then 
@@ -341,14 +341,14 @@ TransQuerySub_Error:
 							Msg = "Duplicate " & tType & " Number(s) " & pNo & ", Name=" & Name & ", rec#=" & InCnt - 1 & vbCrLf & vbCrLf & "Import it?" & vbCrLf
 							DupTxt = SeverityTxt & vbTab & pNo & vbTab & vbTab & Msg
 							DoErrorsNoReturn(msg, DupTxt, "YES to continue and import, NO to Skip this transaction, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, - 44, False, False, True, True)
-							If retB = 2 Then 'Cancel 'no return b/c I want to save the button click to globals to handle
+							If retB = MsgBoxResult.Cancel Then 'Cancel 'no return b/c I want to save the button click to globals to handle
 								lblMsg.Text = "Operation Canceled (DDC124)"
 								SetCtls(1)
 								GoTo DoDupCheckX
 							End If
 							' For WARNING or INFO, Yes returns False so the record imports; No, or
 							' any ERROR, logs it and skips the split lines while returning True.
-							If SeverityTxt = "ERROR" OrElse retB = 7 Then
+							If SeverityTxt = "ERROR" OrElse retB = MsgBoxResult.No Then
 								ErrLogFldBldWriteSub(Msg, InCntWorkingOn, pNo, SeverityTxt, pNo, TheAmt, True, True)
 								
 								SkipSPLs = True

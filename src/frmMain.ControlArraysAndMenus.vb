@@ -335,7 +335,7 @@ ERROR_Renamed:
                 retB = MsgBox("Folder Monitoring not set to active, Activate Now?", MsgBoxStyle.YesNo)
                 ' 6 is the Yes result. MainComplete is cleared around the check so handlers that
                 ' test it do not react to this programmatic change.
-                If retB = 6 Then
+                If retB = MsgBoxResult.Yes Then
                     MainComplete = False
                     chkFolderMonitoringActive.Checked = True
                     MainComplete = True

@@ -57,7 +57,7 @@ Partial Friend Class frmMain
         ' retB see a cancel.
         If aIIFImporterM.bStop Then
             aIIFImporterM.bStop = False
-            CommonM.retB = 2
+            CommonM.retB = MsgBoxResult.Cancel
             lblMsg.Text = "Stopped"
             GoTo InvDone
         End If
@@ -78,8 +78,8 @@ Partial Friend Class frmMain
             ' retB holds the last dialog result in the MsgBoxResult numbering: 2 is Cancel, 6
             ' is Yes, 7 is No. Cancel ends the record through InvDone. A duplicate reported
             ' with retB 7 is logged as INFO and the record is skipped via Jump1.
-            If CommonM.retB = 2 Then GoTo InvDone
-            If CommonM.B AndAlso CommonM.retB = 7 Then
+            If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
+            If CommonM.B AndAlso CommonM.retB = MsgBoxResult.No Then
                 CommonM.WriteLog("INFO" & Chr(9) & CommonM.InCnt & Chr(9) & aIIFImporterM.TheName & Chr(9) & "Duplicate ref number " & CC & " skipping " & Chr(9) & CC, False, False, "", "", "", "", "", "")
                 GoTo Jump1
             End If
@@ -120,7 +120,7 @@ Partial Friend Class frmMain
                                             ' and No skip this record through Jump1, so the
                                             ' matched record is not posted on either answer.
                                             CommonM.DoErrorsNoReturn(MsgTerm, NBS & Chr(9) & CommonM.InCnt & Chr(9) & TrnLineAmtStr & Chr(9) & MsgTerm, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                                            If CommonM.retB = 2 Then
+                                            If CommonM.retB = MsgBoxResult.Cancel Then
                                                 lblMsg.Text = "Operation Aborted (2929A)"
                                                 SetCtls(True)
                                                 GoTo InvDone
@@ -308,7 +308,7 @@ AddSplAmt:
                     If Not aIIFImporterM.FormMain.chkTransBalanceDontCheck.Checked Then
                         pOutReason = "Trans is out of balance, TRNS amount=" & FoundStr & " SPLs amount=" & Format(TotalSplAmtSplword, CommonM.FormatAmt) & " Diff=" & Format(TotSplAmt, CommonM.FormatAmt) & " rec#=" & CommonM.InCntWorkingOn
                         CommonM.DoErrorsNoReturnCancelStop(pOutReason, "WARNING" & Chr(9) & CommonM.InCntWorkingOn & Chr(9) & aIIFImporterM.TheName & Chr(9) & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                        If CommonM.retB = 2 Then GoTo InvDone
+                        If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                     End If
 
                 End If
@@ -333,10 +333,10 @@ Jump2:
         ' A failed post stops on Cancel or on a pending stop. A stop here also sets retB to 2
         ' and resets bStopIgnore.
         If Not EndTrnsAddSub Then
-            If CommonM.retB = 2 Then GoTo InvDone
+            If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
             If aIIFImporterM.bStop = True Then
                 aIIFImporterM.bStopIgnore = False
-                CommonM.retB = 2
+                CommonM.retB = MsgBoxResult.Cancel
                 GoTo InvDone
             End If
             ' When the main post fails, a terms-discount credit memo created for this record
@@ -349,7 +349,7 @@ Jump2:
                 If aIIFImporterM.TxnDelSub(aIIFImporterM.TermsDiscountCMTxnID, ENTxnDelType.tdtCreditMemo, CommonM.InCnt, "") = False Then
                     MsgTerm = "Payment Credit Memo was not able to be deleted "
                     CommonM.DoErrorsNoReturnStd(MsgTerm, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
-                    If CommonM.retB = 2 Then GoTo InvDone
+                    If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                 Else
                     CommonM.TheCountsAR(11) = CommonM.TheCountsAR(11) + 1
                 End If
@@ -369,7 +369,7 @@ Jump2:
                 qbCommon.CreditMemoRet = qbCommon.Response.Detail
                 aIIFImporterM.TheCMTxnID = qbCommon.CreditMemoRet.TxnID.GetValue()
                 If qbCommon.DoCreditInvoiceModPosts(pOutReason) = False Then
-                    If CommonM.retB = 2 Then GoTo InvDone
+                    If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                 End If
             ElseIf aIIFImporterM.FormMain.chkMarkInvIfPaid.Checked = True AndAlso sIIFTrnsTypeStr = "INVOICE" AndAlso FoundVC = "Y" Then
                 ' An invoice marked paid (paid field Y with chkMarkInvIfPaid ticked) gets a
@@ -395,7 +395,7 @@ Jump2:
                 End If
             ElseIf sIIFTrnsTypeStr = "INVOICE" AndAlso CommonM.thisPV >= 7 AndAlso chkInvoiceAutoApply.Checked = True Then
                 If ReceivePaymentsModule.DoInvoicesAutoApply(qbCommon.InvoiceRet, pOutReason) = False Then
-                    If CommonM.retB = 2 Then GoTo InvDone
+                    If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                 End If
             Else
                 CommonM.fnDebug("End Trns Add sub - Find me-TT=" & sIIFTrnsTypeStr & " PV=" & CommonM.thisPV & " chkInvoiceAutoApply.Checked=" & CStr(chkInvoiceAutoApply.Checked), 5, False, True, True)
@@ -424,7 +424,7 @@ Jump2:
                 If CommonM.pvTrialMax > 0 Then
                     MsgTerm = "Max Trial entities reached "
                     MsgBox(MsgTerm)
-                    CommonM.retB = 2
+                    CommonM.retB = MsgBoxResult.Cancel
                     GoTo InvDone
                 End If
             End If
@@ -498,7 +498,7 @@ Jump2:
                         If chkAddItem.Checked = True OrElse chkQBIIFSimulation.Checked Then
                             If DoInvItem(pOutReason) = False Then CommonM.retB = 0
                         End If
-                        If CommonM.retB = 6 Then
+                        If CommonM.retB = MsgBoxResult.Yes Then
                             GoTo TryIt
                         End If
 
@@ -507,12 +507,12 @@ Jump2:
                         ' saves and skips the record via Jump1.
                         CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FullnameStr, "YES for you to FIX in " & CommonM.AccntAP & " first, NO to continue, CANCEL the IMPORT", MsgBoxStyle.YesNoCancel, -4, False, False, True, True)
 
-                        If CommonM.retB = 2 Then
+                        If CommonM.retB = MsgBoxResult.Cancel Then
                             SetCtls(True)
                             lblMsg.Text = "Operation Stopped (221)"
                             GoTo InvDone
                         End If
-                        If CommonM.retB = 6 Then GoTo TryIt
+                        If CommonM.retB = MsgBoxResult.Yes Then GoTo TryIt
 
                         DoSaveS()
                         GoTo Jump1
@@ -535,7 +535,7 @@ Jump2:
                                 ' A failed account add returns False straight away on Cancel.
                                 ' Otherwise the later parsers still get a chance at this
                                 ' response.
-                                If CommonM.retB = 2 Then Return False
+                                If CommonM.retB = MsgBoxResult.Cancel Then Return False
                             Else
                                 GoTo TryIt
                             End If
@@ -570,15 +570,15 @@ Jump2:
                             End If
 
                             CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FullnameStr, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, -9, False, False, True, True)
-                            If CommonM.retB = 2 Then
+                            If CommonM.retB = MsgBoxResult.Cancel Then
                                 SetCtls(True)
                                 lblMsg.Text = "Operation Stopped (221)"
                                 GoTo InvDone
                             End If
                         Else
-                            CommonM.retB = 6
+                            CommonM.retB = MsgBoxResult.Yes
                         End If
-                        If CommonM.retB = 6 Then
+                        If CommonM.retB = MsgBoxResult.Yes Then
 
                             ' When the add fails, the user can answer Yes to resend, No to
                             ' skip or Cancel to stop. After a successful add the request is
@@ -586,11 +586,11 @@ Jump2:
                             If qbCommon.CustomerMsgAddSub(FullnameStr, Nothing, Nothing) = False Then
                                 MsgTerm = "Add Function did not work - YES after it is fixed in " & CommonM.AccntAP & " or NO to contintue, CANCEL to abort Rec#=" & CommonM.InCnt
                                 CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, -4, False, False, True, True)
-                                If CommonM.retB = 2 Then
+                                If CommonM.retB = MsgBoxResult.Cancel Then
                                     SetCtls(True)
                                     lblMsg.Text = "Operation aborted (32123)"
                                     GoTo InvDone
-                                ElseIf CommonM.retB <> 6 Then
+                                ElseIf CommonM.retB <> MsgBoxResult.Yes Then
                                     GoTo Jump1
                                 End If
 
@@ -598,7 +598,7 @@ Jump2:
                                 CommonM.WriteErr("Customer Msg " & FullnameStr & " added", False, False)
                             End If
 
-                            If CommonM.retB = 6 Then
+                            If CommonM.retB = MsgBoxResult.Yes Then
                                 GoTo TryIt
                             End If
 
@@ -624,14 +624,14 @@ Jump2:
                         End If
                         If FoundAdrs2 <> "" Then
                             If aIIFImporterM.VendorAddSubIIFTrns(CommonHeaderM.tNdxAR, FoundAdrs2, "", True, pOutReason) = False Then
-                                If CommonM.retB = 2 Then GoTo InvDone
+                                If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                                 MsgTerm = "Add Function did not work - YES after it is fixed in " & CommonM.AccntAP & " or NO to contintue, CANCEL to abort Rec#=" & CommonM.InCnt & " " & pOutReason
                                 CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, -4, False, False, True, True)
-                                If CommonM.retB = 2 Then
+                                If CommonM.retB = MsgBoxResult.Cancel Then
                                     SetCtls(True)
                                     lblMsg.Text = "Operation aborted (32123B)"
                                     GoTo InvDone
-                                ElseIf CommonM.retB <> 6 Then
+                                ElseIf CommonM.retB <> MsgBoxResult.Yes Then
                                     GoTo Jump1
                                 End If
 
@@ -660,11 +660,11 @@ Jump2:
                     If retries > 10 Then
                         MsgTerm = "Failed to add transaction - " & qbCommon.StatusCode & " " & qbCommon.StatusMessage
                         CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, -9, False, False, True, True)
-                        If CommonM.retB = 2 Then
+                        If CommonM.retB = MsgBoxResult.Cancel Then
                             SetCtls(True)
                             lblMsg.Text = "Operation Stopped (221BB)"
                             GoTo InvDone
-                        ElseIf CommonM.retB = 6 Then
+                        ElseIf CommonM.retB = MsgBoxResult.Yes Then
                             GoTo TryIt
                         End If
                         GoTo Jump1
@@ -735,17 +735,17 @@ Jump2:
                         ' Only a Yes answer resends; No skips the record and Cancel stops the
                         ' import.
                         CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                        If CommonM.retB = 2 Then
+                        If CommonM.retB = MsgBoxResult.Cancel Then
                             SetCtls(True)
                             lblMsg.Text = "Operation Stopped (221)"
                             GoTo InvDone
                         End If
-                        If CommonM.retB = 6 Then
-                            If CommonM.retB = 2 Then
+                        If CommonM.retB = MsgBoxResult.Yes Then
+                            If CommonM.retB = MsgBoxResult.Cancel Then
                                 SetCtls(True)
                                 lblMsg.Text = "Operation aborted (32123)"
                                 GoTo InvDone
-                            ElseIf CommonM.retB <> 6 Then
+                            ElseIf CommonM.retB <> MsgBoxResult.Yes Then
                                 GoTo Jump1
                             Else
                                 GoTo TryIt
@@ -774,7 +774,7 @@ Jump2:
                         ' return value.
                         If chkQBIIFSimulation.Checked Then
                             If qbCommon.ClassAddSub(FoundAdrs2, "", "", Nothing, Nothing, pOutReason) = False Then
-                                If CommonM.retB = 2 Then GoTo InvDone
+                                If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                                 EndTrnsAddSub = True
                                 GoTo InvDone
                             End If
@@ -789,17 +789,17 @@ Jump2:
                         End If
 
                         CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                        If CommonM.retB = 2 Then
+                        If CommonM.retB = MsgBoxResult.Cancel Then
                             SetCtls(True)
                             lblMsg.Text = "Operation Stopped (221)"
                             GoTo InvDone
                         End If
-                        If CommonM.retB = 6 Then
-                            If CommonM.retB = 2 Then
+                        If CommonM.retB = MsgBoxResult.Yes Then
+                            If CommonM.retB = MsgBoxResult.Cancel Then
                                 SetCtls(True)
                                 lblMsg.Text = "Operation aborted (32123)"
                                 GoTo InvDone
-                            ElseIf CommonM.retB <> 6 Then
+                            ElseIf CommonM.retB <> MsgBoxResult.Yes Then
                                 GoTo Jump1
                             Else
                                 GoTo TryIt
@@ -828,7 +828,7 @@ Jump2:
                         If chkQBIIFSimulation.Checked = True Then
                             If qbCommon.SalesRepAddSub(FoundAdrs2, FoundAdrs2, "", Nothing, "", "", True, "O", pOutReason) = False Then
 
-                                If CommonM.retB = 2 Then GoTo InvDone
+                                If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                                 EndTrnsAddSub = True
                                 GoTo InvDone
                             End If
@@ -843,17 +843,17 @@ Jump2:
                         End If
 
                         CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                        If CommonM.retB = 2 Then
+                        If CommonM.retB = MsgBoxResult.Cancel Then
                             SetCtls(True)
                             lblMsg.Text = "Operation Stopped (221)"
                             GoTo InvDone
                         End If
-                        If CommonM.retB = 6 Then
-                            If CommonM.retB = 2 Then
+                        If CommonM.retB = MsgBoxResult.Yes Then
+                            If CommonM.retB = MsgBoxResult.Cancel Then
                                 SetCtls(True)
                                 lblMsg.Text = "Operation aborted (32123)"
                                 GoTo InvDone
-                            ElseIf CommonM.retB <> 6 Then
+                            ElseIf CommonM.retB <> MsgBoxResult.Yes Then
                                 GoTo Jump1
                             Else
                                 GoTo TryIt
@@ -889,12 +889,12 @@ Jump2:
                             End If
 
                             CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                            If CommonM.retB = 2 Then
+                            If CommonM.retB = MsgBoxResult.Cancel Then
                                 SetCtls(True)
                                 lblMsg.Text = "Operation Stopped (221)"
-                            ElseIf CommonM.retB <> 6 Then
+                            ElseIf CommonM.retB <> MsgBoxResult.Yes Then
                                 GoTo Jump1
-                            ElseIf CommonM.retB = 6 Then
+                            ElseIf CommonM.retB = MsgBoxResult.Yes Then
                                 GoTo TryIt
                             End If
                         Else
@@ -902,7 +902,7 @@ Jump2:
                                 If Not qbCommon.ShipMethodAddSub(FoundAdrs2) Then
                                     MsgTerm = "Add Function for ShipMetod of (" & FoundAdrs2 & ") did not work - YES after it is fixed in " & CommonM.AccntAP & "manually or NO to contintue, CANCEL to abort "
                                     CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                                    If CommonM.retB = 2 Then
+                                    If CommonM.retB = MsgBoxResult.Cancel Then
                                         SetCtls(True)
                                         lblMsg.Text = "Operation aborted (32123)"
                                         GoTo InvDone
@@ -939,19 +939,19 @@ Jump2:
                             End If
 
                             CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                            If CommonM.retB = 2 Then
+                            If CommonM.retB = MsgBoxResult.Cancel Then
                                 SetCtls(True)
                                 lblMsg.Text = "Operation Stopped (221)"
-                            ElseIf CommonM.retB <> 6 Then
+                            ElseIf CommonM.retB <> MsgBoxResult.Yes Then
                                 GoTo Jump1
-                            ElseIf CommonM.retB = 6 Then
+                            ElseIf CommonM.retB = MsgBoxResult.Yes Then
                                 GoTo TryIt
                             End If
                         Else
                             If Not qbCommon.PaymentMethodAddSub(FoundAdrs2, True) Then
                                 MsgTerm = "Add Function for PaymentMetod of (" & FoundAdrs2 & ") did not work - YES after it is fixed in " & CommonM.AccntAP & "manually or NO to contintue, CANCEL to abort "
                                 CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                                If CommonM.retB = 2 Then
+                                If CommonM.retB = MsgBoxResult.Cancel Then
                                     SetCtls(True)
                                     lblMsg.Text = "Operation aborted (32123)"
                                     GoTo InvDone
@@ -995,7 +995,7 @@ Jump2:
                                 If qbCommon.DoEmailFixRetry(qbCommon.RequestMsgSet.ToXMLString(), MsgTerm, qbCommon.RequestMsgSetTempXML, DSStr, pOutReason) = True Then
                                     GoTo TryIt
                                 Else
-                                    If CommonM.retB = 2 Then GoTo InvDone
+                                    If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                                 End If
 
                             End If
@@ -1020,7 +1020,7 @@ Jump2:
                                             FoundAdrs2 = Trim(Mid(qbCommon.StatusMessage, X, X1 - X))
                                             If CustNotDefinedStr = "CHECK" Then
                                                 If qbCommon.AddThePayee(FoundAdrs2, pOutReason) = False Then
-                                                    If CommonM.retB = 2 Then GoTo InvDone
+                                                    If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                                                 Else
                                                     GoTo TryIt
                                                 End If
@@ -1051,7 +1051,7 @@ Jump2:
                                         If CustNotDefinedStr = "CHECK" Then
                                             If OptAddCustomersIfError.Checked = True Then
                                                 If aIIFImporterM.CustomerAddSubIIFTrns(CommonHeaderM.sNdxAR, FoundAdrs2, "", pOutReason) = False Then
-                                                    If CommonM.retB = 2 Then GoTo InvDone
+                                                    If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                                                 Else
                                                     GoTo TryIt
                                                 End If
@@ -1137,14 +1137,14 @@ Jump2:
                         ' Yes resends once the user has corrected the data in QuickBooks. No
                         ' sets SkipSPLs and skips the record. Cancel stops the import.
                         CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm, "YES to retry after you fix in QuickBooks, No to Skip, Cancel to stop import", MsgBoxStyle.YesNoCancel, -4, False, False, True, True)
-                        If CommonM.retB = 7 Then
+                        If CommonM.retB = MsgBoxResult.No Then
                             CommonM.SkipSPLs = True
                             GoTo Jump1
-                        ElseIf CommonM.retB = 2 Then
+                        ElseIf CommonM.retB = MsgBoxResult.Cancel Then
                             lblMsg.Text = "Operation aborted (AA2)"
                             SetCtls(True)
                             GoTo InvDone
-                        ElseIf CommonM.retB = 6 Then
+                        ElseIf CommonM.retB = MsgBoxResult.Yes Then
                             GoTo TryIt
                         End If
                         ' Any other dialog result skips the record when its TRNS amount is
@@ -1192,7 +1192,7 @@ Jump2:
                 If qbCommon.TrnsObj.txnid Is Nothing Then
                     MsgTerm = "Unable to set to cleared - QuickBooks did not return txnid trns type=" & DSStr & " name=" & aIIFImporterM.TheName & " rec#=" & CommonM.InCntWorkingOn
                     CommonM.DoErrorsNoReturnCancelStop(MsgTerm, "ERROR" & Chr(9) & CommonM.InCntWorkingOn & Chr(9) & aIIFImporterM.TheName & Chr(9) & MsgTerm, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                    If CommonM.retB = 2 Then GoTo InvDone
+                    If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                 Else
                     CheckRefNo = qbCommon.TrnsObj.TxnID.GetValue
                     If CheckRefNo <> "" Then
@@ -1201,7 +1201,7 @@ Jump2:
                         If qbCommon.ClearedStatusModSub(CheckRefNo, "", 0) = False Then
                             MsgTerm = "Unable to set to cleared - attempt failed trns type=" & DSStr & " name=" & aIIFImporterM.TheName & " rec#=" & CommonM.InCntWorkingOn
                             CommonM.DoErrorsNoReturnCancelStop(MsgTerm, "ERROR" & Chr(9) & CommonM.InCntWorkingOn & Chr(9) & aIIFImporterM.TheName & Chr(9) & MsgTerm, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                            If CommonM.retB = 2 Then GoTo InvDone
+                            If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                         End If
                     End If
                 End If
@@ -1319,7 +1319,7 @@ NoAutoClrd:
                             ' is only written as INFO, without a prompt.
                             If chkIgnoreTaxWarnings.Checked = False AndAlso chkQBCalcsTax.Checked = False Then
                                 CommonM.DoErrorsNoReturnStdCancel(MsgTerm, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
-                                If CommonM.retB = 2 Then
+                                If CommonM.retB = MsgBoxResult.Cancel Then
                                     lblMsg.Text = "Canceled (ETAS06038)"
                                     GoTo InvDone
                                 End If
@@ -1348,7 +1348,7 @@ NoAutoClrd:
 
                             Else
                                 CommonM.DoErrorsNoReturnStdCancel(MsgTerm, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
-                                If CommonM.retB = 2 Then
+                                If CommonM.retB = MsgBoxResult.Cancel Then
                                     lblMsg.Text = "Canceled (ETAS06038)"
                                     GoTo InvDone
                                 End If
@@ -1372,7 +1372,7 @@ NoAutoClrd:
                     ' Header custom fields from CFTxnDataAR are written to the new
                     ' transaction. A failure stops the record only on Cancel.
                     If UpdateTrnsCFs("", qbCommon.TrnsObj, aIIFImporterM.CFTxnDataAR, qbCommon.TxnID) = False Then
-                        If CommonM.retB = 2 Then GoTo InvDone
+                        If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                     End If
 
                     ' When bQBLineDEsNotSupported is set, line custom fields are written
@@ -1413,13 +1413,13 @@ NoAutoClrd:
                 ' stores 56. No turns stepping off.
                 If aIIFImporterM.FormMain.chkStepThru.Checked = True Then
                     CommonM.retB = MessageBox.Show(aIIFImporterM.FormMain, "Test Stepping.  Continue Stepping?  Last Record=" & CommonM.InCntWorkingOn & " Name=" & aIIFImporterM.TheName & " Cancel to Terminate import ", "IIFImporter2", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
-                    If CommonM.retB = 2 Then
+                    If CommonM.retB = MsgBoxResult.Cancel Then
                         aIIFImporterM.bStop = True
                         lblMsg.Text = "Canceled - from Stepping "
                         txtResumeRecNo.Text = CommonM.InCntWorkingOn - 1
                         GoTo InvDone
 
-                    ElseIf CommonM.retB = 7 Then
+                    ElseIf CommonM.retB = MsgBoxResult.No Then
                         chkStepThru.Checked = False
 
                     End If
@@ -1444,7 +1444,7 @@ NoAutoClrd:
                     If chkCheckOrderTotal.Checked = True Then
                         MsgTerm = "File TRNS amount does not equal amount returned from " & CommonM.AccntAP & ", TRNS=" & CommonHeaderM.TrnsFlds(CommonHeaderM.tNdxAR(CommonHeaderM.pgmfAMOUNT)) & " " & CommonM.AccntAP & "=" & VB6.Format(TotAmtDbl, "#,##0.00") & ", Dif=" & VB6.Format(CommonM.D2, "#,##0.00") & ", rec#=" & CommonM.InCnt & ", name=" & aIIFImporterM.TheName
                         CommonM.DoErrorsNoReturnStdCancel(MsgTerm, "WARNING" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
-                        If CommonM.retB = 2 Then
+                        If CommonM.retB = MsgBoxResult.Cancel Then
                             lblMsg.Text = "Operation Aborted (1929A)"
                             SetCtls(True)
                             GoTo InvDone

@@ -301,7 +301,7 @@ Partial Friend Class frmMain
 			DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
 			' A retB of 2 cancels the operation. Any other value lets Resume retry the statement
 			' that failed.
-			If retB = 2 Then
+			If retB = MsgBoxResult.Cancel Then
 				lblMsg.Text = "Operation canceled (mnuVL(22)"
 				GoTo mnuHelpSeeLogExit
 			End If

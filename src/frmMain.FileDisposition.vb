@@ -89,7 +89,7 @@ Partial Friend Class frmMain
                 DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "", vbYesNo, -1, False, False, True, True)
                 ' A retB of 7 leaves the existing target and the input file untouched. Any other
                 ' reply deletes the target first.
-                If retB = 7 Then GoTo Bye
+                If retB = vbNo Then GoTo Bye
                 WriteErr("INFO" & vbTab & vbTab & vbTab & "Deleting " & WFT, False, False)
                 fnDebug("Killing " & WFT, 5, False, True, True)
                 WhereAT = PreDoDoDisp & "Killing " & WFT
@@ -121,7 +121,7 @@ Partial Friend Class frmMain
             If My.Computer.FileSystem.FileExists(WFT) Then
                 Msg = WFT & " exists, replace it?"
                 DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "", vbYesNo, -1, False, False, True, True)
-                If retB = 7 Then GoTo Bye
+                If retB = vbNo Then GoTo Bye
                 WriteErr("INFO" & vbTab & vbTab & vbTab & "Deleting " & WFT, False, False)
                 fnDebug("Killing " & WFT, 5, False, True, True)
                 WhereAT = PreDoDoDisp & "Killing " & WFT
@@ -173,7 +173,7 @@ Partial Friend Class frmMain
             If My.Computer.FileSystem.FileExists(WFT) Then
                 Msg = WFT & " exists, replace it?"
                 DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "", vbYesNo, -1, False, False, True, True)
-                If retB = 7 Then GoTo Bye
+                If retB = vbNo Then GoTo Bye
                 fnDebug("Killing " & WFT, 5, False, True, True)
                 fnDebug("Deleting " & WFT, 5, False, True, True)
                 WhereAT = PreDoDoDisp & "Killing " & WFT
@@ -211,7 +211,7 @@ Err_Renamed:
         If Ern = 70 Or Ern = 57 Then
             Msg = "A file is locked by another process. Please free the file then YES or NO to TERMINATE" & vbCrLf & WhereAT
             DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
-            If retB = 2 Then lblMsg.Text = "Canceled (PDIT01844)" : Resume Exit_Renamed
+            If retB = vbCancel Then lblMsg.Text = "Canceled (PDIT01844)" : Resume Exit_Renamed
             If retB = vbYes Then Resume
             Resume Exit_Renamed
         End If
@@ -221,10 +221,10 @@ Err_Renamed:
             ' The file list is refreshed so that it matches the disk after the missing file.
             filIIF.Refresh()
             DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
-            If retB = 2 Then lblMsg.Text = "Canceled (PDIT01844)" : Resume Exit_Renamed
+            If retB = vbCancel Then lblMsg.Text = "Canceled (PDIT01844)" : Resume Exit_Renamed
             ' No branch retries. Every answer leaves the function without reaching Bye.
             If retB = 1 OrElse retB = 0 Then Resume Exit_Renamed
-            retB = 2    'assume bail out
+            retB = vbCancel    'assume bail out
             Resume Exit_Renamed
         End If
 

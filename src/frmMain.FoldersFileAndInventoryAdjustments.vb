@@ -63,7 +63,7 @@ Partial Friend Class frmMain
         ' CompaniesFileLoad fills the two parallel arrays used below. Whether it failed or was
         ' cancelled (retB = 2), the function leaves through PFFExit and returns False.
         If CompaniesFileLoad(False, pOutReason) = False Then
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 GoTo PFFExit            '// canceled
             End If
             GoTo PFFExit 'error already handled
@@ -98,7 +98,7 @@ L1:
                         Msg = "Folder not found " & MyFolder
                         pOutReason = Msg
                         DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, , , True)
-                        If retB = 2 Then
+                        If retB = MsgBoxResult.Cancel Then
                             GoTo PFFExit            '// canceled
                         End If
                     Else
@@ -147,7 +147,7 @@ L1:
                                 If Not My.Computer.FileSystem.FileExists(QBCompFile) Then
                                     Msg = "QBW File not found " & vbCrLf & QBCompFile
                                     DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7)
-                                    If retB = 2 Then
+                                    If retB = MsgBoxResult.Cancel Then
                                         lblMsg.Text = "Canceled (CPFF00842)"
                                         DoingFileMapRun = False
                                         pOutReason = lblMsg.Text
@@ -165,7 +165,7 @@ L1:
                                     If QBOpen("", QBCompFile, ENOpenMode.omDontCare, ENConnectionType.ctLocalQBD, True, pOutReason) = False Then
                                         Msg = "Unable to open QuickBooks file " & vbCrLf & QBCompFile & vbCrLf & "Status=" & StatusCode & " " & StatusMessage & vbCrLf & "Err=" & Ern & " " & Erd & vbCrLf
                                         DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7)
-                                        If retB = 2 Then
+                                        If retB = MsgBoxResult.Cancel Then
                                             lblMsg.Text = "Canceled (CPFF00847)"
                                             DoingFileMapRun = False
                                             pOutReason = lblMsg.Text
@@ -203,7 +203,7 @@ L1:
                                 If Not My.Computer.FileSystem.DirectoryExists(MyFolder) Then
                                     Msg = "Folder not found " & vbCrLf & MyFolder
                                     DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7)
-                                    If retB = 2 Then
+                                    If retB = MsgBoxResult.Cancel Then
                                         lblMsg.Text = "Canceled (CPFF00833)"
                                         DoingFileMapRun = False
                                         pOutReason = lblMsg.Text
@@ -228,7 +228,7 @@ L1:
                                 ' the file is still counted and the loop moves on to the next
                                 ' file.
                                 If DoTheFile(pOutReason) = False Then
-                                    If retB = 2 Then
+                                    If retB = MsgBoxResult.Cancel Then
                                         pOutReason = "Do the file filed " & pOutReason
                                         GoTo PFFExit ' canceled
                                     End If

@@ -740,7 +740,7 @@ Partial Friend Class frmMain
         ' with False only when the shared retB equals 2. Any other failure still counts as
         ' success.
         If Not UnitOfMeasureQuerySub(ItemStr, RateStr, Status2, pOutReason) Then
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 GoTo get_out
             End If
         End If

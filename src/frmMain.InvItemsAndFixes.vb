@@ -188,10 +188,10 @@ Partial Friend Class frmMain
                 Case Else
                     pOutReason = "Unknown InvItem type =" & Accnt & ", record # =" & InCnt
                     DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & VB.vbTab & InCnt & VB.vbTab & TheName & VB.vbTab & VB.vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                    If retB = 2 Then GoTo xt
+                    If retB = MsgBoxResult.Cancel Then GoTo xt
                     Accnt = "SERV"
             End Select
-            If Not rslt AndAlso retB = 2 Then Exit Function
+            If Not rslt AndAlso retB = MsgBoxResult.Cancel Then Exit Function
             Tmp = ThisItemNdx
             If Tmp < 0 Then Tmp = ItemXndx
             ' Only a successful add that produced an item object goes on to data extensions,
@@ -201,7 +201,7 @@ Partial Friend Class frmMain
                 ItemRec = ItemObj.ListID.GetValue
                 ' A failed data-extension write ends the function, returning False, only when retB
                 ' is 2; otherwise the item is still recorded.
-                If Not DoCommonDataExtIIF(sNdxAR, ENListDataExtType.ldetItem, ItemRec, Flds) Then If retB = 2 Then Exit Function
+                If Not DoCommonDataExtIIF(sNdxAR, ENListDataExtType.ldetItem, ItemRec, Flds) Then If retB = MsgBoxResult.Cancel Then Exit Function
                 Vendor = "" : ListID = "" : EditSequence = ""
                 ListID = ItemObj.ListID.GetValue : EditSequence = ItemObj.EditSequence.GetValue
                 Dim oRiITR As ENORItemRet = GetORIRfromInvType(Accnt, ItemRec)
@@ -217,7 +217,7 @@ Partial Friend Class frmMain
                 ' failed are.
                 If bProcess Then If chkWriteBadTrans.Checked Then WriteErr(OrigRec)
             End If
-            If Not rslt AndAlso retB = 2 Then Exit Function
+            If Not rslt AndAlso retB = MsgBoxResult.Cancel Then Exit Function
         End If
         If Not bProcess Then rslt = True
         fSettings = Nothing

@@ -122,7 +122,7 @@ ErrorHandler:
             ' The custom fields are applied against the transaction's own TxnID, not a line ID,
             ' using the type chosen above.
             If DoCommonDataExtIIF(sNdxAR, qbType, IDV, pFlds, "") = False Then
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     Exit Function
                 End If
             End If

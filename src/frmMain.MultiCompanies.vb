@@ -41,7 +41,7 @@ Partial Friend Class frmMain
         If p = 0 Then
             Msg = "File Name to Company delimiter not found " & pFn
             DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, True, False, True, True)
-            If retB = 2 Then GoTo TryExit
+            If retB = MsgBoxResult.Cancel Then GoTo TryExit
         End If
         ' An empty delimiter makes InStr return 1, so it is handled here, and the whole file name
         ' is then used as the company.

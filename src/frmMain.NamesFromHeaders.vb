@@ -106,7 +106,7 @@ T99:    Next i
             ' With the box checked, the warnings go to fnDebug and no prompt is shown.
             If chkIgnoreUnknownHeadingsMsg.Checked = False Then
                 DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     ' Exit Function leaves the Boolean result at its default of False, so the
                     ' caller sees the import stop.
                     lblMsg.Text = "Import Terminated (FNNA4968)" : Exit Function

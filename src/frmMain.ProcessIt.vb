@@ -98,7 +98,7 @@ FoundParsingDlm:
             Msg = "Input incorrect, CR may be missing"
             fnDebug(currRec1, 5, False, True, True)
             DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
-            retB = 2
+            retB = MsgBoxResult.Cancel
             GoTo GoodReturn
         End If
         ' For one particular company file the record is always parsed on commas, whatever
@@ -355,7 +355,7 @@ CheckHeader:     'Now have name (row) of field from file and QB field in a line
                 If UCase(Flds(0)) = "!TRNS" Then
                     L = UBound(Flds)
                     If Not DoCommonDefHdr(tNdxAR, Flds, L, "") Then
-                        If retB = 2 Then
+                        If retB = MsgBoxResult.Cancel Then
                             SetCtls(True)
                             GoTo GoodReturn
                         End If
@@ -381,7 +381,7 @@ CheckHeader:     'Now have name (row) of field from file and QB field in a line
                     End If
                     L = UBound(Flds)
                     If Not DoCommonDefHdr(sNdxAR, Flds, L, "") Then
-                        If retB = 2 Then
+                        If retB = MsgBoxResult.Cancel Then
                             SetCtls(True)
                             GoTo GoodReturn
                         End If
@@ -437,7 +437,7 @@ CheckHeader:     'Now have name (row) of field from file and QB field in a line
                 If bInTrns AndAlso RequestMsgSet.ToXMLString().Length > MinReqSize Then
                     Msg = "Previously transactions missing ENDTRNS , rec#=" & InCnt
                     DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, True)
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Operation Canceled (CGO1484)"
                         GoTo GoodReturn
                     End If
@@ -474,7 +474,7 @@ L4:
         If Flds(0) = "!SPL" Then
             L = UBound(Flds)
             If Not DoCommonDefHdr(sNdxAR, Flds, L, "") Then
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     SetCtls(True)
                     GoTo GoodReturn
                 End If
@@ -621,7 +621,7 @@ L6:
                     DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
                 ElseIf Not DoInvItem(pOutReason) Then
                     SetCtls(True)
-                    If retB = 2 Then GoTo GoodReturn
+                    If retB = MsgBoxResult.Cancel Then GoTo GoodReturn
                 End If
             Else    'chkDoInvItems.value
                 L = L
@@ -658,7 +658,7 @@ L6:
                 If afAccntType > -1 Then tmpValue = Flds(afAccntType)
                 If Not AccountAddSubIIF(sNdxAR, Flds(afName), tmpValue, "", "") Then
                     SkipSPLs = False
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         SetCtls(True)
                         GoTo GoodReturn
                     End If
@@ -695,7 +695,7 @@ L6:
                                 GoTo End2LineParse
                             Else
                                 If Not CustomerModSub(ListID, EditSequence, currRec1, "", pOutReason) Then
-                                    If retB = 2 Then
+                                    If retB = MsgBoxResult.Cancel Then
                                         GoTo GoodReturn
                                     End If
                                 End If
@@ -802,7 +802,7 @@ L6:
                     Msg = "Predefined entries were not defined rec=" & InCnt & " " & Flds(sNdxAR(pgmFName)) & vbCrLf & Msg
                     DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
                 ElseIf Not VendorAddSubIIF(sNdxAR, "", "") Then
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         GoTo GoodReturn
                     End If
                 Else
@@ -817,7 +817,7 @@ L6:
             If chkDoPriceLevels.Checked OrElse chkDoAllLists.Checked Then
                 GetDynaNdxAR(Nothing)
                 If Not DoPriceLevels("") Then
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         GoTo GoodReturn
                     End If
                 End If
@@ -826,7 +826,7 @@ L6:
             If chkDoTerms.Checked OrElse chkDoAllLists.Checked Then
                 GetDynaNdxAR(Nothing)
                 If Not StandardTermsAddSub(Flds(sNdxAR(pgmFName)), "", "", "", Nothing, "", "") Then
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         GoTo GoodReturn
                     End If
                 End If
@@ -835,7 +835,7 @@ L6:
             If chkDoShipMethod.Checked OrElse chkDoAllLists.Checked Then
                 GetDynaNdxAR(Nothing)
                 If Not ShipMethodAddSub(Flds(sNdxAR(pgmFName))) Then
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         GoTo GoodReturn
                     End If
                 End If
@@ -845,7 +845,7 @@ L6:
                 GetDynaNdxAR(Nothing)
                 If Not ClassAddSubIIF("", "", Nothing, Nothing, "") Then
                     L = L
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         GoTo GoodReturn
                     End If
                 End If
@@ -854,7 +854,7 @@ L6:
             If chkDoPaymentMethod.Checked OrElse chkDoAllLists.Checked Then
                 GetDynaNdxAR(Nothing)
                 If Not PaymentMethodAddSub(Flds(sNdxAR(pgmFName)), True) Then
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         GoTo GoodReturn
                     End If
                 End If
@@ -876,7 +876,7 @@ L6:
                 If currRec1 <> UCase(QBCompanyName) Then
                     Msg = "Timer Hdr Company Name (" & currRec1 & ") not the same as current company (" & QBCompanyName & ") rec#=" & InCntWorkingOn
                     DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Canceled (PIT0002527) " & Msg
                         GoTo GoodReturn
                     End If
@@ -889,7 +889,7 @@ L6:
                 ' Function. That returns False without the SetCtls call and exit log at
                 ' GoodReturn.
                 If Not DoTimeAct("") Then
-                    If retB = 2 Then Exit Function
+                    If retB = MsgBoxResult.Cancel Then Exit Function
                 End If
             End If
         ElseIf Flds(0) = "TRNS" Then
@@ -917,7 +917,7 @@ L6:
                 End If
             End If
             If Not TrnsAddSub(CFTrnsAR, "") Then
-                If retB = 2 Then Exit Function
+                If retB = MsgBoxResult.Cancel Then Exit Function
             End If
             L = L
         ElseIf Flds(0) = "SPL" Then
@@ -936,7 +936,7 @@ L6:
             ' A failed split stops the call unless retB is 6. With 6, the call carries on and ends
             ' as handled.
             If Not SPLAddSub(pOutReason) Then
-                If retB <> 6 Then
+                If retB <> MsgBoxResult.Yes Then
                     SetCtls(True)
                     GoTo GoodReturn
                 End If
@@ -972,7 +972,7 @@ L10:
                     PutFldSNdxIfThere("Accounts Receivable", pgmFAccnt, False)
                 End If
                 If Not SPLAddSub("") Then
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         SetCtls(True)
                         GoTo GoodReturn
                     End If
@@ -1001,7 +1001,7 @@ L10:
                 ' False with the label text as pOutReason; otherwise the record counts as handled.
                 Msg = "Unknown Type " & Flds(0) & ", Rec#=" & InCntWorkingOn
                 DoErrorsNoReturnStdCancel(Msg, "INFO", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True)
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     lblMsg.Text = "Canceled (PIT001997)"
                     pOutReason = lblMsg.Text
                     GoTo GoodReturn
@@ -1017,7 +1017,7 @@ L11:
         x = EndTrnsAddSub(True, pOutReason)
         If bStop Then
             bStopIgnore = False
-            retB = 2
+            retB = MsgBoxResult.Cancel
             GoTo GoodReturn
         End If
         ' Flds is restored from the TRNS snapshot, and the terms-discount tracking is reset for
@@ -1029,7 +1029,7 @@ L11:
         DidTheTermsDiscountThisTrans = False
         TermsDiscountCMTxnID = ""
         If Not x Then
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 FileClose(1)
                 If GenTextStream IsNot Nothing Then
                     GenTextStream.Close()
@@ -1079,7 +1079,7 @@ ProcessItErr:
             Msg = "A file is locked by another process. Please free the file then YES or NO to TERMINATE"
             retB = MsgBox(Msg, MsgBoxStyle.YesNo)
             fnDebug(Msg & " " & retB, 5, False, True, True)
-            If retB = 7 Then
+            If retB = MsgBoxResult.No Then
                 CloseEnd()
             End If
             Resume

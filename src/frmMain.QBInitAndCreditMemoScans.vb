@@ -401,7 +401,7 @@ L1:
                 ListID = CreditMemoRet.CustomerRef.ListID.GetValue
                 If DoCreditMemos(CustNm, "", CreditTxnIDate, CreditRemaining, -CreditRemaining, False, True, CreditTxnID, False, False, pOutReason) = False Then
                     ErrCnt += 1
-                    If retB = 2 Then 'cantedit
+                    If retB = MsgBoxResult.Cancel Then 'cantedit
                         GoTo L1
 
                     End If

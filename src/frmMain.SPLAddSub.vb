@@ -91,7 +91,7 @@ Partial Friend Class frmMain
         If Not DoListLookups(Flds, "T", pOutReason) Then
             ' A failed lookup stops the line only on Cancel. Any other result carries on with
             ' the fields as they now stand.
-            If retB = 2 Then
+            If retB = MsgBoxResult.Cancel Then
                 GoTo GoNext
             End If
         End If
@@ -205,7 +205,7 @@ Partial Friend Class frmMain
         With FormSettings
             'Do the common customizable fields: memo, namne, item name, account, class, amount
             If Not DoCommonTranslate(Flds, pOutReason) Then
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     GoTo GoNext
                 End If
             End If
@@ -500,7 +500,7 @@ dontCache:
                                             ' A failed creation ends the line only on Cancel.
                                             ' Otherwise the failure is logged below.
                                             If Not dummblnR Then
-                                                If retB = 2 Then
+                                                If retB = MsgBoxResult.Cancel Then
                                                     GoTo GoNext
                                                 End If
                                             End If
@@ -513,7 +513,7 @@ dontCache:
                                             q = Response.Detail
                                         Else
                                             fnDebug("SPL Add Sub Item Add Failed ", 5, False, True, True)
-                                            If retB = 2 Then
+                                            If retB = MsgBoxResult.Cancel Then
                                                 GoTo GoNext
                                             End If
                                         End If
@@ -538,7 +538,7 @@ dontCache:
                                     AddItemToARandCollection(Item, ItemORObj, ItemTypeOrir, q, -9999, "")
 
                                 Else
-                                    If retB = 2 Then
+                                    If retB = MsgBoxResult.Cancel Then
                                         GoTo GoNext
                                     End If
                                 End If
@@ -559,7 +559,7 @@ dontCache:
                                 ERNTmp = 7
                             End If
                             DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, MEMO & " retrycnt=" & retries, qbMsgBoxStyle, ERNTmp, False, False, True, True)
-                            If retB = 2 Then
+                            If retB = MsgBoxResult.Cancel Then
                                 lblMsg.Text = "Operation Terminated (SP344)"
                                 Call SetCtls(True)
                                 GoTo GoNext
@@ -567,12 +567,12 @@ dontCache:
                             ' Yes repeats the lookup only while fewer than five attempts have
                             ' been made. On the fifth failure, retries is 5, so even Yes leads
                             ' to the skip below.
-                            If retB = 6 AndAlso retries < 5 Then
+                            If retB = MsgBoxResult.Yes AndAlso retries < 5 Then
                                 Continue Do
                             End If
                             ' A skip returns through GoNext with a reason, leaving the
                             ' function result as it stood before.
-                            If retB = 7 Then
+                            If retB = MsgBoxResult.No Then
                                 pOutReason = "Skipping item not found "
                                 GoTo GoNext
                             End If
@@ -600,7 +600,7 @@ HAVE_ITEM:
                     fnDebug(Msg, 5, False, True, True)
                     SkipSPLs = True
                     DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmFAccnt)) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Operation Terminated (SP345)"
                         Call SetCtls(True)
                         GoTo GoNext
@@ -719,10 +719,10 @@ HAVE_ITEM:
                 Else
                     Msg = "SPL is different transactions (" & TrnsClassNm & ")from TRNS (" & DoingTrns & ") - Mixed Transactions are not supported within a single tranaction "
                     DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, CType(1, Short), True)
-                    If (retB = 2) Then
+                    If (retB = MsgBoxResult.Cancel) Then
                         lblMsg.Text = "Operation Canceled (SAS002543)"
                     End If
-                    If retB = 2 OrElse retB = 7 Then
+                    If retB = MsgBoxResult.Cancel OrElse retB = MsgBoxResult.No Then
                         GoTo GoNext
                     Else
                         TrnsClassNm = DoingTrns
@@ -800,9 +800,9 @@ HAVE_ITEM:
                                             DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheRefNo & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
                                             ' Yes clears SkipSPLs. A result of 2 ends the line
                                             ' with False, and any other answer carries on.
-                                            If (retB = 6) Then
+                                            If (retB = MsgBoxResult.Yes) Then
                                                 SkipSPLs = False
-                                            ElseIf retB = 2 Then
+                                            ElseIf retB = MsgBoxResult.Cancel Then
                                                 SPLAddSub = False
                                                 GoTo GoNext
                                             End If
@@ -856,7 +856,7 @@ NotInvoice:
                 ThisItemTaxYN = ""
                 PutIfThere(ThisItemTaxYN, sNdxAR, pgmfTAXABLE, Flds, False)
 
-                If retB = 2 Then
+                If retB = MsgBoxResult.Cancel Then
                     lblMsg.Text = "Canceled (SAS002922)"
                     GoTo GoNext
                 End If
@@ -869,7 +869,7 @@ NotInvoice:
 
             If bStop Then
                 bStop = True
-                retB = 2
+                retB = MsgBoxResult.Cancel
                 lblMsg.Text = "Cancelled"
                 GoTo GoNext
             End If
@@ -925,7 +925,7 @@ NotInvoice:
                         chkDoAllTrans.Checked Then
                         If Not InvoiceLineAddSubIIF(CFLIneAR, "") Then
                             SPLAddSub = False
-                            If retB = 2 Then
+                            If retB = MsgBoxResult.Cancel Then
                                 GoTo GoNext
                             End If
                         End If
@@ -976,7 +976,7 @@ NotInvoice:
                     If chkDoEstimates.Checked OrElse
                         chkDoAllTrans.Checked Then
                         SPLAddSub = EstimateLineAddSubIIF(CFLIneAR, "")
-                        If retB = 2 Then
+                        If retB = MsgBoxResult.Cancel Then
                             GoTo GoNext
                         End If
                     End If
@@ -1014,7 +1014,7 @@ NotInvoice:
                             If Not DoReceivePayments(False, "RP", "", "", pOutReason) Then
                                 SPLAddSub = False
                                 RPTotalSoFarDbl = 0
-                                If (retB = 2) Then
+                                If (retB = MsgBoxResult.Cancel) Then
                                     GoTo GoNext
                                 End If
                             End If
@@ -1047,7 +1047,7 @@ NotInvoice:
                         chkDoAllTrans.Checked Then
                         If Not DoBillPMT("") Then
                             SPLAddSub = False
-                            If retB = 2 Then
+                            If retB = MsgBoxResult.Cancel Then
                                 GoTo GoNext
                             End If
                         End If
@@ -1058,7 +1058,7 @@ NotInvoice:
                         chkDoAllTrans.Checked Then
                         If Not BillLineAddSubIIF(pOutReason) Then
                             SPLAddSub = False
-                            If retB = 2 Then
+                            If retB = MsgBoxResult.Cancel Then
                                 GoTo GoNext
                             End If
                         End If
@@ -1069,7 +1069,7 @@ NotInvoice:
                         chkDoAllTrans.Checked) Then
                         If Not VendorCreditLineAddSubIIF("") Then
                             SPLAddSub = False
-                            If retB = 2 Then
+                            If retB = MsgBoxResult.Cancel Then
                                 GoTo GoNext
                             End If
                         End If
@@ -1117,7 +1117,7 @@ NotInvoice:
                     SkipSPLs = True
                     DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
                     SPLAddSub = False
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Import Canceled (SAS02590)"
                     End If
             End Select
@@ -1128,7 +1128,7 @@ NotInvoice:
 
             ' Only a failed handler together with a Cancel re-enables the controls and returns
             ' False. A failure without Cancel still ends below with True.
-            If Not SPLAddSub AndAlso retB = 2 Then
+            If Not SPLAddSub AndAlso retB = MsgBoxResult.Cancel Then
                 Call SetCtls(True)
                 GoTo GoNext
             End If

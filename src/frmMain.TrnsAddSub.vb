@@ -87,7 +87,7 @@ Partial Friend Class frmMain
             ' Runs the list lookups for the TRNS line. A failed lookup stops this record only when
             ' the helper set retB to 2; otherwise the import carries on.
             If Not DoListLookups(Flds, "T", pOutReason) Then
-                If retB = 2 Then GoTo TrnsAddSubExit
+                If retB = MsgBoxResult.Cancel Then GoTo TrnsAddSubExit
             End If
             SkipSPLs = False
             TrnsType = ""
@@ -134,7 +134,7 @@ Partial Friend Class frmMain
                 Call fnDebug("Trns Add Sub Trans Type (" & TheTRNSTYPE & ") not found Array=" & Join(qbCommon.IIFTrnsTypesAR, "|"), 5, False, True, True)
                 TheAcct = ReplacedUnknownTypeWith(pOutReason)
                 If TheAcct = "" Then
-                    If retB = 2 Then GoTo TrnsAddSubExit
+                    If retB = MsgBoxResult.Cancel Then GoTo TrnsAddSubExit
                 Else
                     TheTRNSTYPE = TheAcct
                     If tNdxAR(pgmFTRNSTYPE) > -1 Then
@@ -323,7 +323,7 @@ NameCheckDone:
                         If Not InvoiceAddSubIIF(CommonHeaderM.tNdxAR, Flds, pCFAR, "") Then
                             ' Exit Function here returns False and skips the exit logging in
                             ' TrnsAddSubExit.
-                            If retB = 2 Then Exit Function
+                            If retB = MsgBoxResult.Cancel Then Exit Function
                         End If
                         pval4 = qbCommon.InvoiceAdd
                     End If
@@ -339,7 +339,7 @@ NameCheckDone:
                             End If
                         End If
                         If Not ChargeAddSubIIF(CommonHeaderM.tNdxAR, Flds, pCFAR, "") Then
-                            If retB = 2 Then Exit Function
+                            If retB = MsgBoxResult.Cancel Then Exit Function
                         End If
                         pval4 = qbCommon.ChargeAdd
                     End If
@@ -352,7 +352,7 @@ NameCheckDone:
                             txtAutoIncEstimates.Text = DoAutoInc((txtAutoIncEstimates.Text), False, "", "")
                         End If
                         If Not EstimateAddSubIIF(CFTrnsAR, "") Then
-                            If retB = 2 Then Exit Function
+                            If retB = MsgBoxResult.Cancel Then Exit Function
                         End If
                         pval4 = qbCommon.EstimateAdd
                     End If
@@ -372,7 +372,7 @@ NameCheckDone:
                             Dim AmtToApply As Double = -3
                             Dim SendValue As Boolean = False
                             If Not CreditMemoAddSubIIF(AmtToApply, SendValue, "") Then
-                                If retB = 2 Then GoTo TrnsAddSubExit
+                                If retB = MsgBoxResult.Cancel Then GoTo TrnsAddSubExit
                             End If
                         End If
                     End If
@@ -395,13 +395,13 @@ NameCheckDone:
                 Case "CHECK", "CHEQUE"
                     If chkDoChecks.Checked OrElse chkDoAllTrans.Checked Then
                         If Not (CheckAddSub(pOutReason)) Then
-                            If retB = 2 Then GoTo TrnsAddSubExit
+                            If retB = MsgBoxResult.Cancel Then GoTo TrnsAddSubExit
                         End If
                     End If
                 Case "DEPOSIT"
                     If chkDoDeposits.Checked OrElse chkDoAllTrans.Checked Then
                         If Not DepositAddSubIIF(pOutReason) Then
-                            If retB = 2 Then GoTo TrnsAddSubExit
+                            If retB = MsgBoxResult.Cancel Then GoTo TrnsAddSubExit
                         End If
                     End If
                 Case "TRANSFER"
@@ -416,7 +416,7 @@ NameCheckDone:
                             txtAutoIncSalesOrders.Text = DoAutoInc(txtAutoIncSalesOrders.Text, False, "", "")
                         End If
                         If Not SalesOrderAddSubIIF(CFTrnsAR, "") Then
-                            If retB = 2 Then Exit Function
+                            If retB = MsgBoxResult.Cancel Then Exit Function
                         End If
                         pval4 = qbCommon.SalesOrderAdd
                     End If
@@ -428,26 +428,26 @@ NameCheckDone:
                             txtAutoIncSalesReceipts.Text = DoAutoInc(txtAutoIncSalesReceipts.Text, False, "", "")
                         End If
                         If Not SalesReceiptAddSubIIF(CFTrnsAR, "") Then
-                            If retB = 2 Then Exit Function
+                            If retB = MsgBoxResult.Cancel Then Exit Function
                         End If
                         pval4 = qbCommon.SalesReceiptAdd
                     End If
                 Case "PURCHORD"
                     If chkDoPOs.Checked Or chkDoAllTrans.Checked Then
                         If Not PurchaseOrderAddSubIIF(CommonHeaderM.tNdxAR, Flds, "") Then
-                            If retB = 2 Then Exit Function
+                            If retB = MsgBoxResult.Cancel Then Exit Function
                         End If
                     End If
                 Case "CREDIT CARD"
                     If chkDoCreditCardCharges.Checked Or chkDoAllTrans.Checked Then '*** Credit Card Charge
                         If Not CreditCardChargeAddSubIIF("") Then '*** Changed (10/08/2012)
-                            If retB = 2 Then Exit Function
+                            If retB = MsgBoxResult.Cancel Then Exit Function
                         End If
                     End If
                 Case "CCARD REFUND", "CCARD CREDIT", "CREDITCARDCREDIT"
                     If chkDoCreditCardCredits.Checked OrElse chkDoAllTrans.Checked Then '*** Credit Card Credit
                         If Not CreditCardCreditAddSubIIF("") Then '*** Changed (10/23/2013)
-                            If retB = 2 Then Exit Function
+                            If retB = MsgBoxResult.Cancel Then Exit Function
                         End If
                     End If
                 ' For journals, TheAcct carries the doc number into JournalEntryAddSubIIF. It
@@ -481,7 +481,7 @@ NameCheckDone:
                     End If
                     If chkDoJournals.Checked OrElse chkDoAllTrans.Checked Then
                         If Not JournalEntryAddSubIIF(TheAcct) Then
-                            If retB = 2 Then Exit Function
+                            If retB = MsgBoxResult.Cancel Then Exit Function
                         End If
                     End If
                 ' For any other type the user is prompted. Cancel (retB = 2) sets the status label
@@ -489,7 +489,7 @@ NameCheckDone:
                 Case Else
                     Msg = "Invalid TrnsType " & TheTRNSTYPE & " in rec # " & InCnt
                     Call DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
-                    If retB = 2 Then
+                    If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Import canceled TAS02365"
                         Exit Function
                     End If
@@ -536,7 +536,7 @@ TrnsAddSubExit:
 TrnsAddSubNoName:
         pOutReason = "Customer name is missing rec#=" & InCntWorkingOn
         Call DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
-        If retB = 2 Then
+        If retB = MsgBoxResult.Cancel Then
             lblMsg.Text = "Import Canceled (TAS-2365)"
         End If
         GoTo TrnsAddSubExit
