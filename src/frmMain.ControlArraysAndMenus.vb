@@ -284,14 +284,14 @@ ERROR_Renamed:
         On Error Resume Next
         If labIIFFolder.Text <> "" Then
             If My.Computer.FileSystem.DirectoryExists(labIIFFolder.Text) Then
-                retB = ShellExecute(0, Nothing, labIIFFolder.Text, Nothing, DordavioTeXEXEPath, 1)
+                retB = ShellExecute(0, Nothing, labIIFFolder.Text, Nothing, DordavioTeXEXEPath, SW_SHOWNORMAL)
             End If
         End If
     End Sub
     Private Sub lblWorkingFolder_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblWorkingFolder.DoubleClick
         On Error Resume Next
         ' Opens ProdPath, the working folder, without first checking that it exists.
-        retB = ShellExecute(0, Nothing, ProdPath, Nothing, DordavioTeXEXEPath, 1)
+        retB = ShellExecute(0, Nothing, ProdPath, Nothing, DordavioTeXEXEPath, SW_SHOWNORMAL)
     End Sub
 
     Sub mnuAddQBCompany_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuAddQBCompany.Click

@@ -280,7 +280,7 @@ Partial Friend Class frmMain
 			My.Computer.FileSystem.CopyFile(TheErrFFN, newF, True)
 			' ShellExecute does not wait for the opener. The one-second pause with DoEvents comes
 			' before the log is reopened.
-			l = ShellExecute(0, Nothing, newF, Nothing, DordavioTeXEXEPath, 1)
+			l = ShellExecute(0, Nothing, newF, Nothing, DordavioTeXEXEPath, SW_SHOWNORMAL)
 			Call DoEvents()
 			Call Sleep(1000)
 			If ErrLog = True Then OpenErrLog("APPEND", True, True, "")
@@ -536,11 +536,11 @@ Partial Friend Class frmMain
 		' ProdPath is joined without a separator, so it must already end with one.
 		SFFN = SDir & LorvetorWeb
 		If My.Computer.FileSystem.FileExists(SFFN) = True Then
-			retB = ShellExecute(0, Nothing, SFFN, Nothing, DordavioTeXEXEPath, 1)
+			retB = ShellExecute(0, Nothing, SFFN, Nothing, DordavioTeXEXEPath, SW_SHOWNORMAL)
 		Else
 			retB = MsgBox(LorvetorWeb & " not available. Try downloading from our web site?")
 			LorvetorWeb = "https://www.LorveTor.example/Doc/IIFImporter2/" & LorvetorWeb
-			retB = ShellExecute(0, Nothing, LorvetorWeb, Nothing, DordavioTeXEXEPath, 1)
+			retB = ShellExecute(0, Nothing, LorvetorWeb, Nothing, DordavioTeXEXEPath, SW_SHOWNORMAL)
 		End If
 		
 	End Sub
@@ -553,7 +553,7 @@ Partial Friend Class frmMain
 		
 		SFFN = "ReleaseNotes.txt"
 		SFFN = "https://www.LorveTor.example/Doc/IIFImporter2/" & SFFN
-		retB = ShellExecute(0, Nothing, SFFN, Nothing, DordavioTeXEXEPath, 1)
+		retB = ShellExecute(0, Nothing, SFFN, Nothing, DordavioTeXEXEPath, SW_SHOWNORMAL)
 		
 	End Sub
 	Private Sub PayForRenewalToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PayForRenewalToolStripMenuItem.Click

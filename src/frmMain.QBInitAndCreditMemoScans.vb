@@ -508,13 +508,13 @@ L2:
     Private Sub GoToSupportWebSiteToolStripMenuItem_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles GoToSupportWebSiteToolStripMenuItem.Click
         ' Opens the support page in the default handler through the shell; the result is kept
         ' in the shared retB.
-        retB = ShellExecute(0, Nothing, "https://www.vendor-site.example/Support.htm", Nothing, LorveTorWorkingPath, 1)
+        retB = ShellExecute(0, Nothing, "https://www.vendor-site.example/Support.htm", Nothing, LorveTorWorkingPath, SW_SHOWNORMAL)
         L = L
 
     End Sub
 
     Private Sub GtoToContactUsToolStripMenuItem_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles GtoToContactUsToolStripMenuItem.Click
-        retB = ShellExecute(0, Nothing, "https://www.vendor-site.example/Contact.php", Nothing, LorveTorWorkingPath, 1)
+        retB = ShellExecute(0, Nothing, "https://www.vendor-site.example/Contact.php", Nothing, LorveTorWorkingPath, SW_SHOWNORMAL)
         L = L
 
     End Sub
