@@ -204,8 +204,8 @@ Partial Friend Class frmMain
                 If Not DoCommonDataExtIIF(sNdxAR, ENListDataExtType.ldetItem, ItemRec, Flds) Then If retB = MsgBoxResult.Cancel Then Exit Function
                 Vendor = "" : ListID = "" : EditSequence = ""
                 ListID = ItemObj.ListID.GetValue : EditSequence = ItemObj.EditSequence.GetValue
-                Dim oRiITR As ENORItemRet = GetORIRfromInvType(Accnt, ItemRec)
-                If Not AddItemToAR(, , ItemObj, oRiITR) Then Debug.Print("unhandled item add")
+                Dim ItemTypeOrir As ENORItemRet = GetORIRfromInvType(Accnt, ItemRec)
+                If Not AddItemToAR(, , ItemObj, ItemTypeOrir) Then Debug.Print("unhandled item add")
                 ' The two vendor reads target different item shapes. Errors are ignored so that
                 ' whichever property the item lacks does not reach HandleErr, and a second
                 ' successful read overwrites the first.
