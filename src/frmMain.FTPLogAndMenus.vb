@@ -597,14 +597,14 @@ Partial Friend Class frmMain
 	End Sub
 	
 	Private Sub ExpertModeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExpertModeToolStripMenuItem.Click
-		SetExportMode(True)
+		SetExpertMode(True)
 	End Sub
 	
 	''' <summary>
 	''' True shows the expert tabs and hides the navigation panel, and False does the reverse, so
 	''' exactly one of the two is visible. chkNormalMode always mirrors the guided view.
 	''' </summary>
-	Private Sub SetExportMode(ByVal pTF As Boolean)
+	Private Sub SetExpertMode(ByVal pTF As Boolean)
 		
 		pnlNavigate.Visible = Not pTF
 		SSTab1.Visible = pTF
@@ -612,11 +612,11 @@ Partial Friend Class frmMain
 	End Sub
 	
 	Private Sub NormalModeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NormalModeToolStripMenuItem.Click
-		SetExportMode(False)
+		SetExpertMode(False)
 	End Sub
 	
 	Private Sub cmdExpertMode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExpertMode.Click
-		SetExportMode(True)
+		SetExpertMode(True)
 	End Sub
 	
 	Private Sub cmdNormalMode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNormalMode.Click
@@ -624,7 +624,7 @@ Partial Friend Class frmMain
 		' switching.
 		lblNavigateFolderName.Text = labIIFFolder.Text
 		lblNavigateFileName.Text = filIIF.FileName
-		SetExportMode(False)
+		SetExpertMode(False)
 	End Sub
 	
 	''' <summary>

@@ -775,7 +775,7 @@ NotAuthValid:
         pnlNavigate.Left = SSTab1.Left
 
         ' The export mode is the opposite of the normal-mode check box.
-        SetExportMode(Not chkNormalMode.Checked)
+        SetExpertMode(Not chkNormalMode.Checked)
 
         ' Disabling the tab, the buttons and the menus blocks imports. pvTrial is also set to
         ' True, so later checks treat the run as a trial.
