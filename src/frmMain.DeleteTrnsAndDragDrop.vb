@@ -405,11 +405,11 @@ EventExitSub:
         eventArgs.Cancel = Cancel
     End Sub
     ''' <summary>
-    ''' The dropped data is handed to DoDragDrop, and the controls are re-enabled afterwards.
+    ''' The dropped data is handed to DoFileDrop, and the controls are re-enabled afterwards.
     ''' </summary>
     Private Sub frmMain_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         Dim Ans As String = ""
-        Call DoDragDrop(e, Ans)
+        Call DoFileDrop(e, Ans)
         Call SetCtls(True)
     End Sub
 End Class

@@ -12,7 +12,7 @@ Partial Friend Class frmMain
     ''' exception leaves the result False (the function's default) with the reason in pOutReason,
     ''' and all paths end at Get_Out.
     ''' </summary>
-    Private Function DoDragDrop(ByVal e As System.Windows.Forms.DragEventArgs, Optional ByRef pOutReason As String = "") As Boolean
+    Private Function DoFileDrop(ByVal e As System.Windows.Forms.DragEventArgs, Optional ByRef pOutReason As String = "") As Boolean
         Dim OK As Boolean
         Dim files() As String = Nothing
         Dim i As Integer
@@ -142,7 +142,7 @@ Partial Friend Class frmMain
             If 1 = 1 Then
                 ' pOutReason is passed on so PreDoIt can fill it, and PreDoIt's result becomes the
                 ' result of the whole drop.
-                DoDragDrop = PreDoIt(pOutReason)
+                DoFileDrop = PreDoIt(pOutReason)
             Else
                 lblMsg.Text = "Set to import file(s)=" & Join(files, " ")
             End If
@@ -176,16 +176,16 @@ Get_Out:
         MainDropDragCnt = MainDropDragCnt - 1
         MainDropDragInHere = False
 
-        fnDebug("Main drag drop exit " & DoDragDrop & ", Reason=" & pOutReason & " Cnt=" & MainDropDragCnt & " Files=" & sFile)
+        fnDebug("Main drag drop exit " & DoFileDrop & ", Reason=" & pOutReason & " Cnt=" & MainDropDragCnt & " Files=" & sFile)
 
     End Function
 
     ''' <summary>
-    ''' Runs the same drop steps as DoDragDrop, except that it does not call SetCtls, does not
+    ''' Runs the same drop steps as DoFileDrop, except that it does not call SetCtls, does not
     ''' update lblNavigateFileName, clears the list only before setting Path and always calls
     ''' PreDoIt at the end.
     ''' </summary>
-    Private Function DoDragDrop_2020_0828(ByVal e As System.Windows.Forms.DragEventArgs, Optional ByRef pOutReason As String = "") As Boolean
+    Private Function DoFileDrop_2020_0828(ByVal e As System.Windows.Forms.DragEventArgs, Optional ByRef pOutReason As String = "") As Boolean
         Dim OK As Boolean
         Dim files() As String
         Dim i As Integer
@@ -289,7 +289,7 @@ Get_Out:
 
             MainDropDragInHere = False
 
-            DoDragDrop_2020_0828 = PreDoIt(pOutReason)
+            DoFileDrop_2020_0828 = PreDoIt(pOutReason)
 
         Catch excp As Exception
 
@@ -314,7 +314,7 @@ Get_Out:
         MainDropDragCnt = MainDropDragCnt - 1
         MainDropDragInHere = False
 
-        fnDebug("Main drag drop exit " & DoDragDrop_2020_0828 & ", Reason=" & pOutReason & " Cnt=" & MainDropDragCnt & " Files=" & sFile)
+        fnDebug("Main drag drop exit " & DoFileDrop_2020_0828 & ", Reason=" & pOutReason & " Cnt=" & MainDropDragCnt & " Files=" & sFile)
     End Function
 
     ''' <summary>
