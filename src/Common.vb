@@ -505,7 +505,7 @@ ErrHand:
     End If
     ' The reason is raised as a CRITICAL, tab-separated error with a yes/no choice, after which
     ' the function exits.
-    Call DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & vbTab & vbTab & pOutReason, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True) ' SEND ERRORS BACK
+    Call DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & vbTab & vbTab & pOutReason, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True) ' SEND ERRORS BACK
     Resume FixDLMUSEEDexit
   End Function
 

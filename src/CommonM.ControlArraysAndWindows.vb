@@ -104,7 +104,7 @@ ErrorHandler:
         Ern = Err.Number : Erd = Err.Description
         Msg = "De code PSWD Err=" & Ern & " " & Erd
         If MyTesting = True Then Stop : Resume
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, False)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, False)
     End Function
 
     ''' <summary>
@@ -149,7 +149,7 @@ ErrorHandler:
                 Shell(sInstallerPath, AppWinStyle.MinimizedFocus, False, -1)
             Else
                 Msg = sInstallerPath & " was not found in " & DordavioTeXEXEPath & ". Do you want to download it from our web site?"
-                DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, True, False, True, True)
+                DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, True, False, True, True)
                 ' When the installer file is missing, ShellExecute opens the download address for
                 ' the same installer name, with DordavioTeXEXEPath as the working folder.
                 retB = ShellExecute(0, vbNullString, "https://www.softwarevendor.example/downloads/" & sInstaller, vbNullString, DordavioTeXEXEPath, vbNormalFocus)

@@ -183,7 +183,7 @@ ErrPt:
     If MyTesting Then Stop : Resume
     ' 1/8/2014 this should kill us - but does not
     ' THIS WILL KILL us 12/10/13
-    DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+    DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
   End Function
 

@@ -44,7 +44,7 @@ errHand:
         ' message goes to DoErrorsNoReturn with the yes/no prompt.
         If MyTesting = True Then Stop : Exit Function : Resume
         DoErrorsNoReturn(Msg, "ERROR" & t & t & t & t & Msg,
-                 MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+                 MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
     Public Function GetDocNum() As String
         GetDocNum = TheRefNo
@@ -131,7 +131,7 @@ errHand:
         End If
         If MyTesting = True Then Stop : Resume
         DoErrorsNoReturn(Msg, "ERROR" & t & t & t & t & Msg,
-                 MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+                 MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
 
     End Function
@@ -296,7 +296,7 @@ errhand:
         Lv = -4
         If MyTesting = True Then Stop : Lv = -2 : Resume
         DoErrorsNoReturn(Msg, "ERROR" & t & t & t & Msg,
-            MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+            MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 
 #End Region ' SERIALIZED ARRAY TO VB ARRAY S/P End

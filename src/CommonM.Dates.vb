@@ -204,7 +204,7 @@ ErrorHandler:
             Stop
             Resume
         End If
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         ' After the report, control rejoins the normal exit. FixDate keeps whatever value it held
         ' when the error occurred, which is False unless it had already been set.
         Resume ExitFunction

@@ -246,7 +246,7 @@ derror:
         Ern = Err.Number : Erd = Err.Description
         Msg = "Close Err Log Err=" & Ern & " hex(" & Hex(Ern) & ") " & Erd
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturn(Msg, Warning, MsgYesNo, vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, Warning, MsgYesNo, vbYesNo, MsgBoxResult.No, False, False, True, True)
     End Sub
 
     ''' <summary>
@@ -426,7 +426,7 @@ derror:
     ''' </summary>
     Public Function DoErrorsNoReturnStdFix(ByRef pMsg As String, ByRef pErrCode As String,
                                     Optional ByRef pMsgYesNo As String = "YES to Fix, NO to Skip, Cancel to STOP Import",
-                                    Optional ByRef pVbYesNo As MsgBoxStyle = MsgBoxStyle.YesNo, Optional ByRef pTermOn As Short = 7, Optional ByRef pForce As Boolean = False, Optional ByRef pUseMyBox As Boolean = False,
+                                    Optional ByRef pVbYesNo As MsgBoxStyle = MsgBoxStyle.YesNo, Optional ByRef pTermOn As Short = MsgBoxResult.No, Optional ByRef pForce As Boolean = False, Optional ByRef pUseMyBox As Boolean = False,
                                     Optional ByRef pDoDontAsk As Boolean = True, Optional ByRef pRetBDefault As Short = MsgBoxResult.Ok, Optional ByRef pSetSkip As Boolean = True) As Boolean
         Dim TempMsg$
         Msg &= vbNewLine & "Rec#=" & InCntWorkingOn & ", Name=" & TheName & " "
@@ -440,7 +440,7 @@ derror:
     ''' </summary>
     Public Function DoErrorsNoReturnStd(ByRef pMsg As String, ByRef pErrCode As String,
                                         Optional ByRef pMsgYesNo As String = "YES to continue, NO to terminate",
-                                        Optional ByRef pVbYesNo As MsgBoxStyle = MsgBoxStyle.YesNo, Optional ByRef pTermOn As Short = 7, Optional ByRef pForce As Boolean = False, Optional ByRef pUseMyBox As Boolean = False,
+                                        Optional ByRef pVbYesNo As MsgBoxStyle = MsgBoxStyle.YesNo, Optional ByRef pTermOn As Short = MsgBoxResult.No, Optional ByRef pForce As Boolean = False, Optional ByRef pUseMyBox As Boolean = False,
                                         Optional ByRef pDoDontAsk As Boolean = True, Optional ByRef pRetBDefault As Object = 1, Optional ByRef pSetSkip As Boolean = True) As Boolean
         Dim TempMsg$
         ' Msg is module-level, so this context is appended to whatever text the caller left in it.

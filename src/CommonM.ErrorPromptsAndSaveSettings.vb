@@ -19,7 +19,7 @@ Partial Module CommonM
   
     Function DoErrorsNoReturnStdCancel(ByRef pMsg As String, ByRef pErrCode As String,
      Optional ByRef pMsgYesNo As String = "YES to continue, NO to terminate, Cancel to cancel operation", Optional ByRef pVbYesNo As MsgBoxStyle = MsgBoxStyle.YesNoCancel,
-     Optional ByRef pTermOn As Short = 7, Optional ByRef pForce As Boolean = False, Optional ByRef pUseMyBox As Boolean = False, Optional ByRef pDoDontAsk As Boolean = True,
+     Optional ByRef pTermOn As Short = MsgBoxResult.No, Optional ByRef pForce As Boolean = False, Optional ByRef pUseMyBox As Boolean = False, Optional ByRef pDoDontAsk As Boolean = True,
      Optional ByRef pRetBDefault As Short = 1,
      Optional ByRef pSetSkip As Boolean = True) As Boolean
         ' Appends record number and name to the shared Msg buffer; the prompt itself is built from
@@ -34,7 +34,7 @@ Partial Module CommonM
     End Function
     Function DoErrorsNoReturnCancel(ByRef pMsg1 As String,
                                     ByRef pMsg2 As String, Optional ByRef pMsgYesNo As String = "YES to continue, NO to terminate, Cancel to cancel operation",
-                                    Optional ByRef pVbYesNo As MsgBoxStyle = MsgBoxStyle.YesNo, Optional ByRef pTermOn As Short = 7,
+                                    Optional ByRef pVbYesNo As MsgBoxStyle = MsgBoxStyle.YesNo, Optional ByRef pTermOn As Short = MsgBoxResult.No,
                                     Optional ByRef pForce As Boolean = False, Optional ByRef pUseMyBox As Boolean = False,
                                     Optional ByRef pDoDontAsk As Boolean = True,
                                     Optional ByRef pSetSkip As Boolean = True) As Boolean
@@ -44,7 +44,7 @@ Partial Module CommonM
     End Function
     Function DoErrorsNoReturnCancelStop(ByRef pMsg1 As String,
                                         ByRef pMsg2 As String, Optional ByRef pMsgYesNo As String = "YES to continue, NO to terminate, Cancel to cancel operation",
-                                        Optional ByRef pVbYesNo As MsgBoxStyle = MsgBoxStyle.YesNo, Optional ByRef pTermOn As Short = 7,
+                                        Optional ByRef pVbYesNo As MsgBoxStyle = MsgBoxStyle.YesNo, Optional ByRef pTermOn As Short = MsgBoxResult.No,
                                         Optional ByRef pForce As Boolean = False, Optional ByRef pUseMyBox As Boolean = False,
                                         Optional ByRef pDoDontAsk As Boolean = True,
                                         Optional ByRef pSetSkip As Boolean = True) As Boolean
@@ -52,7 +52,7 @@ Partial Module CommonM
         Return DoErrorsNoReturn(pMsg1, pMsg2, pMsgYesNo, MsgBoxStyle.YesNoCancel, pTermOn, pForce, False, True, pSetSkip)
     End Function
     Function DoErrorsNoReturn(ByRef pMsg1 As String, ByRef pMsg2 As String, Optional ByRef pMsgYesNo As String = "YES to continue, NO to terminate",
-                              Optional ByRef pVbYesNo As MsgBoxStyle = MsgBoxStyle.YesNo, Optional ByRef pTermOn As Short = 7,
+                              Optional ByRef pVbYesNo As MsgBoxStyle = MsgBoxStyle.YesNo, Optional ByRef pTermOn As Short = MsgBoxResult.No,
                               Optional ByRef pForce As Boolean = False, Optional ByRef pUseMyBox As Boolean = False,
                               Optional ByRef pDoDontAsk As Boolean = True, Optional ByRef pSetSkip As Boolean = True) As Boolean
         fnDebug("Do Errors No Return Entered " & pMsg2, 5, False, True, True)
@@ -62,7 +62,7 @@ Partial Module CommonM
             ' The debug text gets tabs in place of line breaks; the function returns the result of
             ' the last DoErrors pass.
             DoErrorsNoReturn = DoErrors(pMsg1 & NL & pMsgYesNo, pVbYesNo, Replace(pMsg2, NL, vbTab), pForce, pUseMyBox, pDoDontAsk, True, pSetSkip) 'Second Arg is the Secondary Debug
-            ' With the default pTermOn of 7 (MsgBoxResult.No), a Yes or Cancel answer leaves the
+            ' With the default pTermOn, MsgBoxResult.No, a Yes or Cancel answer leaves the
             ' loop.
             If retB <> pTermOn Then Exit Do
             retB = MsgBox("Are you sure you want to terminate?", MsgBoxStyle.YesNo)

@@ -68,7 +68,7 @@ Label0:
             Exit Function : Resume
         End If
 
-        DoErrorsNoReturn(Msg, "ERROR" & t & InCntWorkingOn & Ts2 & InCnt - 1 & Ts3 & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & t & InCntWorkingOn & Ts2 & InCnt - 1 & Ts3 & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 
     ''' <summary>
@@ -182,7 +182,7 @@ Label6:
 
             fnDebug(Msg, 5, False, True, True)
 
-            DoErrorsNoReturn(Msg, "INFO" & t & t & t & Msg & " " & WhereAT, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "INFO" & t & t & t & Msg & " " & WhereAT, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
             Return False
         End With
@@ -204,7 +204,7 @@ Label6:
         If pIndex > Cnt Then
             If MyTesting Then Stop
             Msg = "Collection item # > count - cache cannot be loaded " & pID
-            DoErrorsNoReturn(Msg, ErrorToString() & Ts3 & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, ErrorToString() & Ts3 & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Exit Function
         Else
             pCol.Remove(pIndex)
@@ -419,7 +419,7 @@ Label0:
         End If
         Msg = "Could not create/copy program files data to Shared Docs. Using Program Files." & NL & Msg
         ProdPath = LorveTorProductProgramFiles
-        DoErrorsNoReturn(Msg, "CRITICAL" & t & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & t & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Exit Function
     End Function
 

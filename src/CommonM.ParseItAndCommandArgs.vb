@@ -114,7 +114,7 @@ DoErr1:
         If MyTesting = True Then Stop : Resume
 
 
-        DoErrorsNoReturnStd(Msg, Crit, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, Crit, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 
     End Function
 
@@ -151,7 +151,7 @@ DoErr:
         If MyTesting = True Then Stop : Resume
 
 
-        DoErrorsNoReturnStd(Msg, Crit, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, Crit, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 
         ' Returns retStat9, which is still False when the error came before ParseCSV set it.
         Resume DoExit
@@ -391,7 +391,7 @@ DoErr1:
         Msg = "Do Command Args  Err=" & Ern & " " & Erd
         If MyTesting = True Then Stop : Resume
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "ERROR" & t & t & t & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & t & t & t & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume DoErr
 
     End Function
@@ -505,7 +505,7 @@ DoErr1:
 
         Msg = "Do Browse Err=" & Ern & " " & Erd
         If MyTesting = True Then Stop : Resume
-        DoErrorsNoReturnStd(Msg, Crit, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, Crit, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 
         ctlCDOpen = Nothing
     End Function

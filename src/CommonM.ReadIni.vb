@@ -794,7 +794,7 @@ FillCombo:
                                                     dtp.Value = CDate(KeyVal)
                                                 Else
                                                     Msg = ("invalid date/time" & " (" & KeyVal & ") in " & hdl)
-                                                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                                                 End If
                                             End If
                                             GoTo EndProcessGroup
@@ -860,7 +860,7 @@ EndOfFN:
             If UnKWndx <> "" Then
                 Msg = ("The following ini KeyWords were not found. Usaully occurs when updating a version of this program and the settings have changed - YOU SHOULD CHECK YOUR SETTINGS. Continue?" _
                         & NL & NL & "Normal response is YES." & NL & "This message will not appear again if you do a Save Settings" & NL & NL & UnKWndx)
-                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             End If
 
             If ErrMsg <> "" Then
@@ -870,7 +870,7 @@ EndOfFN:
                     If Cfound >= 20 Then
                         Msg &= NL & "Only the first " & CStr(Cfound) & " were shown"
                     End If
-                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 End If
             End If
 
@@ -879,7 +879,7 @@ EndOfFN:
                 If Cfound >= 20 Then
                     Msg &= NL & "Only the first " & CStr(Cfound) & " were shown"
                 End If
-                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             End If
 
         Else
@@ -940,7 +940,7 @@ Ehandler:
 
         ' Error 53 returns False without any message.
         If Ern = 53 Then Return False
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         ' Other errors are shown, then resume at EndOfProcessNG to log and leave with the result
         ' set so far.

@@ -136,7 +136,7 @@ ErrTryAgain:
 
         If fik < 0 Then
             Msg = "unable to save the settings, Form ndx is negative (" & CStr(fik) & ") "
-            DoErrorsNoReturn(ErrorC, Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(ErrorC, Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Exit Sub
         End If
 
@@ -411,7 +411,7 @@ ErrHand:
         End If
 
         ' All other errors are passed to DoErrorsNoReturn with a Yes/No continue prompt.
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         Exit Sub
 

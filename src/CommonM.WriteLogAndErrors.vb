@@ -156,7 +156,7 @@ ErrorHandler:
             ' In testing, Resume re-runs the statement that failed once the debugger continues.
             Debugger.Break() : Resume
         End If
-        DoErrorsNoReturn(Msg, "CRITICAL" & t & Msg, MsgYesNo, MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & t & Msg, MsgYesNo, MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Sub
 
     ''' <summary>

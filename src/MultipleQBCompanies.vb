@@ -338,7 +338,7 @@ RecComplete:
                 CompaniesFileLoad = False ' do not allow a default
                 Msg = "The following records were incomplete " & vbCrLf & BarS1
                 pOutReason = pOutReason & Msg
-                DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 If retB = MsgBoxResult.Cancel Then
                     FormMain.lblMsg.Text = "Canceled " & Msg
                     pOutReason = Msg
@@ -353,7 +353,7 @@ RecComplete:
                 CompaniesFileLoad = False ' do not allow a default
                 Msg = "The following folders and/or QuickBooks Full File Names were NOT FOUND" & vbCrLf & BarS2
                 pOutReason = pOutReason & Msg
-                DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 If retB = MsgBoxResult.Cancel Then
                     FormMain.lblMsg.Text = "Canceled " & Msg
                     pOutReason = FormMain.lblMsg.Text
@@ -380,7 +380,7 @@ Err_:
             Stop : Resume
         End If
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No)
         Resume Exit_
     End Function
     ''' <summary>
@@ -583,7 +583,7 @@ Err_:
         If MyTesting Then
             Stop
         End If
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No)
         Exit Function
     End Function
     ''' <summary>
@@ -765,7 +765,7 @@ CompFnd:
                 If QBCompanySelectedFromForm <> QBCompanyName Then
                     If MyTesting Then Stop
                     Msg = "Different Company Name opened=" & QBCompanyName & " expected= " & QBCompanySelectedFromForm
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, , , True)
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, , , True)
                     retB = -9000
                 Else
 
@@ -812,7 +812,7 @@ Err_:
             Stop : Resume
         End If
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No)
         Resume Exit_2
     End Function
     ''' <summary>

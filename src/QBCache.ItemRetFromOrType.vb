@@ -30,7 +30,7 @@ LocalErr:
         Resume NoItem
 NoItem:
         fnDebug(Msg, 5, False, True, True)
-        If pReportIfNone Then DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        If pReportIfNone Then DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         If pStopIfNone AndAlso MyTesting Then Stop
         Return Nothing
     End Function

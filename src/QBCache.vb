@@ -417,12 +417,12 @@ Module QBCache
                 ' continues reading after it.
                 If HdrAR(1) <> My.Application.Info.AssemblyName Then
                     Msg = "Cache Hdr not from this program " & HdrAR(1) & "Continue?"
-                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                 ElseIf QBCompanyName <> HdrAR(4) Or QBCompanyFileNameCurr <> HdrAR(2) Then
                     ' The company name is compared with field 4 and the company file name with
                     ' field 2, the positions where WriteQBCacheFromAR writes them.
                     Msg = "Cache Hdr Company name or file name does not match " & vbCrLf & "Company Names QuickBooks / Cache File " & QBCompanyName & "/" & HdrAR(4) & vbCrLf & "File Names QuickBooks / Cache File " & QBCompanyFileNameCurr & "/" & HdrAR(2) & vbCrLf & "Continue with getting cache? (No will Terminate), or Cancel Cache input "
-                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, True, False, True, True)
+                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, True, False, True, True)
 
                     ' Cancel stops the load but leaves the cache enabled. Any answer other than
                     ' Yes or Cancel also stops the load, and in addition clears the cache checkbox
@@ -521,7 +521,7 @@ LocalErr:
 
         If tFn > 0 Then FileClose(tFn)
 
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 
@@ -652,7 +652,7 @@ LocalErr:
             Resume
         End If
 
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 
@@ -727,7 +727,7 @@ LocalErr:
             Resume
         End If
 
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 
@@ -785,7 +785,7 @@ LocalErr:
             Resume
         End If
 
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 
@@ -917,7 +917,7 @@ LocalErr:
 
             Msg = "Another Process has locked a cache file. YES AFTER is is released or No to terminate" & vbCrLf & Msg
 
-            Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, True, False, True, True)
+            Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, True, False, True, True)
 
             Resume
 
@@ -927,7 +927,7 @@ LocalErr:
                 Stop
             End If
             If Fileoutnum > 0 Then FileClose(Fileoutnum)
-            Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, True, False, True, True)
+            Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, True, False, True, True)
 
         End If
 
@@ -1007,7 +1007,7 @@ LocalErr:
             Resume
         End If
 
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 
@@ -1088,7 +1088,7 @@ LocalErr:
             Resume
         End If
 
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
         GetIIFInvTypeFromOrir = ""
 
@@ -1351,7 +1351,7 @@ LocalErr:
             Resume
         End If
 
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
 
 exitSub:
@@ -1600,7 +1600,7 @@ LocalErr:
             Resume
         End If
 
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
 
 exitSub:
@@ -1672,7 +1672,7 @@ LocalErr:
             Resume
         End If
 
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 
@@ -2038,7 +2038,7 @@ LocalErr:
             Resume
         End If
 
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 

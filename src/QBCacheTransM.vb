@@ -142,7 +142,7 @@ ErrorHandler:
             Stop
             Resume
         End If
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
     Public Function CacheTransInvoiceLoadTable(Optional ByRef pConfirmed As Object = False) As Boolean
     End Function
@@ -199,7 +199,7 @@ ErrorHandler:
             Resume
         End If
         Msg = "Trans Cache Disabled due to error " & vbCrLf & Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume ExitRtn
     End Function
 
@@ -245,7 +245,7 @@ ErrorHandler:
         End If
         ' After this warning the function returns False and InvoicePtr has not moved.
         Msg = Msg & vbCrLf & vbCrLf & "Invoice Caching is being DISABLED" & vbCrLf & vbCrLf
-        DoErrorsNoReturnCancel(Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 #End Region
 

@@ -227,7 +227,7 @@ Module ReceivePaymentsModule
                 If FormMain.chkInvoiceAutoRefNotFndIsErr.Checked Then
                     pOutReason = "Invoice Payment Number (" & PaymentRefNo & ") was not found from Invoice ref# (" & TheRefNo & ") Amt=" & TheAmt & " Record#=" & InCntWorkingOn
                     FormMain.lblMsg.Text = pOutReason
-                    DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheRefNo & vbTab & pOutReason & vbCrLf & vbCrLf, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheRefNo & vbTab & pOutReason & vbCrLf & vbCrLf, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     GoTo DoExit
                 End If
                 If FormMain.chkInvoiceAutoRefNotFndLeave.Checked Then
@@ -302,7 +302,7 @@ ErrorHandler:
         Erd = Err.Description
         pOutReason = "Do Invoices Auto Apply Err=" & Ern & " " & Erd
         If MyTesting Then Stop
-        DoErrorsNoReturnCancelStop(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancelStop(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume DoExit
     End Function
 
@@ -349,7 +349,7 @@ ErrorHandler:
         fnDebug(pOutReason, 5, False, True, True)
         ' When testing, Stop breaks into the debugger and Resume retries the failing line.
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturnCancelStop(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancelStop(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume DoExit
     End Function
 
@@ -407,7 +407,7 @@ ErrorHandler:
         pOutReason = "Do Invoices Auto Apply Sort First Err=" & Ern & " " & Erd
         fnDebug(pOutReason, 5, False, True, True)
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturnCancelStop(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancelStop(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume DoExit
     End Function
 
@@ -455,7 +455,7 @@ ErrorHandler:
         ' When testing, Stop breaks into the debugger and the function then exits without the
         ' report.
         If MyTesting Then Stop : Exit Function
-        DoErrorsNoReturnCancelStop(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancelStop(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume DoExit
     End Function
 End Module

@@ -15,13 +15,13 @@ Partial Friend Class frmMain
 			Msg = "Bill cannot be done - no name in Trns"
 			' The logged text is tab-separated, with the input record counter InCnt in the second
 			' field.
-			DoErrorsNoReturn(msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+			DoErrorsNoReturn(msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 			GoTo DoSPLProc0174
 		End If
 		
 		If Not VendorQuerySub(TrnsFlds(tNdxAR(pgmFName)), "", "", ENActiveStatus.asAll, Nothing, Nothing, "", "", "", "", "") Then
 			Msg = "Vendor for Bill Not found, Vendor=" & TrnsFlds(tNdxAR(pgmFName)) & ", rec#=" & InCnt
-			DoErrorsNoReturn(msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+			DoErrorsNoReturn(msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 			
 			GoTo DoSPLProc0174
 		End If
@@ -199,7 +199,7 @@ TransQuerySub_Error:
 			Resume 'for debug
 		End If
 		pOutReason = Msg
-		DoErrorsNoReturnStd(msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+		DoErrorsNoReturnStd(msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 		
 		' Resuming at the exit keeps the debug log; the function then returns False unless it had
 		' already been set True.
@@ -316,7 +316,7 @@ TransQuerySub_Error:
 			If (Not TxIn) OrElse (Name = "") Then
 				Msg = "Duplicate " & tType & " Number " & pNo & ", Name=" & Name & ", rec#=" & InCnt - 1
 				DupTxt = SeverityTxt & vbTab & pNo & vbTab & vbTab & Msg
-				DoErrorsNoReturn(msg, DupTxt, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+				DoErrorsNoReturn(msg, DupTxt, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
 				If retB = MsgBoxResult.Cancel Then 'Cancel 'no return b/c I want to save the button click to globals to handle
 					lblMsg.Text = "Operation Canceled (DDC123)"
 					SetCtls(1)
@@ -381,7 +381,7 @@ DoDupCheck_Error:
 		End If
 		' Runtime errors are reported as CRITICAL, then the code resumes at the exit so the result
 		' logged is whatever DoDupCheck held.
-		DoErrorsNoReturnStd(msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+		DoErrorsNoReturnStd(msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 		
 		Resume DoDupCheckX
 	End Function

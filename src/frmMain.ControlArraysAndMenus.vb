@@ -223,7 +223,7 @@ ERROR_Renamed:
         ' In testing mode execution breaks into the debugger and retries the failing line;
         ' otherwise the error goes to DoErrorsNoReturn with a yes/no prompt.
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Sub
     Function GetValueNames() As String()
 

@@ -20,7 +20,7 @@ Partial Friend Class frmMain
         If Len(n) = 0 Then Exit Sub
         If Not IsNumeric(n) Then
             Msg = "Non numeric index rec=" & InCnt
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Else
             Indx = CInt(Val(n))
             GetIfThere(n, sNdxAR, fCUSTOMER, Flds, False, 0, False, True, True, True, True)

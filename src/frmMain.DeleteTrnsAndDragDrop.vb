@@ -365,7 +365,7 @@ ErrHand:
         pOutReason = "Do Delete From Log Err=" & Ern & " " & Erd
         ' In testing mode execution stops and Resume retries the failing statement.
         If MyTesting Then Stop : Resume
-        Call DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCnt & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, True, False, True, True)
+        Call DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCnt & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, True, False, True, True)
         Resume Finished
     End Function
     ''' <summary>

@@ -53,7 +53,7 @@ Partial Friend Class frmMain
         If cboZeroTaxItem.Text = "" And PaySalesTax > -1 And DoSalesTax And DoingQBOE = False Then
             Msg = "Zero Sales Tax Item Missing and may be required for proper tax Calculations"
             DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", _
-            MsgBoxStyle.YesNo, 7, False, False, True, True)
+            MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             If retB = MsgBoxResult.Cancel Then
                 lblMsg.Text = "User Cancelled " & Msg
             End If
@@ -130,7 +130,7 @@ Partial Friend Class frmMain
                 If My.Computer.FileSystem.FileExists(DT) = False Then
                     Msg = "Custom Field dictionary file not found " & vbNewLine & DT & vbNewLine
                     DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", _
-                    MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Import terminated (CGO1386)"
                         GoTo L4
@@ -450,7 +450,7 @@ Partial Friend Class frmMain
         ' it.
         If bInTrns Then
             Msg = "Last Trans missing ENDTRNS will process it, rec#" & InCnt
-            DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             If retB = MsgBoxResult.Cancel Then
                 lblMsg.Text = "Import canceled (PDI1457)"
                 FileClose(1)
@@ -536,7 +536,7 @@ Partial Friend Class frmMain
             WriteErr(ErrMsg, False, False)
             fnDebug(ErrMsg, 5, False, True, True)
 
-            DoErrorsNoReturn(ErrMsg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(ErrMsg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         End If
 
         lblMsg.Text = "Complete File =" & Fn & " Trans =" & CStr(TheCountsAR(2)) & ", records in file = " & CStr(InCnt) & _
@@ -596,7 +596,7 @@ L5:
         ' through L4.
         If Ern = 70 Then
             Msg = "A file is locked by another process. Please free the file then YES or NO to TERMINATE" & vbNewLine & WhereAT
-            DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             If retB = MsgBoxResult.Cancel Then
                 lblMsg.Text = "Canceled (PDIT01844)"
                 Resume L4
@@ -612,7 +612,7 @@ L5:
         If Ern = 53 Then
             Msg = "The file was not found. Please try again" & vbNewLine & vbNewLine & Msg & vbNewLine & vbNewLine & TheFFN
             filIIF.Refresh()
-            DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             If retB = MsgBoxResult.Cancel Then
                 lblMsg.Text = "Canceled (PDIT01844)"
                 Resume L4
@@ -630,7 +630,7 @@ L5:
         If Ern = 1030 Then Resume Next
         ' Any other error is reported, the handles are closed, and the run ends through L4 with
         ' DoIt False.
-        DoErrorsNoReturn(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         FileClose(1)
         If GenTextStream IsNot Nothing Then
             GenTextStream.Close()

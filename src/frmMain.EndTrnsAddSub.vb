@@ -119,7 +119,7 @@ Partial Friend Class frmMain
                                             ' Cancel aborts the import through InvDone. Both Yes
                                             ' and No skip this record through Jump1, so the
                                             ' matched record is not posted on either answer.
-                                            CommonM.DoErrorsNoReturn(MsgTerm, NBS & Chr(9) & CommonM.InCnt & Chr(9) & TrnLineAmtStr & Chr(9) & MsgTerm, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                                            CommonM.DoErrorsNoReturn(MsgTerm, NBS & Chr(9) & CommonM.InCnt & Chr(9) & TrnLineAmtStr & Chr(9) & MsgTerm, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                                             If CommonM.retB = MsgBoxResult.Cancel Then
                                                 lblMsg.Text = "Operation Aborted (2929A)"
                                                 SetCtls(True)
@@ -195,7 +195,7 @@ Partial Friend Class frmMain
             ' as they are here.
             If CommonM.D2 <> 0 Then
                 ET = ET & ", Amt=" & VB6.Format(CommonM.D2, "0.00") & " date=" & aIIFImporterM.TheDate
-                CommonM.DoErrorsNoReturn(ET, "WARNING" & Chr(9) & CommonM.InCnt & Chr(9) & Format(CommonM.D2, "0.00") & Chr(9) & ET, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                CommonM.DoErrorsNoReturn(ET, "WARNING" & Chr(9) & CommonM.InCnt & Chr(9) & Format(CommonM.D2, "0.00") & Chr(9) & ET, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                 ' ReDim to a single slot drops every vendor-credit entry, so the next bill
                 ' payment starts with none.
                 aIIFImporterM.BpVcPtr = 0
@@ -307,7 +307,7 @@ AddSplAmt:
                     ' on to post the unbalanced transaction.
                     If Not aIIFImporterM.FormMain.chkTransBalanceDontCheck.Checked Then
                         pOutReason = "Trans is out of balance, TRNS amount=" & FoundStr & " SPLs amount=" & Format(TotalSplAmtSplword, CommonM.FormatAmt) & " Diff=" & Format(TotSplAmt, CommonM.FormatAmt) & " rec#=" & CommonM.InCntWorkingOn
-                        CommonM.DoErrorsNoReturnCancelStop(pOutReason, "WARNING" & Chr(9) & CommonM.InCntWorkingOn & Chr(9) & aIIFImporterM.TheName & Chr(9) & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        CommonM.DoErrorsNoReturnCancelStop(pOutReason, "WARNING" & Chr(9) & CommonM.InCntWorkingOn & Chr(9) & aIIFImporterM.TheName & Chr(9) & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                     End If
 
@@ -348,7 +348,7 @@ Jump2:
                 SavedResponse = qbCommon.Response
                 If aIIFImporterM.TxnDelSub(aIIFImporterM.TermsDiscountCMTxnID, ENTxnDelType.tdtCreditMemo, CommonM.InCnt, "") = False Then
                     MsgTerm = "Payment Credit Memo was not able to be deleted "
-                    CommonM.DoErrorsNoReturnStd(MsgTerm, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+                    CommonM.DoErrorsNoReturnStd(MsgTerm, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
                     If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                 Else
                     CommonM.TheCountsAR(11) = CommonM.TheCountsAR(11) + 1
@@ -734,7 +734,7 @@ Jump2:
 
                         ' Only a Yes answer resends; No skips the record and Cancel stops the
                         ' import.
-                        CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                        CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                         If CommonM.retB = MsgBoxResult.Cancel Then
                             SetCtls(True)
                             lblMsg.Text = "Operation Stopped (221)"
@@ -788,7 +788,7 @@ Jump2:
                             My.Computer.Clipboard.SetText(FoundAdrs2)
                         End If
 
-                        CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                        CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                         If CommonM.retB = MsgBoxResult.Cancel Then
                             SetCtls(True)
                             lblMsg.Text = "Operation Stopped (221)"
@@ -842,7 +842,7 @@ Jump2:
                             My.Computer.Clipboard.SetText(FoundAdrs2)
                         End If
 
-                        CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                        CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                         If CommonM.retB = MsgBoxResult.Cancel Then
                             SetCtls(True)
                             lblMsg.Text = "Operation Stopped (221)"
@@ -888,7 +888,7 @@ Jump2:
                                 My.Computer.Clipboard.SetText(FoundAdrs2)
                             End If
 
-                            CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                            CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                             If CommonM.retB = MsgBoxResult.Cancel Then
                                 SetCtls(True)
                                 lblMsg.Text = "Operation Stopped (221)"
@@ -901,7 +901,7 @@ Jump2:
                             If chkDynaAddShipMethod.Checked = True Then
                                 If Not qbCommon.ShipMethodAddSub(FoundAdrs2) Then
                                     MsgTerm = "Add Function for ShipMetod of (" & FoundAdrs2 & ") did not work - YES after it is fixed in " & CommonM.AccntAP & "manually or NO to contintue, CANCEL to abort "
-                                    CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                                    CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                                     If CommonM.retB = MsgBoxResult.Cancel Then
                                         SetCtls(True)
                                         lblMsg.Text = "Operation aborted (32123)"
@@ -938,7 +938,7 @@ Jump2:
                                 My.Computer.Clipboard.SetText(FoundAdrs2)
                             End If
 
-                            CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                            CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "YES to Fix, NO to Skip, Cancel to STOP Import", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                             If CommonM.retB = MsgBoxResult.Cancel Then
                                 SetCtls(True)
                                 lblMsg.Text = "Operation Stopped (221)"
@@ -950,7 +950,7 @@ Jump2:
                         Else
                             If Not qbCommon.PaymentMethodAddSub(FoundAdrs2, True) Then
                                 MsgTerm = "Add Function for PaymentMetod of (" & FoundAdrs2 & ") did not work - YES after it is fixed in " & CommonM.AccntAP & "manually or NO to contintue, CANCEL to abort "
-                                CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                                CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm & Chr(9) & FoundAdrs2, "", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                                 If CommonM.retB = MsgBoxResult.Cancel Then
                                     SetCtls(True)
                                     lblMsg.Text = "Operation aborted (32123)"
@@ -1191,7 +1191,7 @@ Jump2:
                 ' told, and only Cancel stops the record.
                 If qbCommon.TrnsObj.txnid Is Nothing Then
                     MsgTerm = "Unable to set to cleared - QuickBooks did not return txnid trns type=" & DSStr & " name=" & aIIFImporterM.TheName & " rec#=" & CommonM.InCntWorkingOn
-                    CommonM.DoErrorsNoReturnCancelStop(MsgTerm, "ERROR" & Chr(9) & CommonM.InCntWorkingOn & Chr(9) & aIIFImporterM.TheName & Chr(9) & MsgTerm, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    CommonM.DoErrorsNoReturnCancelStop(MsgTerm, "ERROR" & Chr(9) & CommonM.InCntWorkingOn & Chr(9) & aIIFImporterM.TheName & Chr(9) & MsgTerm, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                 Else
                     CheckRefNo = qbCommon.TrnsObj.TxnID.GetValue
@@ -1200,7 +1200,7 @@ Jump2:
                         ' failure is reported the same way, and only Cancel stops the record.
                         If qbCommon.ClearedStatusModSub(CheckRefNo, "", 0) = False Then
                             MsgTerm = "Unable to set to cleared - attempt failed trns type=" & DSStr & " name=" & aIIFImporterM.TheName & " rec#=" & CommonM.InCntWorkingOn
-                            CommonM.DoErrorsNoReturnCancelStop(MsgTerm, "ERROR" & Chr(9) & CommonM.InCntWorkingOn & Chr(9) & aIIFImporterM.TheName & Chr(9) & MsgTerm, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                            CommonM.DoErrorsNoReturnCancelStop(MsgTerm, "ERROR" & Chr(9) & CommonM.InCntWorkingOn & Chr(9) & aIIFImporterM.TheName & Chr(9) & MsgTerm, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                             If CommonM.retB = MsgBoxResult.Cancel Then GoTo InvDone
                         End If
                     End If
@@ -1318,7 +1318,7 @@ NoAutoClrd:
                             ' With chkIgnoreTaxWarnings or chkQBCalcsTax ticked, the mismatch
                             ' is only written as INFO, without a prompt.
                             If chkIgnoreTaxWarnings.Checked = False AndAlso chkQBCalcsTax.Checked = False Then
-                                CommonM.DoErrorsNoReturnStdCancel(MsgTerm, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+                                CommonM.DoErrorsNoReturnStdCancel(MsgTerm, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
                                 If CommonM.retB = MsgBoxResult.Cancel Then
                                     lblMsg.Text = "Canceled (ETAS06038)"
                                     GoTo InvDone
@@ -1347,7 +1347,7 @@ NoAutoClrd:
                                 CommonM.WriteLog(MsgTerm, False, False, "", "", "", "", "", "")
 
                             Else
-                                CommonM.DoErrorsNoReturnStdCancel(MsgTerm, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+                                CommonM.DoErrorsNoReturnStdCancel(MsgTerm, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
                                 If CommonM.retB = MsgBoxResult.Cancel Then
                                     lblMsg.Text = "Canceled (ETAS06038)"
                                     GoTo InvDone
@@ -1443,7 +1443,7 @@ NoAutoClrd:
                 If qbCommon.StatusCode = 0 Then
                     If chkCheckOrderTotal.Checked = True Then
                         MsgTerm = "File TRNS amount does not equal amount returned from " & CommonM.AccntAP & ", TRNS=" & CommonHeaderM.TrnsFlds(CommonHeaderM.tNdxAR(CommonHeaderM.pgmfAMOUNT)) & " " & CommonM.AccntAP & "=" & VB6.Format(TotAmtDbl, "#,##0.00") & ", Dif=" & VB6.Format(CommonM.D2, "#,##0.00") & ", rec#=" & CommonM.InCnt & ", name=" & aIIFImporterM.TheName
-                        CommonM.DoErrorsNoReturnStdCancel(MsgTerm, "WARNING" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+                        CommonM.DoErrorsNoReturnStdCancel(MsgTerm, "WARNING" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
                         If CommonM.retB = MsgBoxResult.Cancel Then
                             lblMsg.Text = "Operation Aborted (1929A)"
                             SetCtls(True)
@@ -1548,7 +1548,7 @@ EndTrnsAddSubErr:
             CommonM.bClipBoardDisabled = True
             MsgTerm = "ClipBoard error - being disabled" & vbCrLf & MsgTerm
 
-            CommonM.DoErrorsNoReturn(MsgTerm, "WARNING" & Chr(9) & Chr(9) & Chr(9) & Chr(9) & MsgTerm, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            CommonM.DoErrorsNoReturn(MsgTerm, "WARNING" & Chr(9) & Chr(9) & Chr(9) & Chr(9) & MsgTerm, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Resume Next
         End If
 
@@ -1561,13 +1561,13 @@ EndTrnsAddSubErr:
             CommonM.fnDebug(qbCommon.ResponseMsgSet.ToXMLString(), 5, False, True, True)
         End If
 
-        CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        CommonM.DoErrorsNoReturn(MsgTerm, "ERROR" & Chr(9) & CommonM.InCnt & Chr(9) & Chr(9) & MsgTerm, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         If CommonM.Ern = 521 Then
             CommonM.bClipBoardDisabled = True
             MsgTerm = "ClipBoard error - being disabled" & vbCrLf & MsgTerm
 
-            CommonM.DoErrorsNoReturn(MsgTerm, "WARNING" & Chr(9) & Chr(9) & Chr(9) & Chr(9) & MsgTerm, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            CommonM.DoErrorsNoReturn(MsgTerm, "WARNING" & Chr(9) & Chr(9) & Chr(9) & Chr(9) & MsgTerm, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Resume Next
         End If
 

@@ -112,7 +112,7 @@ Partial Friend Class frmMain
 
         DoErrorsNoReturn(Msg, ShortMsgF, "YES to Fix, NO to Skip, Cancel to STOP Import" _
                                      , MsgBoxStyle.YesNoCancel _
-                            , 7, False, False, True, True)
+                            , MsgBoxResult.No, False, False, True, True)
         ' An answer other than Cancel, Yes or No falls through the If to SkipIt, giving
         ' "SkipAndExit".
         If retB = MsgBoxResult.Cancel Then
@@ -350,7 +350,7 @@ LocalError:
         DoErrorsNoReturn(Msg, "INFO" & vbTab & InCnt & vbTab & qbCommon.CustNm & vbTab & Msg _
                          , "YES to continue, NO to terminate" _
                          , MsgBoxStyle.YesNo _
-                         , 7, False, False, True, True)
+                         , MsgBoxResult.No, False, False, True, True)
     End Function
 
     ''' <summary>
@@ -526,7 +526,7 @@ LocalError:
         If MyTesting Then Stop : Resume
         DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate" _
                             , MsgBoxStyle.YesNo _
-                            , 7, False, False, True, 1, True)
+                            , MsgBoxResult.No, False, False, True, 1, True)
     End Function
 
 End Class

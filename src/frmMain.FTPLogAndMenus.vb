@@ -298,7 +298,7 @@ Partial Friend Class frmMain
 		' to retry.
 		If Ern = 70 Then
 			Msg = "Another process is using the file(s). Hit OK when it is freed" & vbCrLf & TheErrFFN & vbCrLf & "or" & newF & vbCrLf & Msg & vbCrLf
-			DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+			DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 			' A retB of 2 cancels the operation. Any other value lets Resume retry the statement
 			' that failed.
 			If retB = MsgBoxResult.Cancel Then
@@ -315,7 +315,7 @@ Partial Friend Class frmMain
 			Resume 
 		End If
 		' Every other error is reported as CRITICAL and then falls through to the exit label.
-		DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+		DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 		
 		mnuHelpSeeLogExit: 
 		
@@ -442,7 +442,7 @@ Partial Friend Class frmMain
 					If My.Computer.FileSystem.DirectoryExists(tFolder) = False Then
 						lblMsg.Text = "Move to folder is invalid " & tFolder
 						ans = lblMsg.Text
-						DoErrorsNoReturn(lblMsg.Text, "INFO" & vbTab & lblMsg.Text, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, True, False, True, True)
+						DoErrorsNoReturn(lblMsg.Text, "INFO" & vbTab & lblMsg.Text, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, True, False, True, True)
 						GoTo chkFolderMonitorExit
 					End If
 				End If

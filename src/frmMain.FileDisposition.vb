@@ -58,7 +58,7 @@ Partial Friend Class frmMain
                 ' In a monitor run the refusal is silent, and the file stays where it is.
                 If Not DoingMonitorRun Then
                     Msg = "Can not delete Input file " & FFN & " while there are errors or warnings or nothing imported"
-                    DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                 End If
                 WUBC = WUBC
                 GoTo Bye
@@ -77,7 +77,7 @@ Partial Friend Class frmMain
             If Len(FTarget) = 0 OrElse Not My.Computer.FileSystem.DirectoryExists(Replace(FTarget, "%qbn%", QBCompanyName)) Then
                 Msg = "Move to folder invalid " & Replace(FTarget, "%qbn%", QBCompanyName)
                 WriteErr("INFO" & vbTab & Msg, False, False)
-                DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                 WUBC = WUBC
                 GoTo Bye
             End If
@@ -106,7 +106,7 @@ Partial Friend Class frmMain
             If Len(FTarget) = 0 OrElse Not My.Computer.FileSystem.DirectoryExists(Replace(FTarget, "%qbn%", QBCompanyName)) Then
                 Msg = "Move to folder invalid " & Replace(FTarget, "%qbn%", QBCompanyName)
                 WriteErr("INFO" & vbTab & Msg, False, False)
-                DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                 WUBC = WUBC
                 GoTo Bye
             End If
@@ -210,7 +210,7 @@ Err_Renamed:
         ' Any other answer exits, returning False.
         If Ern = 70 Or Ern = 57 Then
             Msg = "A file is locked by another process. Please free the file then YES or NO to TERMINATE" & vbCrLf & WhereAT
-            DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
             If retB = vbCancel Then lblMsg.Text = "Canceled (PDIT01844)" : Resume Exit_Renamed
             If retB = vbYes Then Resume
             Resume Exit_Renamed
@@ -220,7 +220,7 @@ Err_Renamed:
             Msg = "The file was not found. Please try again" & vbCrLf & vbCrLf & Msg & vbCrLf & vbCrLf & TheFFN
             ' The file list is refreshed so that it matches the disk after the missing file.
             filIIF.Refresh()
-            DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
             If retB = vbCancel Then lblMsg.Text = "Canceled (PDIT01844)" : Resume Exit_Renamed
             ' No branch retries. Every answer leaves the function without reaching Bye.
             If retB = 1 OrElse retB = 0 Then Resume Exit_Renamed
@@ -235,7 +235,7 @@ Err_Renamed:
         fnDebug("Do File Disposition Err=" & Ern & " " & Erd, 5, False, True, True)
         ' Error 1030 resumes at the next statement and skips both the prompt and the cleanup.
         If Ern = 1030 Then Resume Next
-        DoErrorsNoReturn(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         ' File number 1 and the shared GenTextStream are closed, so their handles do not stay open
         ' after an unexpected failure.
         FileClose(1)

@@ -97,7 +97,7 @@ L1:
                     If Not My.Computer.FileSystem.DirectoryExists(MyFolder) Then
                         Msg = "Folder not found " & MyFolder
                         pOutReason = Msg
-                        DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, , , True)
+                        DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, , , True)
                         If retB = MsgBoxResult.Cancel Then
                             GoTo PFFExit            '// canceled
                         End If
@@ -146,7 +146,7 @@ L1:
                                 'jun 30,2014****
                                 If Not My.Computer.FileSystem.FileExists(QBCompFile) Then
                                     Msg = "QBW File not found " & vbCrLf & QBCompFile
-                                    DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7)
+                                    DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No)
                                     If retB = MsgBoxResult.Cancel Then
                                         lblMsg.Text = "Canceled (CPFF00842)"
                                         DoingFileMapRun = False
@@ -164,7 +164,7 @@ L1:
                                     StatusMessage = ""
                                     If QBOpen("", QBCompFile, ENOpenMode.omDontCare, ENConnectionType.ctLocalQBD, True, pOutReason) = False Then
                                         Msg = "Unable to open QuickBooks file " & vbCrLf & QBCompFile & vbCrLf & "Status=" & StatusCode & " " & StatusMessage & vbCrLf & "Err=" & Ern & " " & Erd & vbCrLf
-                                        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7)
+                                        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No)
                                         If retB = MsgBoxResult.Cancel Then
                                             lblMsg.Text = "Canceled (CPFF00847)"
                                             DoingFileMapRun = False
@@ -202,7 +202,7 @@ L1:
                                 FileToImport = MyFolder & FormInternal.filFind.Items(i)
                                 If Not My.Computer.FileSystem.DirectoryExists(MyFolder) Then
                                     Msg = "Folder not found " & vbCrLf & MyFolder
-                                    DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7)
+                                    DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No)
                                     If retB = MsgBoxResult.Cancel Then
                                         lblMsg.Text = "Canceled (CPFF00833)"
                                         DoingFileMapRun = False
@@ -279,7 +279,7 @@ PFFErr:
         Msg = "Test Err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No)
 
         Resume PFFExit
     End Function

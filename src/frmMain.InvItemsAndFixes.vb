@@ -187,7 +187,7 @@ Partial Friend Class frmMain
                 ' made, so rslt stays False and the row may be written to the error file.
                 Case Else
                     pOutReason = "Unknown InvItem type =" & Accnt & ", record # =" & InCnt
-                    DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & VB.vbTab & InCnt & VB.vbTab & TheName & VB.vbTab & VB.vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & VB.vbTab & InCnt & VB.vbTab & TheName & VB.vbTab & VB.vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     If retB = MsgBoxResult.Cancel Then GoTo xt
                     Accnt = "SERV"
             End Select
@@ -233,7 +233,7 @@ HandleErr: Ern = Err.Number : Erd = Err.Description
         If MyTesting Then Stop : Resume
         Msg = "Could not process this record " & VB.vbTab & InCnt & vbCrLf & Msg
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "ERROR" & VB.vbTab & VB.vbTab & InCnt & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & VB.vbTab & VB.vbTab & InCnt & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume xt
     End Function
 

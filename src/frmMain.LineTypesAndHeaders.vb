@@ -59,7 +59,7 @@ Partial Friend Class frmMain
                 Case Else
                     Msg = "Type " & Typ & " not supported for custom fields and is ignored"
                     DoErrorsNoReturn(Msg, "WARNING" & vbTab & CStr(InCnt) & vbTab & vbTab & Msg, _
-                        "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True _
+                        "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True _
                         )
                     'note more robust code would check the parent txn type in the relationship calls subs above
             End Select
@@ -85,7 +85,7 @@ ErrorHandler:
             Resume
         End If
 
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, _
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, _
                             False, True, 1, True)
     End Function
 
@@ -141,7 +141,7 @@ ErrorHandler:
         End If
 
         DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", _
-                         MsgBoxStyle.YesNo, 7, False, False, True, True)
+                         MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Exit Function
     End Function
 

@@ -422,7 +422,7 @@ Partial Friend Class frmMain
         ' is not in use.
         If qbCommon.QBOpened AndAlso DoSalesTax AndAlso cboZeroTaxItem.Text = "" AndAlso qbCommon.PaySalesTax > -1 AndAlso Not chkIgnoreTaxWarnings.Checked AndAlso Not DoingQBOE Then
             Msg = "Zero Sales Tax Item Missing and may be required for proper tax Calculations "
-            CommonM.DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, False)
+            CommonM.DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, False)
         End If
         ReadCTLFile(lblMsg.Text)
 
@@ -503,7 +503,7 @@ DoneWCO:
 
             ElseIf pvTrial OrElse thisPV < 9 Then
                 i = i
-                CommonM.DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & lblMsg.Text, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                CommonM.DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & lblMsg.Text, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 GoTo AllDone
 
             ElseIf Not pvTrial AndAlso thisPV >= 9 Then
@@ -555,7 +555,7 @@ DoneWCO:
                     If optDispRenameFileDont.Checked AndAlso ((Not optDispDeleteFile.Checked AndAlso Not optDispMoveFile.Checked) AndAlso (Not optDispRenameFileDone.Checked)) Then
                         CommonM.Msg = "Batch importing or folder monitoring requires that the input file dispostion be set to delete or move"
                         lblMsg.Text = CommonM.Msg
-                        CommonM.DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        CommonM.DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         GoTo CantDO
 
                     End If
@@ -845,7 +845,7 @@ TheEnd:
         End If
 
         MsgBox("Main " & Msg, MsgBoxStyle.OkOnly)
-        CommonM.DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        CommonM.DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         ' After the error is reported, execution continues with the statement after the one that
         ' failed.
         Resume Next

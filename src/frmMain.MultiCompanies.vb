@@ -27,7 +27,7 @@ Partial Friend Class frmMain
                 pOutReason = "Monitor Multie Companies - Could not Load companies file " & pOutReason
                 lblMsg.Text = pOutReason
                 lblMsg.Refresh()
-                DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & vbTab & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & vbTab & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                 GoTo TryExit
             End If
         End If
@@ -40,7 +40,7 @@ Partial Friend Class frmMain
         p = InStr(UCase(pFn), UCase(FormQBFiles.txtQBNameFromFileB4.Text))
         If p = 0 Then
             Msg = "File Name to Company delimiter not found " & pFn
-            DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, True, False, True, True)
+            DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, True, False, True, True)
             If retB = MsgBoxResult.Cancel Then GoTo TryExit
         End If
         ' An empty delimiter makes InStr return 1, so it is handled here, and the whole file name
@@ -52,7 +52,7 @@ Partial Friend Class frmMain
         End If
         If newcomp = "" Then
             Msg = "File Name has no company before delimiter " & pFn
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, True, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, True, False, True, True)
             GoTo TryExit
         End If
         newcompU = UCase(newcomp)
@@ -117,7 +117,7 @@ Partial Friend Class frmMain
         ' An unmatched code only reports an error, so the function still returns False.
         If y < 0 Then
             pOutReason = "Company not found " & newcompfn
-            DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Else
             ' The swap runs only for QBOE and only when the matched name differs from the open
             ' company, ignoring case.
@@ -139,7 +139,7 @@ TryErr:
         Msg = "Do Monitor Multi Companies Err=" & Ern & " " & Erd
         If MyTesting Then Stop
         pOutReason = Msg
-        DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Resume TryExit
     End Function
     ''' <summary>
@@ -165,7 +165,7 @@ TryErr:
         ' In testing mode it halts, and Resume then retries the failing line.
         If MyTesting Then Stop : Resume
         pOutReason = Msg
-        DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Resume TryExit
     End Function
 End Class

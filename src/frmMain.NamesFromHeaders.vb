@@ -105,7 +105,7 @@ T99:    Next i
         If Msg <> "" Then
             ' With the box checked, the warnings go to fnDebug and no prompt is shown.
             If chkIgnoreUnknownHeadingsMsg.Checked = False Then
-                DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 If retB = MsgBoxResult.Cancel Then
                     ' Exit Function leaves the Boolean result at its default of False, so the
                     ' caller sees the import stop.
@@ -126,7 +126,7 @@ ERROR_HANDLER:
             Stop : Resume
         End If
         ' The function then ends without setting a value, so it returns False.
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 #End Region
 

@@ -63,7 +63,7 @@ L1:
         Erd = Err.Description
         pOutReason = "Do Receive Payments Err=" & Ern & " " & Erd & " " & WhereAT
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturnStd(pOutReason, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(pOutReason, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume L0
     End Function
 
@@ -130,7 +130,7 @@ L1:
         Erd = Err.Description
         pOutReason = "Do Credit Memos Err=" & Ern & " " & Erd & " " & WhereAT
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturnStd(pOutReason, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(pOutReason, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume L0
     End Function
 
@@ -180,7 +180,7 @@ L1:
         Next
         If Not DoBillPMT Then
             pOutReason = "No unpaid Bill found for vendor=" & pVendor & ", ref=" & pRefNo & ", amt=" & pAmtStr & ", rec#=" & InCntWorkingOn
-            DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & pVendor & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & pVendor & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         End If
 
 L0:
@@ -192,7 +192,7 @@ L1:
         Erd = Err.Description
         pOutReason = "Do Bill PMT Err=" & Ern & " " & Erd & " " & WhereAT
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturnCancelStop(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & pVendor & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancelStop(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & pVendor & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume L0
     End Function
 

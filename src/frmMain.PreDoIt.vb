@@ -400,7 +400,7 @@ PreDoIt_ERROR:
         ' failing statement, while Cancel or No leaves through PreDoIt_Exit.
         If Ern = 70 Then
             Msg = "A file is locked by another process. Please free the file then YES or NO to TERMINATE" & vbCrLf & WhereAT
-            DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             If retB = vbCancel Then
                 lblMsg.Text = "Canceled (PDIT01844)"
                 Resume PreDoIt_Exit
@@ -417,7 +417,7 @@ PreDoIt_ERROR:
             filIIF.Refresh() 'refresh the file listbox so to allow repeat imports
 
             DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", _
-                                   MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                   MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             If retB = vbCancel Then
                 lblMsg.Text = "Canceled (PDIT01844)"
                 Resume PreDoIt_Exit
@@ -441,7 +441,7 @@ PreDoIt_ERROR:
 
         ' Any remaining error is shown as critical; files are then closed and the run leaves with
         ' the message as its reason and PreDoIt still False.
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         FileClose(1)
         If Not GenTextStream Is Nothing Then

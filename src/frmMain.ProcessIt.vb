@@ -97,7 +97,7 @@ FoundParsingDlm:
         If L1 > 150 Then
             Msg = "Input incorrect, CR may be missing"
             fnDebug(currRec1, 5, False, True, True)
-            DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
             retB = MsgBoxResult.Cancel
             GoTo GoodReturn
         End If
@@ -436,7 +436,7 @@ CheckHeader:     'Now have name (row) of field from file and QB field in a line
                 ' back to L3 to register this new header.
                 If bInTrns AndAlso RequestMsgSet.ToXMLString().Length > MinReqSize Then
                     Msg = "Previously transactions missing ENDTRNS , rec#=" & InCnt
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, True)
                     If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Operation Canceled (CGO1484)"
                         GoTo GoodReturn
@@ -481,7 +481,7 @@ L4:
             End If
             If Not bInTrns Then
                 Msg = "Not TRNS line, rec#=" & InCnt
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                 SkipSPLs = True
             End If
             sHdr = OrigRec
@@ -584,7 +584,7 @@ L6:
                     fnDebug("Process It Doing Function=" & DoingFunction & " Item=" & Flds(sNdxAR(pgmFName)), 5, False, True, True)
                     If Not ItemQuerySub(Flds(sNdxAR(pgmFName)), "", "", "", "", "", "", "", Nothing, Nothing, ItemObj, -1, Nothing, Nothing, True, "") Then
                         Msg = "Item " & Flds(sNdxAR(pgmFName)) & " not found rec#=" & InCnt
-                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                         GoTo End2LineParse
                     Else
                         ListID = ItemObj.ListID.GetValue
@@ -601,7 +601,7 @@ L6:
                             L1 = UBound(sAR)
                             If L <> L1 Then
                                 Msg = "Names of different levels Item=" & Item & " newName=" & currRec1 & ", rec# = " & InCnt
-                                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                                 GoTo End2LineParse
                             Else
                                 ItemModSub(ListID, EditSequence, ORItemRet.ortype, currRec1, "")
@@ -618,7 +618,7 @@ L6:
                 ' DoInvItem failure stops the call only when retB is 2.
                 If Not VerifyAllListsInLists(Flds(0)) Then
                     Msg = "Predefined entries were not defined rec=" & InCnt & " Item=" & Flds(sNdxAR(pgmFName)) & vbCrLf & Msg
-                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                 ElseIf Not DoInvItem(pOutReason) Then
                     SetCtls(True)
                     If retB = MsgBoxResult.Cancel Then GoTo GoodReturn
@@ -638,7 +638,7 @@ L6:
             If Len(DoingFunction) > 0 Then
                 If Not AccountQuerySub(Flds(sNdxAR(pgmFName)), "", "FullName,Name,Desc,AccountType,AccountNumber,IsActive,ParentRef,ListID,EditSequence", True, True, "") Then
                     Msg = "Account " & Flds(sNdxAR(pgmFName)) & " not found rec#=" & InCnt
-                    DoErrorsNoReturn(Msg, "ERROR", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "ERROR", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                     GoTo End2LineParse
                 Else
                     ListID = AccountRet.ListID.GetValue
@@ -677,7 +677,7 @@ L6:
                     Dim custRet As ICustomerRet = Nothing
                     If Not CustomerQuerySub(custRet, Flds(sNdxAR(pgmFName)), "", Nothing, Nothing, Nothing, Nothing, "", "", "", "", "", "", True, 500, 0, False, False, "") Then
                         Msg = "Customer " & Flds(sNdxAR(pgmFName)) & " not found rec#=" & InCnt
-                        DoErrorsNoReturn(Msg, "ERROR", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                        DoErrorsNoReturn(Msg, "ERROR", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                         GoTo End2LineParse
                     Else
                         ListID = CustomerRet.ListID.GetValue
@@ -691,7 +691,7 @@ L6:
                             L1 = UBound(sAR)
                             If L <> L1 Then
                                 Msg = "Names of different levels " & CustNm & " " & currRec1 & ", rec#=" & InCnt
-                                DoErrorsNoReturn(Msg, "ERROR" & vbTab & CustNm & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                                DoErrorsNoReturn(Msg, "ERROR" & vbTab & CustNm & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                                 GoTo End2LineParse
                             Else
                                 If Not CustomerModSub(ListID, EditSequence, currRec1, "", pOutReason) Then
@@ -709,7 +709,7 @@ L6:
                 End If
                 If Not VerifyAllListsInLists(Flds(0)) Then
                     Msg = "Predefined entries were not defined rec=" & InCnt & " " & Flds(sNdxAR(pgmFName)) & vbCrLf & Msg
-                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                 ElseIf OptAddCustomersIfError.Checked Then
                     If Not CustomerAddSubIIF(sNdxAR, "", "", True, "") Then
                         SetCtls(True)
@@ -728,7 +728,7 @@ L6:
                 If Len(DoingFunction) > 0 Then
                     If Not EmployeeQuerySub(Flds(sNdxAR(pgmFName)), "", "", "", Nothing, Nothing, Nothing, Nothing, "") Then
                         Msg = "Employee " & Flds(sNdxAR(pgmFName)) & " not found rec#=" & InCnt
-                        DoErrorsNoReturn(Msg, "ERROR", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                        DoErrorsNoReturn(Msg, "ERROR", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                         GoTo End2LineParse
                     Else
                         ListID = EmployeeRet.ListID.GetValue
@@ -742,7 +742,7 @@ L6:
                             L1 = UBound(sAR)
                             If L <> L1 Then
                                 Msg = "Names of different levels " & EMPNm & " " & currRec1 & ", rec#=" & InCnt
-                                DoErrorsNoReturn(Msg, "ERROR" & vbTab & EMPNm & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                                DoErrorsNoReturn(Msg, "ERROR" & vbTab & EMPNm & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                                 GoTo End2LineParse
                             Else
                                 EmployeeModSubIIF(ListID, EditSequence, currRec1, "")
@@ -756,7 +756,7 @@ L6:
                 End If
                 If Not VerifyAllListsInLists(Flds(0)) Then
                     Msg = "Predefined entries were not defined rec=" & InCnt & " " & Flds(sNdxAR(pgmFName)) & vbCrLf & Msg
-                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                 ElseIf Not EmployeeAddSubIIF(sNdxAR, "", "") Then
                     SetCtls(True)
                     GoTo GoodReturn
@@ -772,7 +772,7 @@ L6:
                 If Len(DoingFunction) > 0 Then
                     If Not VendorQuerySub(Flds(sNdxAR(pgmFName)), "", "", ENActiveStatus.asAll, Nothing, Nothing, "", "", "", "", "") Then
                         Msg = "Vendor " & Flds(sNdxAR(pgmFName)) & " not found rec#=" & InCnt
-                        DoErrorsNoReturn(Msg, "ERROR", "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                        DoErrorsNoReturn(Msg, "ERROR", "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                         GoTo End2LineParse
                     Else
                         ListID = VendorRet.ListID.GetValue
@@ -786,7 +786,7 @@ L6:
                             L1 = UBound(sAR)
                             If L <> L1 Then
                                 Msg = "Names of different levels name=" & Vendor & ", newame=" & currRec1 & ", rec#=" & InCnt
-                                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                                 GoTo End2LineParse
                             Else
                                 VendorModSub(ListID, EditSequence, currRec1, "", "")
@@ -800,7 +800,7 @@ L6:
                 End If
                 If Not VerifyAllListsInLists(Flds(0)) Then
                     Msg = "Predefined entries were not defined rec=" & InCnt & " " & Flds(sNdxAR(pgmFName)) & vbCrLf & Msg
-                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                 ElseIf Not VendorAddSubIIF(sNdxAR, "", "") Then
                     If retB = MsgBoxResult.Cancel Then
                         GoTo GoodReturn
@@ -875,7 +875,7 @@ L6:
                 GetFldSNdxIfThere(currRec1, pgmfCompanyName, True, False, True)
                 If currRec1 <> UCase(QBCompanyName) Then
                     Msg = "Timer Hdr Company Name (" & currRec1 & ") not the same as current company (" & QBCompanyName & ") rec#=" & InCntWorkingOn
-                    DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+                    DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
                     If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Canceled (PIT0002527) " & Msg
                         GoTo GoodReturn
@@ -1000,7 +1000,7 @@ L10:
                 ' Unrecognised types are reported as INFO with a cancel option. Cancelling returns
                 ' False with the label text as pOutReason; otherwise the record counts as handled.
                 Msg = "Unknown Type " & Flds(0) & ", Rec#=" & InCntWorkingOn
-                DoErrorsNoReturnStdCancel(Msg, "INFO", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True)
+                DoErrorsNoReturnStdCancel(Msg, "INFO", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
                 If retB = MsgBoxResult.Cancel Then
                     lblMsg.Text = "Canceled (PIT001997)"
                     pOutReason = lblMsg.Text
@@ -1096,7 +1096,7 @@ ProcessItErr:
             Resume Next
         End If
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Resume GoodReturn
     End Function
 End Class

@@ -57,7 +57,7 @@ L0:
         ' In testing mode, execution stops in the debugger and Resume retries the failing
         ' statement.
         If MyTesting = True Then Stop : Resume
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         Return False
     End Function
@@ -83,7 +83,7 @@ L1:
         Msg = "QBINIT Err=" & Ern & " " & Erd & " " & WhereAT
         If MyTesting = True Then Stop : Resume
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         ' Clears the error and goes on to the exit log instead of returning straight from the
         ' handler.
         Resume L0
@@ -138,7 +138,7 @@ L0:
             If Ern = 438 Then Resume Next
         End If
         If Ern = 438 Then Resume Next
-        DoErrorsNoReturn("QuickBooks Fc Employee Add Mod Common", "ERROR" & vbTab & InCnt & vbTab & vbTab & "Err=" & Ern & " " & Erd, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn("QuickBooks Fc Employee Add Mod Common", "ERROR" & vbTab & InCnt & vbTab & vbTab & "Err=" & Ern & " " & Erd, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 
 
@@ -308,7 +308,7 @@ L1:
         If Ern = 438 Then Resume Next
         Msg = "Do Scan Invoices4 CMs" & " " & " Err=" & Ern & " " & Erd
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         Return False
     End Function
@@ -433,7 +433,7 @@ L2:
         End If
         If Ern = 438 Then Resume Next
         Msg = "Do Scan CMs" & " Err=" & Ern & " " & Erd
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         ' Clears the error and ends at the exit log; the result stays False, because errors
         ' can only reach here before the success assignment.
         Resume L1

@@ -49,7 +49,7 @@ Partial Friend Class frmMain
             If pFrom <> "RP" Then
                 Msg = "RP for Cust Auto Apply is not supported "
                 pOutReason = Msg
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 GoTo Done
             End If
         End If
@@ -64,7 +64,7 @@ Partial Friend Class frmMain
                 If Flds(sNdxAR(pgmFName)) = "" Then
                     Msg = "no customer specified rec=" & InCnt
                     pOutReason = Msg
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     GoTo Done
                 End If
             End If
@@ -119,7 +119,7 @@ Partial Friend Class frmMain
                 If pFrom <> "RP" Then
                     Msg = "RP for Cust Auto Apply is not supported "
                     pOutReason = Msg
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     GoTo Done
                 Else
                     ReceivePaymentLineAddSubIIF(Flds(sNdxAR(pgmfAMOUNT)), "", "", True, "", False, "")
@@ -129,7 +129,7 @@ Partial Friend Class frmMain
                 ' Cancel restores the controls and returns False. Any other answer also returns
                 ' False with SkipSPLs set, and drops the queued requests unless partial payments
                 ' are allowed.
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmfAMOUNT)) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmfAMOUNT)) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                 If retB = MsgBoxResult.Cancel Then
                     lblMsg.Text = "Operation Terminated (RP003E)"
                     SetCtls(True)
@@ -196,7 +196,7 @@ Partial Friend Class frmMain
                     If pFrom <> "RP" Then
                         Msg = "RP for Cust Auto Apply is not supported "
                         pOutReason = Msg
-                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         GoTo Done
                     Else
                         ' Nothing has been applied yet, so -RunningPaymentAmtDbl is the original
@@ -206,7 +206,7 @@ Partial Friend Class frmMain
                         GoTo RPAutoApplied
                     End If
                 Else
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmfAMOUNT)) & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmfAMOUNT)) & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Operation Terminate (RP393OD)"
                         SetCtls(True)
@@ -338,7 +338,7 @@ EndRP:
                     ' function still exits through Done with False.
                     ReceivePaymentLineAddSubIIF(-RunningPaymentAmtDbl, "", "", True, "", False, pOutReason)
                 Else
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmfAMOUNT)) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmfAMOUNT)) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                     If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Operation Terminated (RP3939)"
                         SetCtls(True)
@@ -365,7 +365,7 @@ EndRP:
                 If chkRPMulti.Checked Then
                     If Not ReceivePaymentAddSubIIF(True, RunningPaymentAmtDbl, True, "", "") Then
                         Msg = "There payment amount was more than the invoices found and an auto apply failed" & vbCrLf & "Amount Left Over=" & VB6.Format(RunningPaymentAmtDbl, "$#,##0.00") & " Rec#=" & InCntWorkingOn & ", Cust=" & TheName & ", RefNo=" & TheRefNo
-                        DoErrorsNoReturnStdCancel(Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+                        DoErrorsNoReturnStdCancel(Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
                         If retB = MsgBoxResult.Cancel Then
                             lblMsg.Text = "Import Aborted (DRP2743)"
                             GoTo Done
@@ -373,7 +373,7 @@ EndRP:
                     End If
                 Else
                     Msg = "There payment amount was more than the invoices found and Multi-invoice is not checked" & vbCrLf & "Amount Left Over=" & VB6.Format(RunningPaymentAmtDbl, "$#,##0.00") & " Rec#=" & InCntWorkingOn & ", Cust=" & TheName & ", RefNo=" & TheRefNo
-                    DoErrorsNoReturnStdCancel(Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+                    DoErrorsNoReturnStdCancel(Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
                     If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Import Aborted (DRP2743)"
                         GoTo Done
@@ -399,7 +399,7 @@ ErrorHandler:
         ' instead of reporting it.
         If MyTesting Then System.Diagnostics.Debugger.Break() : Resume
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         ' After a critical report, the function returns False through Done whatever the user
         ' answers.
         Resume Done

@@ -599,7 +599,7 @@ HAVE_ITEM:
                     Msg = "SPL - Could not get Account " & Flds(sNdxAR(pgmFAccnt)) & ", rec=" & InCnt & vbCrLf & Msg & vbCrLf
                     fnDebug(Msg, 5, False, True, True)
                     SkipSPLs = True
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmFAccnt)) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & Flds(sNdxAR(pgmFAccnt)) & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
                     If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Operation Terminated (SP345)"
                         Call SetCtls(True)
@@ -718,7 +718,7 @@ HAVE_ITEM:
 
                 Else
                     Msg = "SPL is different transactions (" & TrnsClassNm & ")from TRNS (" & DoingTrns & ") - Mixed Transactions are not supported within a single tranaction "
-                    DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, CType(1, Short), True)
+                    DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, CType(1, Short), True)
                     If (retB = MsgBoxResult.Cancel) Then
                         lblMsg.Text = "Operation Canceled (SAS002543)"
                     End If
@@ -797,7 +797,7 @@ HAVE_ITEM:
 
                                     ElseIf Trim(txtRoundingErrAccept.Text) <> "" Then
                                         If Not chkDONTCheckSPLCrossFoot.Checked Then
-                                            DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheRefNo & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                            DoErrorsNoReturnCancelStop(Msg, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheRefNo & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                                             ' Yes clears SkipSPLs. A result of 2 ends the line
                                             ' with False, and any other answer carries on.
                                             If (retB = MsgBoxResult.Yes) Then
@@ -851,7 +851,7 @@ NotInvoice:
 
             If ThisItemTaxYN <> "" AndAlso ThisItemTaxYN <> "Y" AndAlso ThisItemTaxYN <> "N" Then
                 Msg = "Taxable value of (" & ThisItemTaxYN & ") is invalid. Must be blank, Y or N, rec#=" & InCntWorkingOn & vbCrLf & "Blank will be assumed" & vbCrLf
-                DoErrorsNoReturnStdCancel(Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, CType(1, Short), True)
+                DoErrorsNoReturnStdCancel(Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, CType(1, Short), True)
 
                 ThisItemTaxYN = ""
                 PutIfThere(ThisItemTaxYN, sNdxAR, pgmfTAXABLE, Flds, False)
@@ -1115,7 +1115,7 @@ NotInvoice:
                 Case Else
                     Msg = "Invalid TrnsType " & TrnsClassNm & " inCNT # " & InCnt
                     SkipSPLs = True
-                    DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     SPLAddSub = False
                     If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Import Canceled (SAS02590)"
@@ -1159,7 +1159,7 @@ ERH:
             Stop
             Resume
         End If
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         ' After the dialog, the function leaves through GoNext with whatever result SPLAddSub
         ' held when the error was raised.
         Resume GoNext

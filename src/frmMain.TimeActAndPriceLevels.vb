@@ -101,7 +101,7 @@ DoIIFTimeActErr:
         ' Error 1030 skips the failing statement and the import carries on. Any other error is
         ' reported, and the function returns False.
         If Ern = 1030 Then Resume Next
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 
     ''' <summary>
@@ -118,7 +118,7 @@ DoIIFTimeActErr:
         ' and HdrsNdxAR.
         If HdrNdx <= 0 Then
             Msg = "Headers Missing (HdrNdx <= 0 value=" & HdrNdx & ")"
-            Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Return False
         End If
         If pFlds Is Nothing Then pFlds = CommonM.Flds
@@ -154,7 +154,7 @@ DoIIFTimeActErr:
 
         If HdrNdx <= 0 Then
             Msg = "Headers Missing (HdrNdx <= 0 value=" & HdrNdx & ")"
-            Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Return False
         End If
 
@@ -236,7 +236,7 @@ DoItClassLoadNdx:
         bDoQBDo = True
         If Not VerifyAllListsInLists(Flds(0)) Then
             Msg = "Predefined entries were not defined rec=" & CStr(InCnt) & " " & Flds(CommonHeaderM.sNdxAR(pgmFName)) & vbNewLine & Msg
-            Call DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            Call DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Else
             I = qbCommon.PriceLevelCollection.Count
 
@@ -250,7 +250,7 @@ DoItClassLoadNdx:
                 End If
             ElseIf DoingFunction = "APPEND" Then
                 PriceLevelAppendSubIIF(sNdxAR)
-            Else : Msg = "Invalid Extra Field " : Call DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7)
+            Else : Msg = "Invalid Extra Field " : Call DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No)
                 PriceLevelLineAddSubIIF(sNdxAR)
             End If
         End If
@@ -268,7 +268,7 @@ DoPriceLevelsErr:
         Msg = "Do Price Levels Err=" & CStr(Ern) & " " & Erd
         If MyTesting Then Stop : Resume
         pOutReason = Msg
-        Call DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+        Call DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
         Resume DoItClassRecChg_ExitA
     End Function
     ''' <summary>
@@ -292,7 +292,7 @@ DoPriceLevelsErr:
         ElseIf sType = CStr(1379) Or sType = "PriceLevelModRs" Then
             qbCommon.PriceLevelCollection.Remove(qbCommon.ThisPriceLevelNdx + 1)
             qbCommon.PriceLevelNameAR(qbCommon.ThisPriceLevelNdx) = "~" & qbCommon.PriceLevelNameAR(qbCommon.ThisPriceLevelNdx)
-        Else : Call DoErrorsNoReturnStdCancel("Update PL unknown type", "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True) : Exit Sub
+        Else : Call DoErrorsNoReturnStdCancel("Update PL unknown type", "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True) : Exit Sub
         End If
         ' The name array grows only when it is full, while the other two arrays are resized every
         ' time. For example, with PriceLevelNdx 5 and a name array ending at index 4, all three
@@ -312,7 +312,7 @@ UpdatePLErr:
         Erd = Err.Description
         Msg = "Update PL Err=" & CStr(Ern) & " " & Erd
         If MyTesting Then Stop : Resume
-        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
     End Sub
     ''' <summary>
     ''' Stores the label and in-use flag for one custom item field. The record's index value picks
@@ -331,7 +331,7 @@ UpdatePLErr:
         If Len(sFld) = 0 Then Exit Sub
         If Not IsNumeric(sFld) Then
             Msg = "Non numeric index rec=" & CStr(InCnt)
-            Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7)
+            Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No)
         Else
             ' Val turns a numeric index such as "3" into the slot number, and the same slot is
             ' used in both arrays.

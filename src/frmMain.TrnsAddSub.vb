@@ -99,7 +99,7 @@ Partial Friend Class frmMain
                 If Not qbCommon.AccountQuerySub(TheAcct, "", "FullName,Name,Desc,AccountType,AccountNumber,IsActive,ParentRef,ListID,EditSequence", True, True, "") Then
                     Msg = "TRNS - Could not Get Account " & TrnsFlds(tNdxAR(pgmFAccnt)) & ", rec=" & InCnt & vbCrLf & Msg & vbCrLf
                     Call fnDebug(Msg, 5, False, True, True)
-                    Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & TrnsFlds(tNdxAR(pgmFAccnt)) & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & TrnsFlds(tNdxAR(pgmFAccnt)) & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     GoTo TrnsAddSubExit
                 End If
             End If
@@ -488,7 +488,7 @@ NameCheckDone:
                 ' and returns False. Other answers fall through and return True.
                 Case Else
                     Msg = "Invalid TrnsType " & TheTRNSTYPE & " in rec # " & InCnt
-                    Call DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    Call DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & InCnt & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     If retB = MsgBoxResult.Cancel Then
                         lblMsg.Text = "Import canceled TAS02365"
                         Exit Function
@@ -535,7 +535,7 @@ TrnsAddSubExit:
 ' the status label, and the function always returns False through the shared exit.
 TrnsAddSubNoName:
         pOutReason = "Customer name is missing rec#=" & InCntWorkingOn
-        Call DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+        Call DoErrorsNoReturnStdCancel(pOutReason, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
         If retB = MsgBoxResult.Cancel Then
             lblMsg.Text = "Import Canceled (TAS-2365)"
         End If
@@ -551,7 +551,7 @@ TrnsAddSubErrTrap:
             Stop
             Resume
         End If
-        Call DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         '*** 02/09/2012
         Resume TrnsAddSubExit
     End Function

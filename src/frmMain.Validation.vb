@@ -50,7 +50,7 @@ Partial Friend Class frmMain
                         CommonM.Msg = "from/to trns type are the same " & FormSettings.cboTrnsTypeWas.Item(cntr).Text
                         pOutReason = CommonM.Msg
                         If pReportErr Then _
-                        CommonM.DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & vbTab & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, True, False, True, True)
+                        CommonM.DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & vbTab & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, True, False, True, True)
                         GoTo ExitHandler0
                     Else
                         ' Compares only against later entries, so each duplicate pair is tested
@@ -62,7 +62,7 @@ Partial Friend Class frmMain
                                     CommonM.Msg = "Mutliple trns type are the same " & comp2
                                     pOutReason = CommonM.Msg
                                     If pReportErr Then _
-                                    CommonM.DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & vbTab & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, True, False, True, True)
+                                    CommonM.DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & vbTab & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, True, False, True, True)
                                     GoTo ExitHandler0
                                 End If
                             End If
@@ -102,7 +102,7 @@ ErrHandler0:
         Ern = Err.Number : Erd = Err.Description
         CommonM.Msg = "Common validate Err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
-        CommonM.DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        CommonM.DoErrorsNoReturn(CommonM.Msg, "ERROR" & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         SkipSPLs = False
     End Function
 
@@ -282,7 +282,7 @@ ErrHandler0:
         Ern = Err.Number : Erd = Err.Description
         Msg = "Do disp Folder Browse Err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume ExitHandler0
     End Sub
 
@@ -365,7 +365,7 @@ ErrHandler0:
         Ern = Err.Number : Erd = Err.Description
         Msg = "Do disp Folder Browse Err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         GoTo ExitHandler0
     End Function
 

@@ -446,7 +446,7 @@ ErrExit:
                 ' and close.
                 If DoScanCMs(lblMsg.Text) = False Then
                     lblMsg.Text &= vbCrLf & "YES, to close, No to not save settings and close, Cancel to abort close and continue"
-                    DoErrorsNoReturnCancel(lblMsg.Text, "ERROR" & vbTab & lblMsg.Text, "", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturnCancel(lblMsg.Text, "ERROR" & vbTab & lblMsg.Text, "", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
                     If retB = MsgBoxResult.Cancel Then
                         Exit Sub

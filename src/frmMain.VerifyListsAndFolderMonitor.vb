@@ -378,7 +378,7 @@ ErrGoTop:
         End If
         ' After the error is reported, the function continues at LOOP_OUT and returns whatever
         ' value it held when the error was raised.
-        DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         'continue
         If Not rButton Is Nothing Then rButton.Checked = True
         SetCtls(True)

@@ -231,7 +231,7 @@ Partial Module qbCommon
 
 
                     DoErrorsNoReturnCancel(Msg, Msg & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation",
-                                           MsgBoxStyle.YesNo, 7, , , True, True)
+                                           MsgBoxStyle.YesNo, MsgBoxResult.No, , , True, True)
 
                     ' retB vbCancel leaves the loop with the result still False. The other answers go on
                     ' to count the error and dump the response and request XML to the debug log.
@@ -342,7 +342,7 @@ TrapErr:
         Msg = "An internal error has prevented this account add from working " & Msg
 
         DoErrorsNoReturnCancel(Msg, "CRITICAL" & Msg, "YES to continue, NO to terminate, Cancel to cancel operation",
-                               vbYesNo, 7, , , True, True)
+                               vbYesNo, MsgBoxResult.No, , , True, True)
 
         If retB = vbCancel Then
             FormMain.lblMsg.Text = "Cancelled (AAS006117)"
@@ -393,7 +393,7 @@ TrapErr:
             Case Else
                 Msg = "Unknown Accnt Type " & pTypeStr & " using BANK"
                 DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate",
-                               vbYesNo, 7, , , True, True)
+                               vbYesNo, MsgBoxResult.No, , , True, True)
 
                 AccountTypeFromStr = pDefType
 
@@ -522,7 +522,7 @@ TrapErr:
         ' The prompt's Cancel answer only updates the status label. Every answer then records Msg
         ' as the reason and returns False.
         DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation",
-                               vbYesNoCancel, 7, , , True, 1, True)
+                               vbYesNoCancel, MsgBoxResult.No, , , True, 1, True)
         If retB = vbCancel Then
             FormMain.lblMsg.Text = "Operation Canceled (STAS1231)"
 

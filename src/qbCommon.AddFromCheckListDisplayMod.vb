@@ -100,7 +100,7 @@ Function EmployeeAddFromCheckSub(ByRef pName As String, Optional ByRef pFName As
             Msg = "Error Adding Employee name " & pName & vbCrLf & Msg
             ' The function returns False whichever button is chosen; retB of vbCancel only changes the
             ' status label.
-            DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & Row & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & Row & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
             If retB = vbCancel Then
                 FormMain.lblMsg.Text = "Operation Canceled (ONAS03323)"
             End If
@@ -123,7 +123,7 @@ ERROR_HANDLER:
     ' In testing mode, Resume re-executes the failing statement after the break.
     If MyTesting Then Debugger.Break() : Resume 'done
     ' An unexpected error is reported like a failed add and also returns False.
-    DoErrorsNoReturnCancel(Msg, "ERROR" & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+    DoErrorsNoReturnCancel(Msg, "ERROR" & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
     If retB = vbCancel Then
         FormMain.lblMsg.Text = "Cancelled (EAS004193) " & Msg
     End If
@@ -188,7 +188,7 @@ Function OtherNameAddFromCheckSub(ByVal pName As String, Optional pAddrAR As Str
             ' message goes back through pOutReason as well as to the prompt.
             If StatusCode > 1 Then
                 pOutReason = "Error Adding other name " & pName & vbCrLf & Msg
-                DoErrorsNoReturnCancel(pOutReason, "WARNING" & vbTab & Row & vbTab & pName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancel(pOutReason, "WARNING" & vbTab & Row & vbTab & pName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
                 If retB = vbCancel Then
                     FormMain.lblMsg.Text = "Operation Canceled (ONAS03323)"
                 End If
@@ -209,7 +209,7 @@ ERROR_HANDLER:
     Msg = "Other Name Add From Check Sub Err=" & Ern & " " & Erd & " " & WhereAT
     If MyTesting Then Debugger.Break() : Resume 'done
     ' Unexpected errors are marked CRITICAL and offer no Cancel choice, unlike a failed add.
-    DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+    DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
     OtherNameAddFromCheckSub = False
 End Function
 #End Region 'OtherName add From Check sub
@@ -261,7 +261,7 @@ Function ListDisplayModSub(ByRef pListID As String, ByRef pType As Object, Optio
                 ' The full response XML is logged so the failing request can be inspected.
                 fnDebug(pResponseMsgSet.ToXMLString, 5, False, True, True)
                 fnDebug(pResponseMsgSet.ToXMLString, 5, False, True, True)
-                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
             End If
         Next
     End If
@@ -279,7 +279,7 @@ ERROR_HANDLER2:
     On Error GoTo 0
     If MyTesting Then Debugger.Break() : Resume ERROR_HANDLER  'done
     fnDebug("List Display Mod sub Err " & Ern & " " & Erd, 5, False, True, True)
-    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+    DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
     ' Resume clears the error and jumps to the shared cleanup, and the function returns False.
     Resume ERROR_HANDLER
 End Function

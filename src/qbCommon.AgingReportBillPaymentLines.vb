@@ -369,7 +369,7 @@ L0:
 
         ' If control comes back from DoErrorsNoReturn, the function ends with its default result
         ' of False.
-        Call DoErrorsNoReturn(Msg, "CRITICAL" & VB.vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "CRITICAL" & VB.vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 
@@ -487,7 +487,7 @@ L3:
 
         ' Reports the failure with InCnt in the log text. The function result stays as it was when
         ' the error occurred.
-        Call DoErrorsNoReturn(Msg, "ERROR" & VB.vbTab & InCnt & VB.vbTab & VB.vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturn(Msg, "ERROR" & VB.vbTab & InCnt & VB.vbTab & VB.vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
 
     End Function

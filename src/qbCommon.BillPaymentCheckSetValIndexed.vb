@@ -132,7 +132,7 @@ ErrorHandler:
         ' to the caller through pOutReason.
         Msg = "Unable to process Bill Payment " & vbCrLf & vbCrLf & Msg
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume ExitNow
 
     End Function
@@ -199,7 +199,7 @@ SkipIt:
                     ' A bad date is reported with the record number and name. If the user
                     ' continues, processing goes on with whatever FixDate left in TheDate.
                     DoErrorsNoReturnCancelStop(sDateErr, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & sDateErr,
-                                               "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                               "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     ' Cancel returns False and leaves the partly filled request in the set.
                     If retB = MsgBoxResult.Cancel Then GoTo ExitNow
                 End If
@@ -401,7 +401,7 @@ ErrorHandler:
                 mErr = "ERROR"
                 SkipSPLs = True
             End If
-            DoErrorsNoReturnCancel(Msg, mErr & vbTab & InCnt & vbTab & Msg & vbTab & oldStr & vbTab & strVal, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancel(Msg, mErr & vbTab & InCnt & vbTab & Msg & vbTab & oldStr & vbTab & strVal, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             ' Cancel leaves pObj unset and returns 0, because the truncation code is assigned only
             ' after this check.
             If retB = MsgBoxResult.Cancel Then GoTo ExitNow
@@ -435,7 +435,7 @@ SetValError:
         ' any report.
         If MyTesting Then Stop : Exit Function
         If Ern = qbErrStringTooLong Then
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Resume ExitNow
         End If
         fnDebug(Msg, 5, False, True, True)

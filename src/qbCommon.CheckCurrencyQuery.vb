@@ -179,7 +179,7 @@ L5:
         End If
         ' Once the dialog closes, control goes to ExitSection. The result stays whatever
         ' CheckQuerySub held before the error.
-        CommonM.DoErrorsNoReturnStdCancel(CommonM.Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+        CommonM.DoErrorsNoReturnStdCancel(CommonM.Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
         Resume ExitSection
     End Function
     ''' <summary>
@@ -216,7 +216,7 @@ LCurQS:
             Exit Function
         End If
         ' For any other error, the dialog is shown and the function then ends returning False.
-        CommonM.DoErrorsNoReturn(CommonM.Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        CommonM.DoErrorsNoReturn(CommonM.Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & CommonM.Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
     ''' <summary>
     ''' Turns a slash-separated date into year-month-day text, using the registry short-date order

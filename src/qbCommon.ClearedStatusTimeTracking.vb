@@ -84,7 +84,7 @@ ClearedStatusModErr:
         End If
 
 
-        DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
     End Function
 
 
@@ -168,7 +168,7 @@ CheckVendorBoundsErr:
 
         End If
 
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Exit Function
 
     End Function
@@ -246,7 +246,7 @@ GetItemRetObjFromOrItemRetErr:
 
         End If
 
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Exit Function
     End Function
 
@@ -322,7 +322,7 @@ DateLine:
         ' When FullD is empty FixDate is skipped, and D, still empty, is what goes to TxnDate.
         If FullD <> "" Then
             If Not FixDate(D, FullD, False, Reason) Then
-                DoErrorsNoReturnCancelStop(Reason, "ERROR" & vbTab & CStr(InCntWorkingOn) & vbTab & TheName & vbTab & vbTab & Reason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancelStop(Reason, "ERROR" & vbTab & CStr(InCntWorkingOn) & vbTab & TheName & vbTab & vbTab & Reason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 ' When retB is vbCancel after the prompt, the request is never sent and the function
                 ' returns False.
                 If retB = vbCancel Then GoTo fini
@@ -393,7 +393,7 @@ TimeTrackingAddSubErr:
 
         pOutReason = Msg
 
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         Resume fini
     End Function
@@ -529,7 +529,7 @@ TimeTrackingAddSubTIErr:
         If Ern = qbErrNotInVer Then Resume Next
 
 
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 

@@ -56,7 +56,7 @@ L0:
         End If
         Msg = "Credit Card Add Sub Err=" & Ern & " " & Erd
         Doing = ""
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 
     ''' <summary>
@@ -155,7 +155,7 @@ L1:
         ' The error text is passed back through pOutReason so the caller can see why the line
         ' failed.
         pOutReason = Msg
-        DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
         ' Resume clears the pending error and goes to the trace, and the result stays False
         ' because it was never set to True.
         Resume L0

@@ -94,7 +94,7 @@ DbErrorHandler:
         End If
         Msg = "Credit Card Add Sub IIF err=" & Ern & " " & Erd
         Call DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", _
-                                       MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+                                       MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
 
 
     End Function
@@ -157,7 +157,7 @@ SkipDateChange:
 
                 Call DoErrorsNoReturnCancelStop(ErrorS, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & ErrorS, _
                                         "YES to continue, NO to terminate, Cancel to cancel operation", _
-                                        MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                        MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
                 ' A retB of vbCancel after the dialog skips setting the date and memo, and the function
                 ' returns False; any other answer carries on with whatever FixDate left in Date2.
@@ -189,7 +189,7 @@ DbErrorHandler:
         End If
         Msg = "Credit Card Add Sub IIF err=" & Ern & " " & Erd
         Doing = ""
-        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 
 
     End Function
@@ -241,7 +241,7 @@ SkipDateChange:
 
                 Call DoErrorsNoReturnCancelStop(ErrorS, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & ErrorS, _
                                         "YES to continue, NO to terminate, Cancel to cancel operation", _
-                                        MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                        MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
                 If retB = vbCancel Then
                     GoTo SkipQBOpen
@@ -275,7 +275,7 @@ DbErrorHandler:
         ' exits through the logging path with iOut still False.
         Doing = ""
         pOutReason = Msg
-        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 
         Resume SkipQBOpen
     End Function
@@ -358,7 +358,7 @@ DbErrorHandler:
         Msg = "Credit Card Credit Line Add Sub IIF err=" & Ern & " " & Erd
         pOutReason = Msg
         Call DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", _
-                                       MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+                                       MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
 
         ' Returns through SkipQBOpen so that the exit is logged with False and the error text.
         Resume SkipQBOpen
@@ -424,7 +424,7 @@ DbErrorHandler:
         Else
             Msg = "Line Add Sales Tax Invalid Trns Type " & TrnsType
             Call DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", _
-                                                MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                                MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             If retB = vbCancel Then
                 FormMain.lblMsg.Text = "Canceled (LAST08367)"
             End If
@@ -451,7 +451,7 @@ DbErrorHandler:
             Stop
             Resume
         End If
-        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        Call DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 
     End Function
 End Module

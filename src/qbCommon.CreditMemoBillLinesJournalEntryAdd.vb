@@ -97,7 +97,7 @@ ProcErr:
         If Ern = qbErrNotInVer Or Ern = 438 Then
             Resume Next
         End If
-        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7)
+        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No)
         ' The result is left False on this path.
         If retB = DialogResult.Cancel Then
             FormMain.lblMsg.Text = "Operation Canceled (BLAD8843)"

@@ -210,7 +210,7 @@ Herr:
         ' When testing, execution breaks into the debugger and Resume retries the line that
         ' failed.
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStdCancel(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
         ' Cancel only adds a status message. Every answer leaves through Exit_Renamed with a False
         ' result unless a memo was already read.
         If retB = MsgBoxResult.Cancel Then
@@ -283,7 +283,7 @@ DateOkay:
 		If myDate <> "" Then
 			If Not FixDate(OutReason, myDate, False, cp) Then
 				ip = ("ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & cp)
-                DoErrorsNoReturnCancelStop(cp, ip, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancelStop(cp, ip, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 ' Only a Cancel answer stops the header from being marked as added.
                 If retB = MsgBoxResult.Cancel Then
                     Exit Function
@@ -306,7 +306,7 @@ Herr:
 		If MyTesting Then Stop : Exit Function : Resume
 		' Only this handler sets pOutReason, so other failures leave it unchanged.
 		pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 		Resume Exit_Renamed
 		
 	End Function
@@ -359,7 +359,7 @@ Herr:
 		Erd = Err.Description
 		Msg = "Transfer Inventory Add Sub Err=" & Ern & " " & Erd
 		If MyTesting Then Stop : Exit Function : Resume
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 		
 		Resume Exit_Renamed
 	End Function
@@ -408,7 +408,7 @@ Herr:
 		If Response.StatusCode = 0 Or Response.StatusCode = 530 Then
 		ElseIf Response.StatusCode > 1 Then 
 			Msg = "CustomerType Add Status: Code = " & Response.StatusCode & ", Message = " & Response.StatusMessage & ", Severity = " & Response.StatusSeverity & vbNewLine & "Rec#=" & InCnt - 1 & vbNewLine
-			DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+			DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 			retB = Response.StatusCode
 			fnDebug(Msg, 5, False, True, True)
 			pOutReason = Msg
@@ -440,7 +440,7 @@ Herr:
 		End If
 		If MyTesting Then Stop : Resume
 		pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "WARNING", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 		' The user's Yes or No answer does not change the result, which stays False.
 		Resume Exit_Renamed
 	End Function

@@ -69,7 +69,7 @@ Partial Module qbCommon
             Msg = "Blank row # " & InCnt
             Call DoErrorsNoReturn(Msg, "WARNING" & vbTab & InCnt & vbTab & Msg _
                 , "YES to continue, NO to terminate", MsgBoxStyle.YesNo _
-                , 7, False, False, True, True)
+                , MsgBoxResult.No, False, False, True, True)
             Exit Function
         End If
         sTemp = sDetailsAR(iFlds)
@@ -221,7 +221,7 @@ OccursEvenIfNoReturn:
                     Call fnDebug(ResponseMsgSetC.ToXMLString, 5, False, True, True)
                     Call DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & sTestName & Msg _
                                     , "YES to continue, NO to terminate", MsgBoxStyle.YesNo _
-                                    , 7, False, False, True, True)
+                                    , MsgBoxResult.No, False, False, True, True)
 
                     GoTo Ending
                 Else
@@ -245,7 +245,7 @@ OccursEvenIfNoReturn:
                 If InStr(UCase(StatusMessage), "ALREADY IN") > 0 Then sTestName = "WARNING"
                 Call DoErrorsNoReturn(Msg, sTestName & vbTab & pName & vbTab & Msg _
                         , "YES to continue, NO to terminate", MsgBoxStyle.YesNo _
-                        , 7, False, False, True, True)
+                        , MsgBoxResult.No, False, False, True, True)
             End If
         End If
 
@@ -288,7 +288,7 @@ failed:
         If Err.Number = qbErrNotInVer Then Resume Next
         Call DoErrorsNoReturnCancelStop(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & vbTab & pOutReason _
                             , "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo _
-                            , 7, False, False, True, True)
+                            , MsgBoxResult.No, False, False, True, True)
         ' After a critical error, iLevel is forced to 1, and Ending then lowers it to 0 before
         ' the function returns False.
         iLevel = 1

@@ -320,7 +320,7 @@ errH:
         Msg = "Unable to complete Customer Query " & vbCrLf & Msg
         ' The dialog offers continue, terminate or cancel; afterwards the function returns the
         ' value it had reached.
-        DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
 
 
         ' On cancel the main form label records that the operation was aborted.

@@ -78,7 +78,7 @@ Partial Module qbCommon
                   " not defined in " & AccntAP & ". Please correct and redo (Custmod) " & vbCrLf &
                   "Continue? "
             DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate",
-                              MsgBoxStyle.YesNo, 7, False, False, True, True)
+                              MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         End If
 
 Done:
@@ -96,7 +96,7 @@ MyErr:
             Resume Next
         End If
         DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & InCntWorkingOn & TheName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation",
-                         MsgBoxStyle.YesNo, 7, False, False, True, True)
+                         MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume Done
 
     End Function
@@ -158,7 +158,7 @@ MyErr:
                        " not defined in " & AccntAP & ". Please correct and redo (Custmod) " & vbCrLf &
                        "Continue? "
             DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate",
-                    MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         End If
 
         fnDebug("Vendor Mod Sub Exit " & VendorModSub & " " & pOutReason, 5, False, True, True)
@@ -244,7 +244,7 @@ MyErr:
                 ' Nothing, so the function returns False.
                 Msg = "Item Mod Sub - Unknown Item type = " & pOrirRet
                 DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate",
-                                 MsgBoxStyle.YesNo, 7, False, False, True, True)
+                                 MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
         End Select
         If pToObj IsNot Nothing Then SetItemObjForItemRetType = True

@@ -46,7 +46,7 @@ Partial Module qbCommon
         If TrnsDate <> "" Then
             ' FixDate writes the normalized date into s and the failure text into rsn.
             If Not FixDate(s, TrnsDate, False, rsn) Then
-                DoErrorsNoReturnCancelStop(rsn, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & rsn, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancelStop(rsn, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & rsn, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 ' A retB of vbCancel after the prompt abandons the header and returns False; any other
                 ' answer goes on with s as FixDate left it.
                 If retB = vbCancel Then GoTo ProcExit
@@ -75,7 +75,7 @@ ProcErr: If MyTesting Then Stop : Resume
         ' Hands the error text back to the caller, who can log why the record was skipped.
         pOutReason = Msg
         Doing = ""
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, Err.Number, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, Err.Number, True)
         ' Goes back through ProcExit so the exit line is always logged, with the function still
         ' False.
         Resume ProcExit
@@ -151,7 +151,7 @@ ProcErr: If MyTesting Then Stop : Resume
 
 
         pOutReason = Msg
-        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, Err.Number, True)
+        DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, Err.Number, True)
         Resume ProcExit
 
     End Function
@@ -193,7 +193,7 @@ ProcErr: If MyTesting Then Stop : Resume
 
         ' After the report, the function ends without Resume and returns False.
         Doing = ""
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
     End Function
 
@@ -228,7 +228,7 @@ ProcErr: If MyTesting Then Stop : Resume
 
             If TrnsDate <> "" Then
                 If Not FixDate(s, TrnsDate, False, rsn) Then
-                    DoErrorsNoReturnCancelStop(rsn, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & rsn, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturnCancelStop(rsn, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & rsn, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     ' A retB of vbCancel after the prompt jumps out of the Try and returns False.
                     If retB = vbCancel Then GoTo ProcExit
                 End If
@@ -257,7 +257,7 @@ ProcErr: If MyTesting Then Stop : Resume
             End If
             If MyTesting Then Stop
             Doing = ""
-            DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         End Try
 ProcExit:
         fnDebug("Transfer Add Sub IIF Exit " & TransferAddSubIIF & " " & pOutReason, 5, False, True, True)
@@ -292,7 +292,7 @@ ProcExit:
 
             If Not Decimal.TryParse(TrnsAmnt, pTrnsAmt) Then
                 pOutReason = "Invalid TRNS amount " & TrnsAmnt & " Record#=" & InCntWorkingOn
-                DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 GoTo ProcExit
             End If
 
@@ -300,7 +300,7 @@ ProcExit:
             SPLAmnt = FixAmt(SPLAmnt, B1, True, True, "")
             If Not Decimal.TryParse(SPLAmnt, pSPLAmt) Then
                 pOutReason = "Invalid SPL amount " & SPLAmnt & " Record#=" & InCntWorkingOn
-                DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 GoTo ProcExit
             End If
 
@@ -310,7 +310,7 @@ ProcExit:
             ' Both sides are required, because a transfer needs a source and a destination.
             If TrnsAcct = "" OrElse SPLAcct = "" Then
                 pOutReason = "From and/or to accounts missing " & TrnsAmnt & " Record#=" & InCntWorkingOn
-                DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 GoTo ProcExit
             End If
 
@@ -335,7 +335,7 @@ ProcExit:
                 pOutReason = pOutReason & " " & ex.InnerException.Message
             End If
             If MyTesting Then Stop
-            DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         End Try
 ProcExit:
         fnDebug("Transfer Line Add Sub IIF exit " & TransferLineAddSubIIF & " " & pOutReason, 5, False, True, True)
@@ -423,7 +423,7 @@ ProcErr: If MyTesting Then Stop : Resume
 
         Ern = Err.Number : Erd = Err.Description
         Msg = "Customer Type Query Sub Err=" & Ern & " " & Erd
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume ProcFinished
 
     End Function

@@ -135,7 +135,7 @@ Partial Module qbCommon
 		If StatusCode <> 0 Then
 			pOutReason = "Error Adding other name " & pName & vbCrLf & Msg
 
-			DoErrorsNoReturnCancel(pOutReason, "WARNING" & vbTab & ExcelStub.Row & vbTab & pName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+			DoErrorsNoReturnCancel(pOutReason, "WARNING" & vbTab & ExcelStub.Row & vbTab & pName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 			' Only Cancel updates the main form's label; Yes and No fall through to the exit.
 			If retB = MsgBoxResult.Cancel Then
 				aIIFImporterM.FormMain.lblMsg.Text = "Operation Canceled (ONAS03323) " & pOutReason
@@ -175,7 +175,7 @@ QbEmployeeAddSubErr:
 
 		' Outside testing mode the user sees the critical prompt, then execution resumes at the
 		' exit label and the function returns False.
-		DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+		DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
 		Resume QbEmployeeAddSubExit
 

@@ -113,7 +113,7 @@ ErrorHandler:
             ' still False here, because the assignment to True was never reached. After the error
             ' is reported, Resume FuncExit logs the exit and returns that False to the caller.
             pOutReason = Msg
-            CommonM.DoErrorsNoReturn("QuickBooks Fc Employee Add Mod Common", "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            CommonM.DoErrorsNoReturn("QuickBooks Fc Employee Add Mod Common", "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Resume FuncExit
         End Function
 #End Region

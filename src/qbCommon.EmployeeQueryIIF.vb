@@ -117,7 +117,7 @@ ERH:
             Resume
         End If
         pOutReason = Msg
-        DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Resume L0
     End Function
 
@@ -160,7 +160,7 @@ ERH:
             Msg = "ERROR Could not Mod (" & Flds(sNdxAR(pgmFName)) & ")" & vbCrLf & Msg
             pOutReason = Msg
 
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Else
             EmployeeModSubIIF = True
         End If
@@ -178,7 +178,7 @@ ERH:
             Exit Function
             Resume
         End If
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & "QBS - Err=" & Ern & " " & Erd & vbCrLf & WhereAT & vbCrLf & Left(RequestXML, 300), "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & "QBS - Err=" & Ern & " " & Erd & vbCrLf & WhereAT & vbCrLf & Left(RequestXML, 300), "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         ' For these two codes, Resume Next continues at the statement after the one that failed.
         If Ern = 1030 _
         Or Ern = qbErrNotInVer Then
@@ -188,7 +188,7 @@ ERH:
 
         If Err.Number = 32755 Then 'Cancel Clicked
         Else
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         End If
         EmployeeModSubIIF = True
         Resume L0
@@ -237,7 +237,7 @@ ERH:
                     End If
                     If Name = "" Then
                         pOutReason = "Cannot find Employee name "
-                        DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+                        DoErrorsNoReturnCancelStop(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
                         GoTo L0
                     End If
                     ' If the query finds nothing, control falls through to the error prompt after
@@ -252,7 +252,7 @@ ERH:
                         EditSequence = EmployeeRet.EditSequence.GetValue
                         If Not EmployeeModSubIIF(ListID, EditSequence, Name, "") Then 'Modify instead
                             pOutReason = "Could not modify employee " & Name & " rec#=" & InCntWorkingOn
-                            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCnt & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                            DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & InCnt & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                             GoTo L0
                         End If
                         ' The logged employee is read from the shared Response rather than from
@@ -279,7 +279,7 @@ ERH:
             End If
 
             ' Every failed add that did not end in a successful modify reaches this prompt.
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Else
             EmployeeAddSubIIF = True
         End If
@@ -291,7 +291,7 @@ L0:
 ERH:
         Ern = Err.Number
         Erd = Err.Description
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & "QBS - Err=" & Ern & " " & Erd & vbCrLf & WhereAT & vbCrLf & Left(RequestXML, 300), "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & "QBS - Err=" & Ern & " " & Erd & vbCrLf & WhereAT & vbCrLf & Left(RequestXML, 300), "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         If MyTesting Then
             Stop
             Exit Function
@@ -306,7 +306,7 @@ ERH:
         ' returning.
         If Err.Number = 32755 Then 'Cancel Clicked
         Else
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         End If
         EmployeeAddSubIIF = True
         Resume L0

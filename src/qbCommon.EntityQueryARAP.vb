@@ -86,7 +86,7 @@ L1:
         Ern = Err.Number : Erd = Err.Description
         msg = "Check UOM Bounds Err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
-        DoErrorsNoReturn(msg, "CRITICAL" & vbTab & vbTab & vbTab & msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(msg, "CRITICAL" & vbTab & vbTab & vbTab & msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume L0
     End Function
 
@@ -233,7 +233,7 @@ L1:
         Else
             fnDebug("ResponseMsgSetE is nothing", 5, False, True, True)
         End If
-        DoErrorsNoReturn(msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+        DoErrorsNoReturn(msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
         ' When the shared retB is vbCancel after the prompt, the main form shows that the operation was
         ' aborted.
         If retB = vbCancel Then

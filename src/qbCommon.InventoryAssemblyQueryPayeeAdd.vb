@@ -245,7 +245,7 @@ ItemInventoryAssemblyQueryErr:
 
         ' After the user answers the prompt, Resume ExitFunc returns WasErrors as it stood when
         ' the error occurred. An error raised after the items were loaded still returns True.
-        DoErrorsNoReturn(Msg, "INFO" & vbTab & InCntWorkingOn & vbTab & pName & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "INFO" & vbTab & InCntWorkingOn & vbTab & pName & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
         Resume ExitFunc
 
@@ -379,7 +379,7 @@ AddThePayeeErr:
             Resume
         End If
         pOutReason = "An internal problem as occurred " & vbCrLf & pOutReason
-        DoErrorsNoReturnCancel(pOutReason, "CRITICAL" & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(pOutReason, "CRITICAL" & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Resume niceExit
     End Function
 

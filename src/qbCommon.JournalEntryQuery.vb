@@ -250,7 +250,7 @@ ErrorHandler:
 
         ' The caller receives the error text through pOutReason, and the function returns False.
         pOutReason = Msg
-        Call DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & aIIFImporterM.TheName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & InCntWorkingOn & vbTab & aIIFImporterM.TheName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
         ' Resuming at ExitOK clears the error state and returns through the common exit log.
         Resume ExitOK
 

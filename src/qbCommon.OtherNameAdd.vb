@@ -116,7 +116,7 @@ Partial Module qbCommon
         If StatusCode > 1 Then
             pOutReason = "Status: Code = " & StatusCode & ", Message = " & StatusMessage & ", Severity = " & StatusSeverity & vbCrLf
             pOutReason = "Error Adding other name " & pName & vbCrLf & pOutReason
-            CommonM.DoErrorsNoReturnCancel(pOutReason, "WARNING" & vbTab & ExcelStub.Row & vbTab & pName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            CommonM.DoErrorsNoReturnCancel(pOutReason, "WARNING" & vbTab & ExcelStub.Row & vbTab & pName & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             ' A retB of vbCancel after the prompt is treated as a cancel and shown on the main form; retB
             ' was reset to 0 at entry, so an older answer cannot trigger this.
             If CommonM.retB = vbCancel Then
@@ -153,7 +153,7 @@ L1:
             Stop
             Resume
         End If
-        CommonM.DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        CommonM.DoErrorsNoReturn(pOutReason, "CRITICAL" & vbTab & pOutReason, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         ' Resuming at L0 clears the error state and skips the remaining statements, so the
         ' function still returns False with pOutReason set.
         Resume L0

@@ -73,7 +73,7 @@ Partial Friend Module qbCommon
             ' retB is set to vbYes to mark that this query hit a reported error.
             retB = vbYes
             Msg = "Price Level " & pName & " rec=" & InCnt & vbCrLf & Msg
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
             GoTo PriceLevelQuerySub_exit
         End If
@@ -223,7 +223,7 @@ PriceLevelQuerySub_err:
             ' retB was set to 0 on entry, so vbYes here marks this call's failure only.
             retB = vbYes
             Msg = "Price Level " & pName & " rec=" & InCnt & vbCrLf & Msg
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
             GoTo PriceLevelQuerySub_exit
         End If
@@ -296,7 +296,7 @@ PriceLevelQuerySub_err:
 
         ' The caller gets the same text that was logged, holding the error number and description.
         pOutReason = Msg
-        DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancelStop(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         ' Resume clears the error state and leaves through the exit label, so the function returns
         ' whatever result had been set before the error.
         Resume PriceLevelQuerySub_exit

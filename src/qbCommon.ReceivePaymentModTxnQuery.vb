@@ -135,7 +135,7 @@ ReceivePaymentModSubErr:
         Erd = Err.Description
         pOutReason = "Receive Payment Mod Sub err=" & Ern & " " & Erd
         If MyTesting Then Stop ' Err Test
-        DoErrorsNoReturn(pOutReason, ("ERROR" & vbTab & vbTab & vbTab & pOutReason), "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(pOutReason, ("ERROR" & vbTab & vbTab & vbTab & pOutReason), "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         ' Continues at the exit label, so the debug line still runs and the function returns
         ' normally.
         Resume ReceivePaymentModSubExit
@@ -360,7 +360,7 @@ TransactionQuerySubErr:
         fnDebug((RequestMsgSetTQ.ToXMLString), 5, False, True, True)
         pOutReason = Msg
 
-        DoErrorsNoReturn(Msg, ("ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & Msg), "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, ("ERROR" & vbTab & InCntWorkingOn & vbTab & vbTab & Msg), "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Resume TransactionQuerySubExit
     End Function
     '
@@ -456,7 +456,7 @@ GetVendorNdxErr:
         If Ern = 438 Or Ern = qbErrNotInVer Then
             Resume Next
         End If
-        DoErrorsNoReturn(Msg, ("CRITICAL" & vbTab & Msg), "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, ("CRITICAL" & vbTab & Msg), "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Return GetVendorNdx
     End Function
 

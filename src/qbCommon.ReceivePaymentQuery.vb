@@ -260,7 +260,7 @@ Retry:
                 If StatusCode = 3175 Then
                     Msg = "Another process is locking a Receive Payment for " & Cname
                     fnDebug(Msg, 5, False, True, True)
-                    DoErrorsNoReturn(Msg, "INFO" & vbTab & Cname & vbTab & Msg, "YES to Retry, NO to TERMINATE, Cancel to Skip", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "INFO" & vbTab & Cname & vbTab & Msg, "YES to Retry, NO to TERMINATE, Cancel to Skip", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     If retB = vbYes Then
                         GoTo Retry
                     End If
@@ -275,7 +275,7 @@ Retry:
                     W = "ERROR " & vbTab & Cname & vbCrLf & ResponseMsgSetQ.ToXMLString() & vbCrLf
                     Msg = Replace(W, vbCrLf, vbTab)
                     fnDebug(Msg, 5, False, True, True)
-                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                    DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 End If
             End If
             ' A single query, or a chunked call that returns after one block, ends here.
@@ -313,7 +313,7 @@ Proceed:
         Erd = Err.Description
         pOutReason = "Receive Payment Query Sub err=" & Ern & " " & Erd
         If MyTesting Then Stop
-        Call DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        Call DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & vbTab & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume PgmExit
     End Function
 

@@ -56,14 +56,14 @@ Partial Module qbCommon
                 ElseIf pAddEntityAs.StartsWith("V") Then
                     If Not VendorAddSub(entity, ExtraLookup, "", pOutReason) Then
                         pOutReason &= "Unable to add as Vendor "
-                        DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & entity & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & entity & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         ' After a vendor add fails, the rep is not added and RetVal stays False.
                         GoTo NormalExit
                     End If
                 ElseIf pAddEntityAs.StartsWith("E") Then
                     If Not EmployeeAddSub(entity, Nothing, Nothing, "", "", "", "", "", "", "", "", ExtraLookup, "", pOutReason) Then
                         pOutReason &= "Unable to add as Vendor "
-                        DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & entity & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & InCntWorkingOn & vbTab & entity & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         GoTo NormalExit
                     End If
                 End If
@@ -98,7 +98,7 @@ vbErrHandler:
             ' failed.
             Stop : Resume
         End If
-        pOutReason = Msg : DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        pOutReason = Msg : DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         ' Control returns through NormalExit, so the function returns whatever RetVal held when
         ' the error occurred.
         Resume NormalExit

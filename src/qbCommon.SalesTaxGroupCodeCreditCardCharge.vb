@@ -54,7 +54,7 @@ Partial Module qbCommon
                 Else
                     fnDebug("Item Sales Tax Group Query Sub Response is nothing ")
                 End If
-                DoErrorsNoReturn(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 GoTo ExitPoint
             End If
         End If
@@ -90,7 +90,7 @@ ErrorHandler:
             Resume
         End If
         Msg = "Error occurred " & vbCrLf & Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         ' result is still False here, so the caller sees failure after the report.
         Resume ExitPoint
     End Function 'ItemSalesTaxGroupQuerySub
@@ -189,7 +189,7 @@ ErrorHandler:
         End If
         ' Errors are reported as INFO; the returned value is True if any code had been read before
         ' the error, otherwise False.
-        DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "INFO" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Return SalesTaxCodeQuerySub
     End Function 'SalesTaxCodeQuerySub
 
@@ -230,7 +230,7 @@ ErrorHandler:
         End If
         Msg = "Credit Card Add Sub Err=" & Ern & " " & Erd
         Doing = ""
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Return RetOfCreditCardChargeAdd
     End Function
 
@@ -324,7 +324,7 @@ ErrorHandler:
         End If
         Msg = "Credit Card Add Sub Err=" & Ern & " " & Erd
         ' This handler also offers Cancel, and the function returns False after the report.
-        DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStdCancel(Msg, "CRITICAL", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
         Return RetOfCreditCardChargeAdd
     End Function
 

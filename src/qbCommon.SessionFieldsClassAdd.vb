@@ -127,7 +127,7 @@ Module qbCommon
                 ' Reached when the parent segments are empty, for example a name of ":East", which
                 ' splits to ["","East"] and rejoins to an empty parent.
                 Msg = "Class add sub - Parent is blank err:"
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt - 1 & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt - 1 & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 GoTo Exit_
             End If
             PA = sPar
@@ -240,7 +240,7 @@ Err_:
         If Err.Number = qbErrNotInVer Then Resume Next
 
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
 
         ' When retB is vbCancel after the prompt, the main form's label shows that the operation was
         ' canceled.
@@ -318,7 +318,7 @@ Err_:
             ' Does parent exist
             If LiN = "" Then
                 Msg = "Item Inventory add sub - Parent is blank err:"
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt - 1 & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt - 1 & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 ' After the decrement at Exit_ the counter reads 0 in the debug line.
                 ClassAddIIFDepth = 1   ' stop it
                 GoTo Exit_
@@ -394,7 +394,7 @@ Err_:
         If MyTesting Then Stop : Resume
         If Err.Number = qbErrNotInVer Then Resume Next
 
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt & vbTab & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
         If retB = vbCancel Then aIIFImporterM.FormMain.lblMsg.Text = "Operation Canceled (CAS1231)"
         ClassAddIIFDepth = 0
         Return False
@@ -439,7 +439,7 @@ Err_:
             ' Status 0, status 530 and any Info severity all count as accepted; anything else
             ' prompts the user and stops the loop.
             If Not (Response.StatusCode = 0 Or Response.StatusCode = 530 Or Response.StatusSeverity = "Info") Then
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                 Return False
             End If
             If Not pAR Is Nothing Then
@@ -461,7 +461,7 @@ Err_:
         Msg = "Customer Msg Add Err=" & Ern & " " & Erd
         If MyTesting Then Stop : Resume
         ' After the prompt the function ends without a Return, so it yields the default False.
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 
 End Module

@@ -83,7 +83,7 @@ Partial Module qbCommon
                 SkipSPLs = True
             End If
             CommonM.fnDebug("Truncating " & d & " len=" & Len(d) & " max=" & i & " code=" & QBSetValFlds & " err=" & Ern & " " & Erd, 5, False, True, True)
-            DoErrorsNoReturn(Msg, Severity & vbTab & InCnt & vbTab & Msg & vbTab & dd & vbTab & d, "Yes to truncate, No to Terminate, Cancel to not update this field", MsgBoxStyle.YesNoCancel, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, Severity & vbTab & InCnt & vbTab & Msg & vbTab & dd & vbTab & d, "Yes to truncate, No to Terminate, Cancel to not update this field", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, True)
             QBSetValFlds = Math.Abs(qbErrStringTooLong)
             ' vbCancel matches the prompt's "not update this
             ' field" choice, so SetValue is skipped.
@@ -104,11 +104,11 @@ eh:
         ' unchanged (negative); any other error number is returned as-is after a critical report.
         If Ern = qbErrStringTooLong Then
             QBSetValFlds = qbErrStringTooLong
-            DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "WARNING" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             Resume Flds
         Else
             QBSetValFlds = Ern
-            DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+            DoErrorsNoReturnStd(Msg, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
             Resume Flds
         End If
 Flds:

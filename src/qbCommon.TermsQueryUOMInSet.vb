@@ -117,7 +117,7 @@ Partial Module qbCommon
                     DoErrorsNoReturn(Msg & vbCrLf & _
                                      "YES to continue, NO to terminate", _
                                      "ERROR" & vbTab & pName & vbTab & Msg, _
-                                     "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                                     "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
                     ' vbNo ends the program through CloseEnd, and vbCancel skips the loop that reads the
                     ' results.
                     If retB = vbNo Then CloseEnd()
@@ -186,7 +186,7 @@ ErrHand:
         ' The error text goes back through pOutReason and the dialog, and Resume ExitHere clears
         ' the error so the exit line is still logged.
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
         Resume ExitHere
 
@@ -437,7 +437,7 @@ ErrHand:
         ' On an error, pOutReason carries the message and the outputs keep the values they had at
         ' the moment of the error.
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
         Resume ExitHere
 
     End Function

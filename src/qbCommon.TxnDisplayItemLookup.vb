@@ -67,7 +67,7 @@ Partial Module qbCommon
 
                 ' Asks the user whether to continue; the function still returns False for this
                 ' response.
-                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, 7, False, False, True, True)
+                DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & Msg, "YES to continue, NO to terminate", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
             Else
                 ReturnVal = True
@@ -160,7 +160,7 @@ ErrorHandler:
                         Msg = "Get Item From AR Item Not found in QuickBooks item=" & _
                             ItemEntered & " on row=" & InCntWorkingOn & " ItemXndx=" & ItemXndx
                         DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", _
-                                    vbYesNo, 7, False, False, True, True)
+                                    vbYesNo, MsgBoxResult.No, False, False, True, True)
                         ' retB = vbCancel is a module-wide failure flag that GetThisItemNdx also checks
                         ' after an add.
                         retB = vbCancel
@@ -181,7 +181,7 @@ ErrorHandler:
                 Msg = "Get Item From AR Item  Not found in QuickBooks item=" & _
                     ItemEntered & " row=" & InCntWorkingOn & vbCrLf & pOutReason
                 DoErrorsNoReturn(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate", _
-                            vbYesNo, 7, False, False, True, True)
+                            vbYesNo, MsgBoxResult.No, False, False, True, True)
 
                 retB = vbCancel
                 GoTo GetItemFromARExit
@@ -222,7 +222,7 @@ ErrorHandler:
         If MyTesting Then Stop : Resume
         pOutReason = Msg
         DoErrorsNoReturn(Msg, "CRITICAL " & Msg, "YES to continue, NO to terminate", _
-                            vbYesNo, 7, False, False, True, True)
+                            vbYesNo, MsgBoxResult.No, False, False, True, True)
 
 
     End Function
@@ -336,7 +336,7 @@ ErrorHandler:
         If Ern = qbErrNotInVer Then Resume Next
 
         DoErrorsNoReturn(pOutReason, "ERROR" & vbTab & pOutReason, "YES to continue, NO to terminate", _
-                            vbYesNo, 7, False, False, True, True)
+                            vbYesNo, MsgBoxResult.No, False, False, True, True)
 
 
         Resume GetThisItemNdxExit
@@ -443,7 +443,7 @@ ErrorHandler:
                     InCnt - 1 & vbCrLf & Msg
         pOutReason = Msg
         DoErrorsNoReturn(Msg, "ERROR" & vbTab & InCnt - 1 & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate", _
-                            vbYesNo, 7, False, False, True, True)
+                            vbYesNo, MsgBoxResult.No, False, False, True, True)
 
         ' Returns through the exit label with ReturnVal still False.
         Resume TrnsSalesTaxLineAddSubExit

@@ -91,7 +91,7 @@ Partial Module qbCommon
                     Else
                         ' Other statuses ask the user whether to go on. A cancel choice is only
                         ' reported on the main form's label, and control still reaches L1.
-                        DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+                        DoErrorsNoReturnCancel(Msg, "INFO" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                         If retB = vbCancel Then
                             aIIFImporterM.FormMain.lblMsg.Text = "User Cancelled (UOMQS004780) " & Msg
                         End If
@@ -364,7 +364,7 @@ L2:
             fnDebug(pOutReason, 5, False, True, True)
             Resume L1
         End If
-        DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(pOutReason, "ERROR" & vbTab & pOutReason, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         If retB = vbCancel Then
             aIIFImporterM.FormMain.lblMsg.Text = "Canceled (UOMQ004693) " & Msg
             pOutReason = aIIFImporterM.FormMain.lblMsg.Text
@@ -451,7 +451,7 @@ L2:
             Debugger.Break() : Resume
         End If
         pOutReason = Msg
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume Get1
     End Function
 

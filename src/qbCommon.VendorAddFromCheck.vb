@@ -84,7 +84,7 @@ Partial Module qbCommon
         ' of vbCancel also marks the operation canceled on the main form.
         If StatusCode > 1 Then
             Msg = "Error Adding other name " & pName & vbCrLf & Msg
-            DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & ExcelStub.Row & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            DoErrorsNoReturnCancel(Msg, "WARNING" & vbTab & ExcelStub.Row & vbTab & pName & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             If retB = vbCancel Then
                 FormMain.lblMsg.Text = "Operation Canceled (ONAS03323)"
             End If
@@ -113,7 +113,7 @@ ErrorHandler:
             Stop
             Resume
         End If
-        DoErrorsNoReturn(pOutReason, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(pOutReason, "CRITICAL", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Resume GetOUT
 
     End Function

@@ -174,7 +174,7 @@ VASErr:
             End If
             ' The error text is passed back through pOutReason for the caller to report.
             pOutReason = CommonM.Msg
-            CommonM.DoErrorsNoReturnCancel(CommonM.Msg, "CRITICAL" & vbTab & CommonM.Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, 7, False, False, True, True)
+            CommonM.DoErrorsNoReturnCancel(CommonM.Msg, "CRITICAL" & vbTab & CommonM.Msg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
             MsgBox(CommonM.Msg, MsgBoxStyle.Critical, "IIFImporter2")
             ' Under testing, execution breaks into the debugger and then retries the failing
             ' statement.
@@ -277,7 +277,7 @@ VMSErr:
         CommonM.Msg = "An internal error has prevented the update of the Vendor " & vbCrLf & CommonM.Msg
 
         ' YesNoCancel lets the user continue, terminate or cancel the whole operation.
-        CommonM.DoErrorsNoReturnStdCancel(CommonM.Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, 7, False, False, True, 1, True)
+        CommonM.DoErrorsNoReturnStdCancel(CommonM.Msg, "WARNING", "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNoCancel, MsgBoxResult.No, False, False, True, 1, True)
         ' On vbCancel the main form's status label then shows that the operations
         ' were cancelled.
         If CommonM.retB = vbCancel Then aIIFImporterM.FormMain.lblMsg.Text = "Operations Canceled (CMS05835)"

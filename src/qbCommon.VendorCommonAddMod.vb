@@ -190,7 +190,7 @@ SkipQBOE:
                 Msg = "Vendor Add failed, Vendor Already Defined " & VendNameOn & ", rec#=" & InCntWorkingOn & vbCrLf & Msg
                 fnDebug(Msg, 5, False, True, True)
 
-                DoErrorsNoReturnCancelStop(Msg, "WARNING" & vbTab & VendNameOn & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+                DoErrorsNoReturnCancelStop(Msg, "WARNING" & vbTab & VendNameOn & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
                 If retB = vbCancel Then
                     FormMain.lblMsg.Text = "Operation Aborted (CAS5823)"
                 End If
@@ -201,7 +201,7 @@ SkipQBOE:
 
             ' Any other failure is reported against the spreadsheet row in ExcelStub.Row, and the
             ' user chooses whether to continue.
-            DoErrorsNoReturn(Msg, "ERROR" & vbTab & ExcelStub.Row & vbTab & vbTab, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, 7, False, False, True, True)
+            DoErrorsNoReturn(Msg, "ERROR" & vbTab & ExcelStub.Row & vbTab & vbTab, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNoCancel, MsgBoxResult.No, False, False, True, True)
             If retB = vbCancel Then
                 FormMain.lblMsg.Text = "Operation Canceled (CAS123)"
                 Exit Function
@@ -241,7 +241,7 @@ Err_:
         fnDebug(Msg, 5, False, True, True)
         Msg = "An internal error has prevented this vendor from being added/modified " & TheName & ", row=" & ExcelStub.Row & vbCrLf & vbCrLf & Msg
 
-        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, 7, False, False, True, True)
+        DoErrorsNoReturnCancel(Msg, "ERROR" & vbTab & Msg, "YES to continue, NO to terminate, Cancel to cancel operation", vbYesNo, MsgBoxResult.No, False, False, True, True)
 
 
         VendorAddMod = Nothing

@@ -88,7 +88,7 @@ EndIt:
 			Resume
 		End If
         ' After the report the function ends and returns -1.
-        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 	
     ''' <summary>
@@ -135,7 +135,7 @@ EndIt:
 			Stop
 			Resume
 		End If
-        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, True)
+        DoErrorsNoReturn(Msg, "ERROR" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
     End Function
 	
 	''' <summary>
@@ -178,7 +178,7 @@ EndIt:
         End If
         If Ern = qbErrNotInVer Or Ern = 438 Then Resume Next
 		Msg = "An internal error has prevented this transactions from being imported" & vbCrLf & Msg
-        DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(Msg, "ERROR", "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
 		
 	End Function
 	
@@ -249,7 +249,7 @@ EndIt:
 			Resume
 		End If
         ' After the user is told, control returns to L1 so the failure is logged before exit.
-        DoErrorsNoReturnStd(pOutReason, ErrorToString(), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, 7, False, False, True, 1, True)
+        DoErrorsNoReturnStd(pOutReason, ErrorToString(), "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, 1, True)
         Resume L1
         Tf = Nothing
 

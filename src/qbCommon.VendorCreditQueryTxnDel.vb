@@ -232,7 +232,7 @@ ProgramError:
         End If
         DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg,
                          "YES to continue, NO to terminate",
-                         MsgBoxStyle.YesNo, 7, False, False, True, True)
+                         MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 
 
     End Function
@@ -318,7 +318,7 @@ OK2UseIt:
                     DoErrorsNoReturnCancelStop(RefIDNum,
                              "ERROR" & vbTab & InCntWorkingOn & vbTab & aIIFImporterM.TheName & vbTab & vbTab & RefIDNum,
                              "YES to continue, NO to terminate, Cancel to cancel operation",
-                             MsgBoxStyle.YesNo, 7, False, False, True, True)
+                             MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
                     If retB = MsgBoxResult.Cancel Then Return False
                 End If
             End If
@@ -360,7 +360,7 @@ ProgramError:
         End If
         DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg,
                          "YES to continue, NO to terminate",
-                             MsgBoxStyle.YesNo, 7, False, False, True, True)
+                             MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
         Exit Function
 
 
