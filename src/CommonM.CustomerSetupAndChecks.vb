@@ -6,11 +6,6 @@ Imports Microsoft.VisualBasic.Compatibility
 Partial Module CommonM
 
     ''' <summary>
-    ''' Ts2 and Ts3 are two and three tabs; Ts3 separates the "ERROR" label from the message in the
-    ''' text passed to DoErrorsNoReturn.
-    ''' </summary>
-
-    ''' <summary>
     ''' Returns an edition level: -999 for a blank name, 7 for the sample company, -9999 when no
     ''' table entry matches, otherwise CInt of the matched MyCustLevelAR entry, forced to 9 while
     ''' MyTesting is set.

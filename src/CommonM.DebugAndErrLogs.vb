@@ -12,11 +12,6 @@ Partial Module CommonM
     Private FnDebugsDt$
 
     ''' <summary>
-    ''' This holds lines that fnDebug failed to write, each with its error text. The next call that
-    ''' reaches the file prints them before its own line, so the log keeps its order.
-    ''' </summary>
-
-    ''' <summary>
     ''' fnDebug writes one line per call to the debug log on file number 111. The first call opens
     ''' it with Output, which truncates it, and later calls append. Each line is prefixed with the
     ''' seconds elapsed since the previous written line. It returns True when the line is written or

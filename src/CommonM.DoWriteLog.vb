@@ -3,11 +3,6 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Module CommonM
 
-    ''' <summary>
-    ''' Five tabs that DoWriteLog places between the summary text and the ID column of each log
-    ''' line.
-    ''' </summary>
-
 #Region "Log"
 
     ''' <summary>

@@ -4,11 +4,6 @@ Imports Scripting
 Partial Module CommonM
 
     ''' <summary>
-    ''' These constants build the tab-separated log lines below. The error reports put a severity
-    ''' tag, a tab, record counts and the message into separate columns.
-    ''' </summary>
-
-    ''' <summary>
     ''' Copies one field of a split record into pTo, trimmed and optionally upper-cased. pNdxAR maps
     ''' the logical field pNdx to a column in pFlds, and pOffset shifts that column. The result is
     ''' False, with pTo empty, when pNdx or its mapped column is negative or the column lies past

@@ -17,11 +17,6 @@ Partial Module CommonM
 
 	'== Actually declared in CommonM =====
 
-    ''' <summary>
-    ''' These tags are matched exactly, case included, against the first tab-separated field of a
-    ''' message to decide its severity and routing.
-    ''' </summary>
-
     Public Sub WriteLog(ByRef pMsg As String, Optional ByRef pDisplay As Boolean = False, Optional ByRef pForce As Boolean = False, Optional ByRef pName As String = "", Optional ByRef pAmtStr As String = "", Optional ByRef pRefNo As String = "", Optional ByRef pDoingTrns As Object = "", Optional ByRef pDate As String = "", Optional ByVal pTrns As String = "")
         'write information to log file and if display, show to user
         'allow write over name, amt, refno, datestr, trns

@@ -19,11 +19,6 @@ Partial Module aIIFImporterM
     ''' routines report errors through shared helpers that ask the user whether to go on, and set
     ''' retB to 2 when the run is cancelled.
     ''' </summary>
-    ''' <summary>
-    ''' Settings form whose cost-format text and rounding checkbox decide whether cost and price are
-    ''' reformatted in DoCommonItemNonInventoryIIF. It must be assigned before that call, or the
-    ''' error handler runs.
-    ''' </summary>
 
     ''' <summary>
     ''' Returns True only when the add is accepted with status 0 or 530. Every other path, including

@@ -3,11 +3,6 @@ Imports Interop.QBFC13
 Partial Module qbCommon
 
     ''' <summary>
-    ''' Both error handlers compare Err.Number with this value and use Resume Next, which skips only
-    ''' the statement that raised the error and carries on with the rest of the request.
-    ''' </summary>
-
-    ''' <summary>
     ''' Tracks recursion depth in AccountAddSub: it goes up on entry, and DoneWithAddSub takes it
     ''' down on every exit; a negative value makes a call skip straight to the exit.
     ''' </summary>

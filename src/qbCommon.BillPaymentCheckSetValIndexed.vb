@@ -8,10 +8,6 @@ Partial Module qbCommon
 
     'UPGRADE_WARNING: Arrays in structure AppliedToTxnAdd may need to be initialized before they can be used. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="814DF224-76BD-4BB4-BFFD-84A4359CA5ED"'
     'UPGRADE_WARNING: Arrays in structure SetCredit may need to be initialized before they can be used. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="814DF224-76BD-4BB4-BFFD-84A4359CA5ED"'
-    ''' <summary>
-    ''' The error handlers in this module treat this error number by resuming at the next statement,
-    ''' so a field the connected QuickBooks rejects is skipped rather than aborting the payment.
-    ''' </summary>
 
     'UPGRADE_WARNING: Arrays in structure WhichRequestMsgSet may need to be initialized before they can be used. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="814DF224-76BD-4BB4-BFFD-84A4359CA5ED"'
     'UPGRADE_WARNING: Arrays in structure RequestMsgSet may need to be initialized before they can be used. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="814DF224-76BD-4BB4-BFFD-84A4359CA5ED"'

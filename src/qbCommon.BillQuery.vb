@@ -3,11 +3,6 @@ Option Explicit On
 
 Partial Module qbCommon
 
-    ''' <summary>
-    ''' ErrorExit treats this error number and 438 alike: it turns iteration off and resumes at the
-    ''' next statement instead of reporting a failure.
-    ''' </summary>
-
 
     ''' <summary>
     ''' Sends one bill query, repeating it page by page in iterator mode, and walks the results. It

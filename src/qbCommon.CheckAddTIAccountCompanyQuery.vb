@@ -13,10 +13,6 @@ Imports Interop.QBFC13
 
 
 Partial Module qbCommon
-    ''' <summary>
-    ''' Error handlers resume at the next statement on this code, so a field the connected version
-    ''' lacks is skipped instead of aborting.
-    ''' </summary>
 
     'sdkfect3qb13Programmingin VB.NET 2005.pdf Page 67
     Public Function CheckAddSubTI(ByRef pName As String, ByRef pDate As String, Optional ByRef pRefNo As String = "", Optional ByRef pAddrAR As Object = "", Optional ByRef pMemo As String = "", Optional ByRef pAccntFrom As String = "", Optional ByRef pToPrint As Boolean = True) As Boolean

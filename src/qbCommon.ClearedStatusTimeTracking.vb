@@ -16,11 +16,6 @@ Partial Module qbCommon
 #Region "Constants"
 
 
-    ''' <summary>
-    ''' Error number that the handlers below answer with Resume Next, so the statement that raised
-    ''' it is skipped and request building carries on with the next field.
-    ''' </summary>
-
 
 #End Region
 

@@ -5,11 +5,6 @@ Imports Interop.QBFC13
 
 Partial Module qbCommon
 
-    ''' <summary>
-    ''' The error handlers below resume at the next statement on this code, so a field the connected
-    ''' QuickBooks version lacks is skipped rather than failing the whole transaction.
-    ''' </summary>
-
     Public Function CreditMemoLineAddSub(ByVal pItem As String, ByVal pAmount As String _
     , Optional ByVal pMemo As String = "", Optional ByVal pQty As String = "" _
     , Optional ByVal pClass As String = "", Optional ByVal pAccnt As String = "" _

@@ -6,11 +6,6 @@ Imports Interop.QBFC13
 Partial Module qbCommon
 	
 	''' <summary>
-	''' An error number that CustomerTypeAddSub's handler catches and skips with Resume Next,
-	''' without showing the user a message.
-	''' </summary>
-	
-	''' <summary>
 	''' Returns True only when at least one credit memo comes back. A failed status, an empty result
 	''' or an error all return False.
 	''' </summary>

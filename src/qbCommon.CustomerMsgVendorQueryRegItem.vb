@@ -6,11 +6,6 @@ Imports Interop.QBFC13
 
 Partial Module qbCommon
 
-    ''' <summary>
-    ''' Compared with Err.Number in CustomerMsgQuerySub's handler; when this error is raised,
-    ''' execution resumes at the next statement instead of showing an error dialog.
-    ''' </summary>
-
 
     ''' <summary>
     ''' Returns True once every response is processed or tolerated. It returns False when the

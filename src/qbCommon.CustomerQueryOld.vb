@@ -6,10 +6,6 @@ Imports Interop
 
 
 Partial Module qbCommon
-    ''' <summary>
-    ''' The error handler resumes at the next statement on this error code instead of reporting it,
-    ''' so a field or call the connected version does not support is skipped.
-    ''' </summary>
 
 
     ''' <summary>

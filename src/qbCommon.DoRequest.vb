@@ -17,39 +17,8 @@ Partial Module qbCommon
     ''' fields keep the detail of the last response of each kind, so any later code sees whichever
     ''' call ran last.
     ''' </summary>
-    ''' <summary>
-    ''' Read only in ErrExit, where error number -2147220735 adds a note about a lost QBO connection
-    ''' when this is True.
-    ''' </summary>
-    ''' <summary>
-    ''' A request whose XML is shorter than this is not sent; qbDoRequest returns with reason
-    ''' "Length too small". As a Short it starts at 0, so every request passes until it is set.
-    ''' </summary>
-    ''' <summary>
-    ''' ErrExit matches this error number and prefixes the message with a note that critical
-    ''' information was omitted.
-    ''' </summary>
 
 
-    ''' <summary>
-    ''' Set from a PurchaseOrderAdd response; also read for the vendor ListID when the returned
-    ''' record has no customer reference.
-    ''' </summary>
-    ''' <summary>
-    ''' Cleared by qbDoRequest when lines are requested and no collection of the caller's is given.
-    ''' </summary>
-    ''' <summary>
-    ''' Overwritten for each response in turn, so after a call these hold the last status examined;
-    ''' an error status stops the loop, so that is the failing one.
-    ''' </summary>
-    ''' <summary>
-    ''' When not empty, this XML is sent in place of any request set; normal and error exits both
-    ''' blank it, so it applies to a single call.
-    ''' </summary>
-    ''' <summary>
-    ''' Default request set, used when the caller passes none; cleared after the call when
-    ''' pClearRequest is True.
-    ''' </summary>
 
 
 #Region "QBFC"

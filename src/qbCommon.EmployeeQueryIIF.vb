@@ -6,11 +6,6 @@ Imports Interop
 Partial Module qbCommon
 	
     ''' <summary>
-    ''' The error handlers compare this against Err.Number, along with 1030. For either value they
-    ''' use Resume Next instead of failing the call.
-    ''' </summary>
-
-    ''' <summary>
     ''' Queries employees by ListID if one is given, otherwise by name (exact, or filtered when
     ''' pMatchCriterion is set), otherwise with no filter. Results are stored from index 0 to
     ''' count-1 in three parallel arrays and in pCol. The arrays are sized count+1, so two matches

@@ -4,11 +4,6 @@ Imports System.Runtime.InteropServices
 Partial Module qbCommon
 
     ''' <summary>
-    ''' When EntityQuerySub's handler sees an error with this code, it continues with the next
-    ''' statement instead of reporting it.
-    ''' </summary>
-
-    ''' <summary>
     ''' Returns True when the UOM arrays are ready, and False after an error has been reported. A
     ''' positive pVal is used as the index instead of UOMNdx.
     ''' </summary>

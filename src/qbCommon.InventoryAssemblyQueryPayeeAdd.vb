@@ -7,11 +7,6 @@ Partial Module qbCommon
 
 
 
-    ''' <summary>
-    ''' The query's error handler compares Err.Number with these: qbErrNotInVer resumes at the next
-    ''' statement, and qbErrCommErr also dumps the request and response XML to the debug log.
-    ''' </summary>
-
 
     'Customer Query
     '-----------------------------------------------------------------------

@@ -7,11 +7,6 @@ Imports Interop.QBFC13
 Partial Module qbCommon
 	
 	
-	''' <summary>
-	''' When InvoiceModSub's error handler sees this number, it returns False without prompting the
-	''' operator.
-	''' </summary>
-	
 	'sales Tax Line Add
 	'sales Line Add
 	''' <summary>

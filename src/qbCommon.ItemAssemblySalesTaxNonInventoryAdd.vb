@@ -8,11 +8,6 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Friend Module qbCommon
 
-    ''' <summary>
-    ''' Both add handlers resume at the next statement on this error number, so a field that
-    ''' raises it is skipped rather than aborting the add.
-    ''' </summary>
-
     Private bx As Integer
     Private ca As Boolean
 

@@ -8,11 +8,6 @@ Imports System.Runtime.InteropServices.Marshal
 
 Partial Module qbCommon
 
-    ''' <summary>
-    ''' Error number that every handler here answers with Resume Next, so the failing statement is
-    ''' skipped and the rest of the entry is still built.
-    ''' </summary>
-
 
 
     ''' <summary>

@@ -2,12 +2,6 @@ Imports Interop.QBFC13
 
 Partial Module qbCommon
 
-    ''' <summary>
-    ''' Error number that the handlers below treat as resumable: the payment and ship method adds
-    ''' log it and continue with the next statement, and DataExtAddListSub logs it and returns
-    ''' False.
-    ''' </summary>
-
     '========================================
     '*Important QB! Data
 

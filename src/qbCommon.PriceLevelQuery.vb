@@ -4,11 +4,6 @@ Imports System.Math
 
 Partial Friend Module qbCommon
 
-    ''' <summary>
-    ''' Error number the handlers skip over with Resume Next, so the query carries on past that one
-    ''' failing statement.
-    ''' </summary>
-
 #Region "Price Level query functions"
     ''' <summary>
     ''' Returns True whenever the status check passes, even if no price level comes back, since the

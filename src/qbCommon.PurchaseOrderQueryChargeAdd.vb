@@ -5,10 +5,6 @@ Partial Module qbCommon
 #Region "Variables"
 
 
-    ''' <summary>
-    ''' Both error handlers in this module resume at the next statement when this error number is
-    ''' raised, so a field that raises it is skipped instead of aborting the call.
-    ''' </summary>
 #End Region ' Variables
 
 

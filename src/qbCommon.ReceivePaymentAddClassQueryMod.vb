@@ -2,11 +2,6 @@ Imports Interop.QBFC13
 
 Partial Module qbCommon
 
-    ''' <summary>
-    ''' ReceivePaymentAddSub's error handler resumes at the next statement for this error number, so
-    ''' that one step is skipped and building continues.
-    ''' </summary>
-
 
     ''' <summary>
     ''' Builds one ReceivePaymentAdd request and sends it when pDoQBReq is True. Returns True when

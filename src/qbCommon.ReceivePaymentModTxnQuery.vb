@@ -11,11 +11,6 @@ Partial Module qbCommon
 
     ' Public Declarations
 
-    ''' <summary>
-    ''' GetVendorNdx resumes at the statement after the failing one on this error number, just as it
-    ''' does on error 438.
-    ''' </summary>
-
     ' ****************************************************************************************************************
 
     ' Vendor Array and global

@@ -9,11 +9,6 @@ Partial Module qbCommon
 	'creweate a coll? of which to prepare, what class to add, and, etc?
 	
 	''' <summary>
-	''' CreditMemoAddSub compares Err.Number with this value so it can skip a field the connected
-	''' SDK version lacks and carry on with the next field.
-	''' </summary>
-	
-	''' <summary>
 	''' bUseQBFC always ends True. The three XMLRP flags are assigned only for the six listed
 	''' country codes. For any other QBCountry, such as "FR", they keep whatever values they held
 	''' before the call.

@@ -5,11 +5,6 @@ Imports Interop.QBFC13
 
 Partial Module qbCommon
 
-    ''' <summary>
-    ''' The error handlers in this module treat this error number as skippable and resume at the
-    ''' next statement, so a failing field assignment is dropped rather than stopping the request.
-    ''' </summary>
-
     Public ownerID As Object
 
     ''' <summary>

@@ -10,10 +10,6 @@ Module qbCommon
 
     Public Const QuickBooks As String = "QuickBooks"
     Public DoingQBOE As Boolean
-    ''' <summary>
-    ''' Both error handlers below answer this error number with Resume Next, so a field the
-    ''' connected QuickBooks version does not support is skipped instead of failing the whole add.
-    ''' </summary>
 
     ''' <summary>
     ''' ClassAddSub appends the returned IClassRet here only when its caller passes no collection of

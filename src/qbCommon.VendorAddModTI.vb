@@ -5,11 +5,6 @@ Partial Module qbCommon
 
     ' QB Properties differences
 
-    ''' <summary>
-    ''' Error number that VASErr treats as already reported: it resumes at the next statement
-    ''' instead of prompting.
-    ''' </summary>
-
     'Vendor
     Public PostalCode$
     Public City$

@@ -5,11 +5,6 @@ Imports Microsoft.VisualBasic.Compatibility
 Partial Module qbCommon
 	
 	''' <summary>
-	''' Error number that the handlers treat, like 438, as skippable: execution resumes at the next
-	''' statement and nothing is reported.
-	''' </summary>
-	
-	''' <summary>
 	''' pRequestMsgSet must be supplied: with the default Nothing, ClearRequests raises an error
 	''' that goes to the handler. If the first letter of pAdmd, in any case, is "M", a Mod request
 	''' is appended; any other letter appends an Add request. pObjOut returns that request for the
