@@ -40,7 +40,7 @@ Public Class ResultsTests
                 Dim nCust As Integer = f.lvwCustomers.Items.Count
                 Dim nVend As Integer = f.lvwVendors.Items.Count
                 Dim nAccnt As Integer = f.lvwAccounts.Items.Count
-                ' As aIIFImporterM.19 and .45 log a customer, a vendor and an account they added.
+                ' As CustomerAddSubIIFTrns and AddListsFunctions log a customer, a vendor and an account they added.
                 CommonM.DoWriteLog("Smith Hardware", "", "", "", "Customer", "80000001-1", Nothing, "Added")
                 CommonM.DoWriteLog("Acme Supply", "", "", "", "VENDOR", "80000002-1", Nothing, "Added")
                 CommonM.DoWriteLog("Petty Cash", "", "", "", "ACCOUNT", "80000003-1", Nothing, "Added")
