@@ -431,9 +431,10 @@ ErrHand:
   End Function
 #Enable Warning IDE1006 ' Naming Styles
   ''' <summary>
-  ''' When the option is checked, the text is split into records and each continuation line is
-  ''' merged into the element before it, so the array length does not change. Returns True if any
-  ''' merge happened, and False with "Not requested" when the option is off.
+  ''' When the option is checked, the text (read from TheFFN when none is passed) is split into
+  ''' records and each continuation line is merged into the element before it, so the array
+  ''' length does not change. Returns True if any merge happened, and False with "Not requested"
+  ''' when the option is off.
   ''' </summary>
   Function FixFileDLM(Optional ByRef pRecsAll As String = "", Optional ByRef pOutInRecDLM As String = "", Optional ByRef pOutInFldDLM As String = "", Optional ByRef pOutRecsAllAR() As String = Nothing, Optional ByRef pOutReason As String = "") As Boolean
     'special to ensure no CR LF problems in this case
@@ -447,7 +448,6 @@ ErrHand:
 
     On Error GoTo ErrHand
 
-    TheFFN = "C:\Users\Public\Documents\LorveTor\IIFImporter2\Test Data\invoice_sales_tax_charged_Bad.iif"
     If aIIFImporterM.FormSettingsBase.chkFixEmbeddedNL.Checked = False Then
       pOutReason = "Not requested"
       Exit Function

@@ -310,4 +310,24 @@ Public Class ImportTests
         Assert.Equal("1 Pier St", CStr(Ship.Element("Addr2")))
         Assert.Contains(Ship.Elements(), Function(a) CStr(a).Contains("London SW1A 1AA"))
     End Sub
+
+    ''' <summary>With a custom field dictionary file set, the dictionary is read before the file.</summary>
+    <Fact>
+    Public Sub CustomFieldDictionaryIsReadBeforeTheFile()
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim Before As Integer = ProgramStart.Asked.Count
+        Dim Dict As String = Path.Combine(ProgramStart.Root, "dict.iif")
+        File.WriteAllText(Dict, "!CUSTNAMEDICT" & vbTab & "INDEX" & vbTab & "LABEL" & vbTab & "CUSTOMER" & vbCrLf & "!ENDCUSTNAMEDICT" & vbCrLf)
+        FM.txtCFDictFile.Text = Dict.Replace("/", "\")
+        FM.chkCFUseDictionaryFile.Checked = True
+        Try
+            ProgramStart.Import("dict-inv.iif", "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &
+                "TRNS|INVOICE|7/9/2024|Accounts Receivable|Pier Bakery|14.00|5025" & vbCrLf & "SPL|INVOICE|7/9/2024|Sales||-14.00|5025" & vbCrLf & "ENDTRNS" & vbCrLf)
+        Finally
+            FM.chkCFUseDictionaryFile.Checked = False
+            FM.txtCFDictFile.Text = ""
+        End Try
+        Assert.Contains(ProgramStart.Company().Elements("InvoiceRet"), Function(i) CStr(i.Element("RefNumber")) = "5025")
+        Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("rr="))
+    End Sub
 End Class
