@@ -7,8 +7,7 @@ Partial Module CommonM
   'Ctl Name Handling ----------------------------------------------------------------------------------------------------------
   Public CTL As Control 'Will be the current control if found
   ''' <summary>
-  ''' FixFileDLM searches this module-level array with Array.IndexOf, and any hit (TType &gt; -1)
-  ''' keeps a line as its own record.
+  ''' Scratch array that many routines fill with Split and read back at once.
   ''' </summary>
   Public sAR() As String
   ''' <summary>
@@ -432,7 +431,7 @@ ErrHand:
 #Enable Warning IDE1006 ' Naming Styles
   ''' <summary>
   ''' When the option is checked, the text (read from TheFFN when none is passed) is split into
-  ''' records and each continuation line is merged into the element before it, so the array
+  ''' records and each continuation line is merged into the record it continues, so the array
   ''' length does not change. Returns True if any merge happened, and False with "Not requested"
   ''' when the option is off.
   ''' </summary>
@@ -444,6 +443,7 @@ ErrHand:
     Dim RecNum As Integer
     Dim LOC As String = ""
     Dim TType As Integer
+    Dim LastRecNum As Integer
     Dim ErrChoice As Integer
 
     On Error GoTo ErrHand
@@ -471,7 +471,7 @@ ErrHand:
     For RecNum = 0 To pOutRecsAllAR.Length - 1
       LOC = pOutRecsAllAR(RecNum)
       FldsAR = Split(LOC, pOutInFldDLM)
-      TType = Array.IndexOf(sAR, qbCommon.IIFTrnsTypesAR)
+      TType = Array.IndexOf(qbCommon.IIFTrnsTypesAR, Trim(FldsAR(0)))
       ' Empty lines and the first record are never merged, since the first record has no
       ' predecessor.
       If LOC <> "" AndAlso RecNum > 0 Then
@@ -479,11 +479,13 @@ ErrHand:
         ' Header lines ("!") and TRNS, SPL and ENDTRNS rows start real records and are left in
         ' place.
         If LOC.StartsWith("!") OrElse FldsAR(0) = "TRNS" OrElse FldsAR(0) = "SPL" OrElse FldsAR(0) = "ENDTRNS" OrElse TType > -1 Then
+          LastRecNum = RecNum
           Continue For
         End If
         ' Example: "SPL\tx\tNote part" followed by "continued" becomes "SPL\tx\tNote part
-        ' continued", and the second slot becomes empty.
-        pOutRecsAllAR(RecNum - 1) &= " " & pOutRecsAllAR(RecNum) 'compress the CR LF into the prior 2nd File line
+        ' continued", and the second slot becomes empty. A further continuation line joins the same
+        ' record, LastRecNum, not the slot just emptied.
+        pOutRecsAllAR(LastRecNum) &= " " & pOutRecsAllAR(RecNum) 'compress the CR LF into the prior 2nd File line
         pOutRecsAllAR(RecNum) = ""
         FixFileDLM = True
       End If

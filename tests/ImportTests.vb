@@ -330,4 +330,26 @@ Public Class ImportTests
         Assert.Contains(ProgramStart.Company().Elements("InvoiceRet"), Function(i) CStr(i.Element("RefNumber")) = "5025")
         Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("rr="))
     End Sub
+
+    ''' <summary>With "Mend line breaks inside fields" on, a memo broken over three lines lands whole, and
+    ''' a line that starts with a transaction type stays a record of its own.</summary>
+    <Fact>
+    Public Sub LineBreaksInsideFieldsAreMendedWhenAsked()
+        ProgramStart.Started()
+        Dim Before As Integer = ProgramStart.Asked.Count
+        Dim Recs() As String = Nothing
+        aIIFImporterM.FormSettingsBase.chkFixEmbeddedNL.Checked = True
+        Try
+            ProgramStart.Import("nl.iif", "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM|MEMO" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &
+                "TRNS|INVOICE|7/8/2024|Accounts Receivable|Pier Bakery|12.00|5024|First line" & vbCrLf & "second line" & vbCrLf & "third line" & vbCrLf &
+                "SPL|INVOICE|7/8/2024|Sales||-12.00|5024" & vbCrLf & "ENDTRNS" & vbCrLf)
+            Assert.True(CommonM.FixFileDLM("TRNS|CHECK|Note" & vbCrLf & "more" & vbCrLf & "CHECK|Pier Bakery", vbCrLf, "|", Recs))
+        Finally
+            aIIFImporterM.FormSettingsBase.chkFixEmbeddedNL.Checked = False
+        End Try
+        Assert.Equal({"TRNS|CHECK|Note more", "", "CHECK|Pier Bakery"}, Recs)
+        Dim Inv As XElement = ProgramStart.Company().Elements("InvoiceRet").Single(Function(i) CStr(i.Element("RefNumber")) = "5024")
+        Assert.Equal("First line second line third line", CStr(Inv.Element("Memo")))
+        Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("Unknown Type"))
+    End Sub
 End Class
