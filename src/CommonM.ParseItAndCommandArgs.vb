@@ -17,7 +17,7 @@ Partial Module CommonM
     ''' collapsed, trailing quote dropped), then d, leaving iFlds at 2.
     ''' </summary>
     Public Function ParseItPrev(ByVal pS As String _
-                , ByVal pFlds() As String _
+                , ByRef pFlds() As String _
                 , ByVal pDLM As String _
                 , Optional ByVal pStartNo As Integer = 0 _
                 , Optional ByVal pOkToRedim As Boolean = True _

@@ -352,4 +352,13 @@ Public Class ImportTests
         Assert.Equal("First line second line third line", CStr(Inv.Element("Memo")))
         Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("Unknown Type"))
     End Sub
+
+    ''' <summary>A tab line with more fields than the field array holds comes back whole, the array grown.</summary>
+    <Fact>
+    Public Sub LineLongerThanTheFieldArrayComesBackWhole()
+        ProgramStart.Started()
+        Dim F(1) As String
+        Assert.True(CommonM.ParseItPrev("a" & vbTab & "b" & vbTab & "c", F, vbTab))
+        Assert.Equal("c", F(2))
+    End Sub
 End Class
