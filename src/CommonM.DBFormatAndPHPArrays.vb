@@ -158,7 +158,8 @@ errHand:
     ''' <summary>
     ''' Parses PHP serialize text such as a:1:{i:0;s:3:"abc";}. Every scalar, keys and values alike,
     ''' goes in order into pOutSimpleAR (here "0", "abc") and into pOutPHPComplexAR rows offset by
-    ''' pHowManyPtr. Any failure returns False.
+    ''' pHowManyPtr, one row per element with its key in column 0 and its value in column 1 (here
+    ''' "0" and "abc" in row 0). Any failure returns False.
     ''' </summary>
     Public Function ParsePHPArray(ByRef pS, ByRef pOutPHPComplexAR, ByRef pOutSimpleAR, Optional ByRef pHowManyPtr = -1) As Boolean
         Dim Fnd As Short
@@ -182,7 +183,7 @@ errHand:
         If Lv <= 0 Then
             Lv = 0
             Well = 0
-            ReDim pOutPHPComplexAR(2, 60)
+            ReDim pOutPHPComplexAR(60, 2)
             ReDim pOutSimpleAR(30)
             MyLoop = 0
         ElseIf Well + 5 >= UBound(pOutSimpleAR) Then
@@ -202,7 +203,8 @@ errHand:
 
         For Bx = 0 To Bt - 1
 
-            ' Scanning dispatches on each value's type letter until the text is used up.
+            ' Scanning dispatches on each value's type letter until the element's key and value
+            ' are read, or the text is used up.
             Do Until Bb = 0 Or Bb >= Len(Bl)
                 MyLoop = MyLoop + 1
                 If MyLoop > 50000 Then Msg = "Parse PHP Array max loop -500" : fnDebug(Msg, 5, False, True, True) : Lv = -500 : Exit Function
@@ -237,6 +239,7 @@ errHand:
                             Lv = -3 : fnDebug("Parse PHP ARRAY Failed -3", 5, False, True, True) : Exit Function
                         Bb = EBrL + 2
                         BPtr = BPtr
+                        B = 0 : Exit Do
                     Case "s"
                         ' After skipping "s:", the declared length is read, then the text up to
                         ' the first semicolon past the declared length is taken and one pair of
@@ -254,6 +257,7 @@ errHand:
                         pOutPHPComplexAR(SL + Bx, B) = Bk
                         pOutSimpleAR(Well) = Bk
                         Well = Well + 1
+                        If B = 1 Then B = 0 : Exit Do
                         B = 1
                     Case "i", "d"
                         ' Integers and doubles are copied as their raw text between the colon and
@@ -266,6 +270,7 @@ errHand:
                         pOutSimpleAR(Well) = Bk
                         Well = Well + 1
                         Bb = BPtr + 1
+                        If B = 1 Then B = 0 : Exit Do
                         B = 1
                     Case Else
                         BPtr = BPtr

@@ -361,4 +361,12 @@ Public Class ImportTests
         Assert.True(CommonM.ParseItPrev("a" & vbTab & "b" & vbTab & "c", F, vbTab))
         Assert.Equal("c", F(2))
     End Sub
+
+    ''' <summary>A PHP serialized array gives one row per element, its key and its value side by side.</summary>
+    <Fact>
+    Public Sub SerializedArrayGivesOneRowPerElement()
+        Dim Rows As Object = Nothing, Flat As Object = Nothing
+        Assert.True(CommonM.ParsePHPArray("a:4:{i:0;s:3:""abc"";i:1;s:3:""def"";s:1:""k"";i:7;i:3;d:1.5;}", Rows, Flat))
+        Assert.Equal({"0", "abc", "1", "def", "k", "7", "3", "1.5"}, {Rows(0, 0), Rows(0, 1), Rows(1, 0), Rows(1, 1), Rows(2, 0), Rows(2, 1), Rows(3, 0), Rows(3, 1)})
+    End Sub
 End Class
