@@ -444,6 +444,7 @@ ErrHand:
     Dim LOC As String = ""
     Dim TType As Integer
     Dim LastRecNum As Integer
+    Dim HdrTypes As String = "|"
     Dim ErrChoice As Integer
 
     On Error GoTo ErrHand
@@ -472,13 +473,14 @@ ErrHand:
       LOC = pOutRecsAllAR(RecNum)
       FldsAR = Split(LOC, pOutInFldDLM)
       TType = Array.IndexOf(qbCommon.IIFTrnsTypesAR, Trim(FldsAR(0)))
+      If LOC.StartsWith("!") Then HdrTypes &= Mid(Trim(FldsAR(0)), 2) & "|"
       ' Empty lines and the first record are never merged, since the first record has no
       ' predecessor.
       If LOC <> "" AndAlso RecNum > 0 Then
         FldsAR(0) = Trim(FldsAR(0))
-        ' Header lines ("!") and TRNS, SPL and ENDTRNS rows start real records and are left in
-        ' place.
-        If LOC.StartsWith("!") OrElse FldsAR(0) = "TRNS" OrElse FldsAR(0) = "SPL" OrElse FldsAR(0) = "ENDTRNS" OrElse TType > -1 Then
+        ' Header lines ("!"), TRNS, SPL and ENDTRNS rows, and rows of a type that a header line
+        ' declared (CUST after !CUST) start real records and are left in place.
+        If LOC.StartsWith("!") OrElse FldsAR(0) = "TRNS" OrElse FldsAR(0) = "SPL" OrElse FldsAR(0) = "ENDTRNS" OrElse TType > -1 OrElse HdrTypes.Contains("|" & FldsAR(0) & "|") Then
           LastRecNum = RecNum
           Continue For
         End If

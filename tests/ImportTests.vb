@@ -331,8 +331,8 @@ Public Class ImportTests
         Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("rr="))
     End Sub
 
-    ''' <summary>With "Mend line breaks inside fields" on, a memo broken over three lines lands whole, and
-    ''' a line that starts with a transaction type stays a record of its own.</summary>
+    ''' <summary>With "Mend line breaks inside fields" on, a memo broken over three lines lands whole, while
+    ''' customer rows and a line that starts with a transaction type stay records of their own.</summary>
     <Fact>
     Public Sub LineBreaksInsideFieldsAreMendedWhenAsked()
         ProgramStart.Started()
@@ -343,6 +343,7 @@ Public Class ImportTests
             ProgramStart.Import("nl.iif", "!TRNS|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM|MEMO" & vbCrLf & "!SPL|TRNSTYPE|DATE|ACCNT|NAME|AMOUNT|DOCNUM" & vbCrLf & "!ENDTRNS" & vbCrLf &
                 "TRNS|INVOICE|7/8/2024|Accounts Receivable|Pier Bakery|12.00|5024|First line" & vbCrLf & "second line" & vbCrLf & "third line" & vbCrLf &
                 "SPL|INVOICE|7/8/2024|Sales||-12.00|5024" & vbCrLf & "ENDTRNS" & vbCrLf)
+            ProgramStart.Import("nlcust.iif", "!CUST|NAME|BADDR1" & vbCrLf & "CUST|Surf Shack|2 Beach Rd" & vbCrLf & "CUST|Sail Loft|5 Quay St" & vbCrLf)
             Assert.True(CommonM.FixFileDLM("TRNS|CHECK|Note" & vbCrLf & "more" & vbCrLf & "CHECK|Pier Bakery", vbCrLf, "|", Recs))
         Finally
             aIIFImporterM.FormSettingsBase.chkFixEmbeddedNL.Checked = False
@@ -351,6 +352,7 @@ Public Class ImportTests
         Dim Inv As XElement = ProgramStart.Company().Elements("InvoiceRet").Single(Function(i) CStr(i.Element("RefNumber")) = "5024")
         Assert.Equal("First line second line third line", CStr(Inv.Element("Memo")))
         Assert.DoesNotContain(ProgramStart.Asked.Skip(Before), Function(q) q.Contains("Unknown Type"))
+        Assert.Contains(ProgramStart.Company().Elements("CustomerRet"), Function(c) CStr(c.Element("Name")) = "Surf Shack")
     End Sub
 
     ''' <summary>A tab line with more fields than the field array holds comes back whole, the array grown.</summary>
