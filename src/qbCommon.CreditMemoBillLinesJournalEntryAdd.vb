@@ -180,9 +180,9 @@ ProcErr:
         Dim tdate As String = pDate
         Dim tdateformatted As String = ""
         ' When the form's transaction-date box is checked, the picker date always wins. When
-        ' connected to QBOE, it wins only if a date was given. For example, pDate "" with the box
-        ' unchecked leaves tdate empty, so FixDate is skipped.
-        If (tdate <> "" AndAlso DoingQBOE) OrElse FormMain.chkTransDate.Checked Then
+        ' connected to QBOE, it is used only if no date was given. For example, pDate "" with the
+        ' box unchecked on the desktop leaves tdate empty, so FixDate is skipped.
+        If (tdate = "" AndAlso DoingQBOE) OrElse FormMain.chkTransDate.Checked Then
             tdate = FormMain.dtpTrnsDate.Text
         End If
         If tdate <> "" Then

@@ -243,9 +243,9 @@ ErrorHandler:
 			strTheDate = ""
 			
 			' The date picker's value replaces pDate when the transaction-date box is checked, or
-			' in QBO mode when a date was given. For example, in QBO mode, a pDate of "01/05" is
-			' replaced by the picker's date.
-			If (Dat <> "" AndAlso DoingQBOE) OrElse FormMain.chkTransDate.Checked Then
+			' in QBO mode when no date was given. For example, in QBO mode, a pDate of "01/05" is
+			' kept and an empty pDate takes the picker's date.
+			If (Dat = "" AndAlso DoingQBOE) OrElse FormMain.chkTransDate.Checked Then
 				Dat = FormMain.dtpTrnsDate.Text
 			End If
 			' An empty date skips FixDate, so TxnDate is passed an empty string.

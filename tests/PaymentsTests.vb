@@ -167,6 +167,28 @@ Public Class PaymentsTests
         Assert.Equal("true", CStr(Bill.Element("IsPaid")))
     End Sub
 
+    ''' <summary>
+    ''' The credit memo and journal entry requests built from arguments (CreditMemoAddSub,
+    ''' JournalEntryAddSub): in QBO mode the given date is kept.
+    ''' </summary>
+    <Fact>
+    Public Sub CreditMemoAndJournalBuiltFromArguments()
+        Dim FM As frmMain = ProgramStart.Started()
+        CommonHeaderM.CommonHeaderHouseKeeper()
+        FM.chkTransDate.Checked = False
+        FM.dtpTrnsDate.Value = #3/3/2023#
+        qbCommon.DoingQBOE = True
+        Try
+            Assert.True(qbCommon.CreditMemoAddSub("Arg Cust", "Accounts Receivable", "01/05/2024", "AM1"))
+            Assert.True(qbCommon.JournalEntryAddSub("", "AJ1", "", "", "", "01/05/2024", "", "", False, False))
+            Assert.Contains("<TxnDate>2024-01-05<", qbCommon.RequestMsgSetI.ToXMLString())
+        Finally
+            qbCommon.DoingQBOE = False
+        End Try
+        Dim Xml As String = qbCommon.RequestMsgSetCM.ToXMLString()
+        Assert.Contains("<TxnDate>2024-01-05<", Xml)
+    End Sub
+
     ''' <summary>Imports pText, with every list and transaction type switched on.</summary>
     Private Shared Sub Import(ByVal FM As frmMain, ByVal pName As String, ByVal pText As String)
         FM.chkDoAllLists.Checked = True
