@@ -198,8 +198,8 @@ ErrorHandler:
 	
 	''' <summary>
 	''' Fills one credit memo add request in RequestMsgSetCM from the parameters and the current
-	''' transaction's fields, then returns True. This function only appends the request; it never
-	''' sends it.
+	''' transaction's fields, then returns True, or False when the user cancels at a bad date. This
+	''' function only appends the request; it never sends it.
 	''' </summary>
 	Public Function CreditMemoAddSub(ByVal pName As String, ByVal pAccnt As String, ByVal pDate As String, ByVal pDocNum As String, Optional ByVal pClass As String = "", Optional ByVal pTerms As String = "", Optional ByVal pMemo As String = "", Optional ByVal pTemplate As String = "", Optional ByVal pDuedate As String = "", Optional ByVal pToPrint As String = "", Optional ByVal pToEmail As String = "") As Boolean
 		Dim Dat As String
@@ -252,9 +252,9 @@ ErrorHandler:
 			If Dat <> "" Then
 				If Not FixDate(strTheDate, Dat, False, sDateMsg) Then
 					DoErrorsNoReturnCancelStop(sDateMsg, "ERROR" & vbTab & InCntWorkingOn & vbTab & TheName & vbTab & vbTab & sDateMsg, "YES to continue, NO to terminate, Cancel to cancel operation", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
-					' If retB holds Cancel after the prompt, the function returns True and leaves
+					' If retB holds Cancel after the prompt, the function returns False and leaves
 					' the request with only the customer filled in.
-					If retB = MsgBoxResult.Cancel Then Return True
+					If retB = MsgBoxResult.Cancel Then Return False
 				End If
 			End If
 			

@@ -169,7 +169,8 @@ Public Class PaymentsTests
 
     ''' <summary>
     ''' The credit memo and journal entry requests built from arguments (CreditMemoAddSub,
-    ''' JournalEntryAddSub): in QBO mode the given date is kept.
+    ''' JournalEntryAddSub): in QBO mode the given date is kept, and a bad date cancelled is not
+    ''' reported as built.
     ''' </summary>
     <Fact>
     Public Sub CreditMemoAndJournalBuiltFromArguments()
@@ -187,6 +188,12 @@ Public Class PaymentsTests
         End Try
         Dim Xml As String = qbCommon.RequestMsgSetCM.ToXMLString()
         Assert.Contains("<TxnDate>2024-01-05<", Xml)
+        ProgramStart.Answers("Cancel to cancel operation") = "Cancel"
+        Try
+            Assert.False(qbCommon.CreditMemoAddSub("Arg Cust", "Accounts Receivable", "13/45/2024", "AM2"))
+        Finally
+            ProgramStart.Answers.Remove("Cancel to cancel operation")
+        End Try
     End Sub
 
     ''' <summary>Imports pText, with every list and transaction type switched on.</summary>
