@@ -23,9 +23,9 @@ Partial Module qbCommon
         QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.Amount, pAmount)
         Dim acctFrom As String
         Dim indx1 As Integer
-        ' The override account is the return value of GetAccntFnFrom, looked up with the shared
-        ' sNdxAR, pgmFAccnt and Flds values.
-        Dim overrideAccnt As String = GetAccntFnFrom(acctFrom, sNdxAR, pgmFAccnt, Flds, indx1)
+        ' The override account is the return value of GetAccntFnFrom for pAccnt; with no pAccnt it
+        ' is looked up with the shared sNdxAR, pgmFAccnt and Flds values.
+        Dim overrideAccnt As String = GetAccntFnFrom(acctFrom, sNdxAR, pgmFAccnt, Flds, indx1, pAccnt)
         QBSetVal(orCreditMemoLineAdd.CreditMemoLineAdd.OverrideItemAccountRef.FullName, overrideAccnt)
 
         ' Reached only when every step succeeded or was skipped through Resume Next; the error

@@ -169,8 +169,8 @@ Public Class PaymentsTests
 
     ''' <summary>
     ''' The credit memo and journal entry requests built from arguments (CreditMemoAddSub,
-    ''' JournalEntryAddSub): in QBO mode the given date is kept, and a bad date cancelled is not
-    ''' reported as built.
+    ''' CreditMemoLineAddSub, JournalEntryAddSub): in QBO mode the given date is kept, the credit
+    ''' line's account is the one given, and a bad date cancelled is not reported as built.
     ''' </summary>
     <Fact>
     Public Sub CreditMemoAndJournalBuiltFromArguments()
@@ -186,8 +186,10 @@ Public Class PaymentsTests
         Finally
             qbCommon.DoingQBOE = False
         End Try
+        Assert.True(qbCommon.CreditMemoLineAddSub("Arg Item", "40.00", "", "", "", "Sales Returns"))
         Dim Xml As String = qbCommon.RequestMsgSetCM.ToXMLString()
         Assert.Contains("<TxnDate>2024-01-05<", Xml)
+        Assert.Matches("<OverrideItemAccountRef>\s*<FullName>Sales Returns<", Xml)
         ProgramStart.Answers("Cancel to cancel operation") = "Cancel"
         Try
             Assert.False(qbCommon.CreditMemoAddSub("Arg Cust", "Accounts Receivable", "13/45/2024", "AM2"))
