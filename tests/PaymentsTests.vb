@@ -190,11 +190,15 @@ Public Class PaymentsTests
         Dim Xml As String = qbCommon.RequestMsgSetCM.ToXMLString()
         Assert.Contains("<TxnDate>2024-01-05<", Xml)
         Assert.Matches("<OverrideItemAccountRef>\s*<FullName>Sales Returns<", Xml)
+        ' The bad date is asked about as the start's "stop on all" does.
+        Dim StopWas = {FM.optStopOnAll, FM.optStopOnInfo, FM.optStopOnWarning, FM.optStopOnError, FM.optStopOnNone}.FirstOrDefault(Function(o) o.Checked)
+        FM.optStopOnAll.Checked = True
         ProgramStart.Answers("Cancel to cancel operation") = "Cancel"
         Try
             Assert.False(qbCommon.CreditMemoAddSub("Arg Cust", "Accounts Receivable", "13/45/2024", "AM2"))
         Finally
             ProgramStart.Answers.Remove("Cancel to cancel operation")
+            If StopWas IsNot Nothing Then StopWas.Checked = True
         End Try
     End Sub
 
