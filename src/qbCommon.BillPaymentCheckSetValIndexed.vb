@@ -175,10 +175,10 @@ ErrorHandler:
             Dim TheDate As String
             TheDate = ""
             'UPGRADE_WARNING: Couldn't resolve default property of object sDate. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            If sDate <> "" AndAlso DoingQBOE Then
+            If sDate = "" AndAlso DoingQBOE Then
             ElseIf FormMain.chkTransDate.Checked Then
             Else
-                ' The picker date replaces sDate in two cases: when an imported date exists in
+                ' The picker date replaces sDate in two cases: when no imported date exists in
                 ' QBOE mode, or when the transaction-date box is checked. Otherwise the imported
                 ' date is kept.
                 GoTo SkipIt

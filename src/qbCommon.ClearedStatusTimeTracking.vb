@@ -304,10 +304,10 @@ GetItemRetObjFromOrItemRetErr:
         FullD = pDate
         D = ""
 
-        ' When the trans-date box is checked, the picker date replaces pDate. With DoingQBOE and a
-        ' non-empty pDate the first branch is empty, so control also falls through to the picker
+        ' When the trans-date box is checked, the picker date replaces pDate. With DoingQBOE and an
+        ' empty pDate the first branch is empty, so control also falls through to the picker
         ' line. Otherwise pDate is kept.
-        If FullD <> "" And DoingQBOE Then
+        If FullD = "" And DoingQBOE Then
         ElseIf Not FormMain.chkTransDate.Checked = True Then
             GoTo DateLine
         End If

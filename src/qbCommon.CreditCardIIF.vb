@@ -141,10 +141,10 @@ DbErrorHandler:
         ' stale value.
         Date2 = ""
 
-        ' The empty branches fall through to the picker date: if the file date is present while
+        ' The empty branches fall through to the picker date: if the file date is missing while
         ' DoingQBOE is set, or if the transaction-date box is checked, Date1 is replaced by the
         ' picker's text; in every other case the file date is kept.
-        If Date1 <> "" AndAlso DoingQBOE Then
+        If Date1 = "" AndAlso DoingQBOE Then
         ElseIf FormMain.chkTransDate.Checked Then
         Else
             GoTo SkipDateChange
@@ -227,9 +227,9 @@ DbErrorHandler:
 
         Date2 = ""
 
-        ' The same date choice as the charge header: a file date under DoingQBOE, or a checked
+        ' The same date choice as the charge header: no file date under DoingQBOE, or a checked
         ' transaction-date box, switches to the picker's date.
-        If Date1 <> "" AndAlso DoingQBOE Then
+        If Date1 = "" AndAlso DoingQBOE Then
         ElseIf FormMain.chkTransDate.Checked Then
         Else
             GoTo SkipDateChange

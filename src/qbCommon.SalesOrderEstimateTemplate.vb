@@ -34,10 +34,9 @@ Partial Module qbCommon
         ' GetIfThere.
         GetIfThere(GotDate, tNdxAR, pgmFDate, TrnsFlds, False, 0, False, True, True, True, True)
         Ldate = ""
-        ' A found date is replaced by the picker text only in QBOE mode; otherwise a checked
-        ' chkTransDate forces the picker text even when nothing was found, e.g. GotDate "" with
-        ' the box checked becomes the picker's text.
-        If GotDate <> "" AndAlso DoingQBOE Then
+        ' A missing date takes the picker text in QBOE mode; a checked chkTransDate forces the
+        ' picker text in any case, e.g. GotDate "" with the box checked becomes the picker's text.
+        If GotDate = "" AndAlso DoingQBOE Then
             GotDate = FormMain.dtpTrnsDate.Text
         ElseIf FormMain.chkTransDate.Checked Then
             GotDate = FormMain.dtpTrnsDate.Text
@@ -313,7 +312,7 @@ L1:
             ' Unlike SalesOrderAddSub, the date starts from the pDate argument.
             GotDate = pDate
             Ldate = ""
-            If GotDate <> "" AndAlso DoingQBOE Then
+            If GotDate = "" AndAlso DoingQBOE Then
                 GotDate = FormMain.dtpTrnsDate.Text
             ElseIf FormMain.chkTransDate.Checked Then
                 GotDate = FormMain.dtpTrnsDate.Text
