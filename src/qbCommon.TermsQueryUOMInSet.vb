@@ -376,10 +376,10 @@ ErrHand:
         End If
 
         WhereAT = "UOMIsIt In AAAA 3333 " & pAbvNdx & "/" & pNameNdx
-        ' With both positions below 0 only the reason is set, and the code goes on to the
-        ' dictionary lookup with pOutFoundIn still "BNotFound".
+        ' With both positions below 0 the unit is not in the set, and the result stays False.
         If pAbvNdx < 0 AndAlso pNameNdx < 0 Then
-            pOutReason = "RNot found"
+            pOutReason = "UOM not found in abreviation or names"
+            GoTo ExitHere
         ElseIf pAbvNdx > -1 AndAlso pNameNdx > -1 Then 'are we dealing with both
             pOutFoundIn = "RB"
             uomNdx = setNdx - 1 ' just dummy up the size for self sufficiency
@@ -388,10 +388,8 @@ ErrHand:
             ' For an abbreviation-only match, pUOM is replaced by the unit name that
             ' GetUOMNameFromAbv returns, so the conversion key is built from the name.
             pUOM = (GetUOMNameFromAbv(pUOM, uomNdx, pOutReason))
-        Else ' not foiund at all
+        Else ' only found in the names
             pOutFoundIn = "RN"
-            pOutReason = "UOM not found in abreviation or names"
-            GoTo ExitHere
         End If
 
         ' For example, set "Case" and unit "dz" give the key "CASE:DZ".
@@ -414,8 +412,7 @@ ErrHand:
             pOutReason &= " warning name ndx (" & pAbvNdx & ") <> abv ndx (" & pNameNdx & ")"
         End If
 
-        ' The result is True whenever pOutFoundIn holds any tag at this point, including
-        ' "BNotFound".
+        ' The result is True whenever pOutFoundIn holds any tag at this point.
         UOMIsItInSet = Not pOutFoundIn = ""
 
 ExitHere:

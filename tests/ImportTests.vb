@@ -371,4 +371,18 @@ Public Class ImportTests
         Assert.True(CommonM.ParsePHPArray("a:4:{i:0;s:3:""abc"";i:1;s:3:""def"";s:1:""k"";i:7;i:3;d:1.5;}", Rows, Flat))
         Assert.Equal({"0", "abc", "1", "def", "k", "7", "3", "1.5"}, {Rows(0, 0), Rows(0, 1), Rows(1, 0), Rows(1, 1), Rows(2, 0), Rows(2, 1), Rows(3, 0), Rows(3, 1)})
     End Sub
+
+    ''' <summary>A unit is in its set by a related unit's name, with that unit's ratio; a unit the set
+    ''' doesn't have is not.</summary>
+    <Fact>
+    Public Sub UnitIsInItsSetByARelatedNameAndAnUnknownOneIsNot()
+        ProgramStart.Started()
+        qbCommon.UOMNameDict("EGG BOXES") = {"Each", "Dozen"}
+        qbCommon.UOMAbvDict("EGG BOXES") = {"ea", "dz"}
+        qbCommon.UOMConversionDict("EGG BOXES:DOZEN") = 12
+        Dim Ratio As Double
+        Assert.True(qbCommon.UOMIsItInSet("Dozen", "Egg Boxes", "", , , , , , , , Ratio))
+        Assert.Equal(12.0, Ratio)
+        Assert.False(qbCommon.UOMIsItInSet("Gallon", "Egg Boxes"))
+    End Sub
 End Class
