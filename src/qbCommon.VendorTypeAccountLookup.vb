@@ -298,11 +298,12 @@ L2:
             Next AccountRet
         End If
 
-        ' The query and add branches below never assign iNdx, so a call that reaches them returns
-        ' -1 even when the account is found or created.
+        ' An account found by the query, or found again after the add creates it, is appended to
+        ' AccountCollection, so its position is the last one.
         If iNdx < 0 Then
             If pDoQuery Then
                 If AccountQuerySub(pName, "", "FullName,Name,Desc,AccountType,AccountNumber,IsActive,ParentRef,ListID,EditSequence", True, True, pOutReason) Then
+                    iNdx = AccountCollection.Count - 1
                 Else
 
                     'default yes No refresh
@@ -311,6 +312,7 @@ L2:
                         ' An unknown account is created only when the chkDynaAddAccnts option is
                         ' checked, using pTypeAdd and its string name.
                         If AccountAddSub(pName, pTypeAdd, "", "", "", "", "", stType, pOutReason) Then
+                            If AccountQuerySub(pName, "", "FullName,Name,Desc,AccountType,AccountNumber,IsActive,ParentRef,ListID,EditSequence", True, True, pOutReason) Then iNdx = AccountCollection.Count - 1
                         Else
 
                             iR = 0

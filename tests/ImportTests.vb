@@ -372,6 +372,24 @@ Public Class ImportTests
         Assert.Equal({"0", "abc", "1", "def", "k", "7", "3", "1.5"}, {Rows(0, 0), Rows(0, 1), Rows(1, 0), Rows(1, 1), Rows(2, 0), Rows(2, 1), Rows(3, 0), Rows(3, 1)})
     End Sub
 
+    ''' <summary>The inventory adjustment's account lookup gives the place in the account list of an
+    ''' account that QuickBooks has but the list doesn't yet, and of one that it adds.</summary>
+    <Fact>
+    Public Sub AccountLookupGivesTheAccountFoundOrAddedInQuickBooks()
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim WasAccnts As Boolean = FM.chkDynaAddAccnts.Checked
+        Assert.True(qbCommon.AccountAddSub("Shelf Stock", Interop.QBFC13.ENAccountType.atOtherCurrentAsset))
+        FM.chkDynaAddAccnts.Checked = True
+        Try
+            For Each Name As String In {"Shelf Stock", "Back Stock"}
+                Dim I As Integer = qbCommon.GetAccntNdx(Name, True, True, -1, Interop.QBFC13.ENAccountType.atOtherCurrentAsset)
+                Assert.Equal(Name, qbCommon.AccountCollection(I + 1).Name.GetValue())
+            Next
+        Finally
+            FM.chkDynaAddAccnts.Checked = WasAccnts
+        End Try
+    End Sub
+
     ''' <summary>A unit is in its set by a related unit's name, with that unit's ratio; a unit the set
     ''' doesn't have is not.</summary>
     <Fact>
