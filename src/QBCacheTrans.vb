@@ -3,7 +3,8 @@ Imports IIFImporter2.CommonM, IIFImporter2.qbCommon, IIFImporter2.QBCache, IIFIm
 Module QBCacheTrans
     ''' <summary>
     ''' Column positions within each CacheTransRptAR row, filled by CacheTransGetNamesCols from the
-    ''' header line of the cache file; a name missing from that header leaves its position at -9.
+    ''' header line of the cache file (a new file's header while there is none); a name missing from
+    ''' that header leaves its position at -9.
     ''' </summary>
     Public CacheTransRptTxnIDCol As Short
     Public CacheTransRptTypeCol As Short
@@ -19,7 +20,8 @@ Module QBCacheTrans
     ''' </summary>
     Public CacheTransRptAR(,) As String
     ''' <summary>
-    ''' Holds the tab-separated fields of the cache file's first line; its last field is read back
+    ''' Holds the tab-separated fields of the cache file's first line (a new file's header while
+    ''' there is none); its last field is read back
     ''' as a row count, and CacheTransRptFileWrite writes these fields, less the last five, ahead of
     ''' its own header fields.
     ''' </summary>
@@ -52,6 +54,11 @@ Module QBCacheTrans
         Dim ChkCol As Integer
         Dim strLine As String
         Dim fFF As Short
+
+        ' Until a cache file's header is read, the columns and header are those of a new file, so
+        ' a first run with no file still stores, finds and writes its transactions.
+        CacheTransRptColDescAR = Split("Type|Date|Num|Name|Amount|TxnID|EditSequence|||0", "|")
+        CacheTransGetNamesCols(CacheTransRptColDescAR)
 
         ' An empty cache path defaults to the Cache folder under ProdPath; the write routine
         ' applies the same default, so both use one file.

@@ -403,4 +403,26 @@ Public Class ImportTests
         Assert.Equal(12.0, Ratio)
         Assert.False(qbCommon.UOMIsItInSet("Gallon", "Egg Boxes"))
     End Sub
+
+    ''' <summary>With no cache file yet, the transaction cache finds the transaction it stores and
+    ''' writes it out.</summary>
+    <Fact>
+    Public Sub TransactionCacheFindsWhatItStoresWithNoFile()
+        ProgramStart.Started()
+        Dim WasPth As String = QBCache.QBCachePth
+        QBCache.QBCachePth = Path.Combine(ProgramStart.Root, "cache-" & Now.Ticks) & "/"
+        Directory.CreateDirectory(QBCache.QBCachePth)
+        IIFImporter2.My.MyProject.Forms.frmSettingsBase.chkCacheTransReportEnabled.Checked = True
+        Dim Amt As Object = Nothing, Ndx As Object = Nothing
+        Try
+            QBCacheTrans.CacheTransRptFileLoad()
+            Assert.True(QBCacheTrans.CacheTransAddTo("7001", "Invoice", "7/1/2024", "Gull Deli", "10.00"))
+            Assert.True(QBCacheTrans.CacheTransRefLookUP("7001", "Invoice", Amt, Ndx))
+            Assert.Equal("10.00", Amt)
+            Assert.Equal(2, QBCacheTrans.CacheTransRptFileWrite())
+        Finally
+            IIFImporter2.My.MyProject.Forms.frmSettingsBase.chkCacheTransReportEnabled.Checked = False
+            QBCache.QBCachePth = WasPth
+        End Try
+    End Sub
 End Class
