@@ -97,9 +97,10 @@ Module QBCacheTrans
         ChkCol = CInt(Val(CacheTransRptColDescAR(UBound(CacheTransRptColDescAR))))
 
         ' Forces a fresh table with 100 spare rows beyond the saved count and eight spare columns
-        ' beyond the header's upper bound; for example, a saved count of 450 and a 12-field header
-        ' (upper bound 11) give ReDim(550, 19). This also resets CacheTransRptNdx to 0.
-        CheckCacheTransRptBounds(True, ChkCol + 100, 1000, , LoadNdx + 8, 20)
+        ' beyond the header's upper bound, but no fewer than the 21 columns that CacheTransAddTo
+        ' gives the table and the write saves; for example, a saved count of 450 and a 14-field
+        ' header (upper bound 13) give ReDim(550, 21). This also resets CacheTransRptNdx to 0.
+        CheckCacheTransRptBounds(True, ChkCol + 100, 1000, , Math.Max(LoadNdx + 8, 20), 20)
 
         ' Each file line becomes one row in file order; reading stops at end of file or when the
         ' table's rows are used up.
@@ -120,6 +121,8 @@ Module QBCacheTrans
         Next
         FileClose(fFF)
         retval = True
+        ' The next transaction added goes in the row after the loaded ones.
+        CacheTransRptNdx = ColNdx
         CacheTransRptLoadedBol = (ColNdx > 0)
         ' Reaching EOF leaves ColNdx at the number of data lines read, blank ones included; if the
         ' loop runs through every row, it is one past the last row. Early exits return 0.

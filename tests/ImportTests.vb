@@ -404,10 +404,10 @@ Public Class ImportTests
         Assert.False(qbCommon.UOMIsItInSet("Gallon", "Egg Boxes"))
     End Sub
 
-    ''' <summary>With no cache file yet, the transaction cache finds the transaction it stores and
-    ''' writes it out.</summary>
+    ''' <summary>With no cache file yet, the transaction cache finds the transaction it stores; once
+    ''' written and loaded again, the next one it stores goes after it.</summary>
     <Fact>
-    Public Sub TransactionCacheFindsWhatItStoresWithNoFile()
+    Public Sub TransactionCacheFindsWhatItStoresWithNoFileAndAfterALoad()
         ProgramStart.Started()
         Dim WasPth As String = QBCache.QBCachePth
         QBCache.QBCachePth = Path.Combine(ProgramStart.Root, "cache-" & Now.Ticks) & "/"
@@ -420,6 +420,10 @@ Public Class ImportTests
             Assert.True(QBCacheTrans.CacheTransRefLookUP("7001", "Invoice", Amt, Ndx))
             Assert.Equal("10.00", Amt)
             Assert.Equal(2, QBCacheTrans.CacheTransRptFileWrite())
+            Assert.Equal(1, QBCacheTrans.CacheTransRptFileLoad())
+            Assert.True(QBCacheTrans.CacheTransAddTo("7002", "Invoice", "7/2/2024", "Dune Books", "20.00"))
+            Assert.True(QBCacheTrans.CacheTransRefLookUP("7001", "Invoice", Amt, Ndx))
+            Assert.True(QBCacheTrans.CacheTransRefLookUP("7002", "Invoice", Amt, Ndx))
         Finally
             IIFImporter2.My.MyProject.Forms.frmSettingsBase.chkCacheTransReportEnabled.Checked = False
             QBCache.QBCachePth = WasPth
