@@ -229,8 +229,10 @@ Partial Public Class frmIXTALIA2AscendMain
                         ln = InRowAr(N)
                         ' Empty rows, and rows opening with five input delimiters (empty cells of
                         ' a spreadsheet export), belong to no group. The test is built from the
-                        ' delimiter's first character only.
+                        ' delimiter's first character only. Such a row ahead of a group moves the
+                        ' next group's start past it, so the group opens on its first real row.
                         If ln = "" Or Strings.Left(ln, 5) = New String(CChar(aIXTALIA2Ascend.TheDLMin), 5) Then
+                            If N = NxtStrt Then NxtStrt = N + 1
                             GoTo SkipScanRow
                         End If
                         If N <= RowCnt Then

@@ -16,16 +16,19 @@ Public Class IxtaliaTests
     ''' <summary>
     ''' AP: rows sharing fields 0 and 1 become one voucher. The header file gets one row
     ''' per voucher (number, vendor, company ID from Companies.txt, group total), the line file one
-    ''' row per input row, each under the map's headings.
+    ''' row per input row, each under the map's headings. The same rows with blank and
+    ''' all-delimiter rows before and between the vouchers give the same two files.
     ''' </summary>
     <Fact>
     Public Sub ConvertDownloadedAPFile_WritesAVoucherHeaderFileAndALineFile()
         ProgramStart.Started()
         Dim Dir As String = NewDir("ap")
-        File.WriteAllText(Dir & "IxCoAP1.csv", "V100,INV1,6100,a,b,c,d,e,f,g,10.00" & vbCrLf &
-                          "V100,INV1,6200,a,b,c,d,e,f,g,5.25" & vbCrLf & "V200,INV9,6300,a,b,c,d,e,f,g,7" & vbCrLf)
+        Dim V100 As String = "V100,INV1,6100,a,b,c,d,e,f,g,10.00" & vbCrLf & "V100,INV1,6200,a,b,c,d,e,f,g,5.25" & vbCrLf
+        Dim V200 As String = "V200,INV9,6300,a,b,c,d,e,f,g,7" & vbCrLf
+        File.WriteAllText(Dir & "IxCoAP1.csv", V100 & V200)
+        File.WriteAllText(Dir & "IxCoAP2.csv", vbCrLf & V100 & vbCrLf & ",,,,,,,,,," & vbCrLf & V200)
 
-        Assert.Equal("", Convert(Dir, "AP", "IxCoAP1.csv"))
+        Assert.Equal("", Convert(Dir, "AP", "IxCoAP1.csv", "AP", "IxCoAP2.csv"))
 
         Dim Hdr() As String = File.ReadAllLines(Directory.GetFiles(Dir, "IxCoAP1HDR_*.txt").Single())
         Assert.Equal(3, Hdr.Length)
@@ -36,6 +39,9 @@ Public Class IxtaliaTests
         Assert.Equal((CLng(V1) + 1).ToString() & T & "V200" & T & "IX01" & T & "7.00", Hdr(2))
         Assert.Equal({"Account" & T & "Amount" & T & T, "6100" & T & "10.00", "6200" & T & "5.25", "6300" & T & "7.00"},
                      File.ReadAllLines(Directory.GetFiles(Dir, "IxCoAP1Line_*.txt").Single()))
+        Assert.Equal(Hdr, File.ReadAllLines(Directory.GetFiles(Dir, "IxCoAP2HDR_*.txt").Single()))
+        Assert.Equal(File.ReadAllLines(Directory.GetFiles(Dir, "IxCoAP1Line_*.txt").Single()),
+                     File.ReadAllLines(Directory.GetFiles(Dir, "IxCoAP2Line_*.txt").Single()))
     End Sub
 
     ''' <summary>
