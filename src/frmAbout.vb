@@ -209,12 +209,12 @@ Partial Friend Class frmAbout
         '
     End Sub
     ''' <summary>
-    ''' Accepts pTabNo only while it is below TabCount - 1; with three tab pages that means 0 or 1.
+    ''' Accepts pTabNo up to TabCount - 1; with three tab pages that means 0, 1 or 2.
     ''' On rejection TabNo keeps its previous value and pOutReason says why.
     ''' </summary>
     Public Function Logical_Form_Load(Optional ByVal pTabNo As Integer = 0, Optional ByRef pOutReason As String = "") As Boolean
 
-        If pTabNo < SSTab1.TabCount - 1 Then
+        If pTabNo <= SSTab1.TabCount - 1 Then
             TabNo = pTabNo
             Logical_Form_Load = True
         Else

@@ -30,7 +30,9 @@ Public Class CompatTests
         OSCommon.ProdPath = sFld & "\"
         Try
             Using f As New frmAbout
-                ' Tab 1 holds the support file lists; Load points them at ProdPath.
+                ' The last tab can be asked for. Tab 1 holds the support file lists; Load points
+                ' them at ProdPath.
+                Assert.True(f.Logical_Form_Load(f.SSTab1.TabCount - 1))
                 Assert.True(f.Logical_Form_Load(1))
                 f.Show()
                 System.Windows.Forms.Application.DoEvents()
