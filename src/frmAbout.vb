@@ -25,6 +25,7 @@ Partial Friend Class frmAbout
     ''' argument, which Option Strict Off allows.
     ''' </summary>
     Const KEY_ALL_ACCESS As Double = KEY_QUERYValue + KEY_SETValue + KEY_CREATE_SUB_KEY + KEY_ENUMERATE_SUB_KEYS + KEY_NOTIFY + KEY_CREATE_LINK + READ_CONTROL
+    Const KEY_READ As Integer = KEY_QUERYValue + KEY_ENUMERATE_SUB_KEYS + KEY_NOTIFY + READ_CONTROL
     ''' <summary>
     ''' The predefined local-machine root key, written as a negative number because the declared
     ''' hKey parameter is a signed 32-bit Integer.
@@ -517,7 +518,7 @@ SysInfoErr:
         '------------------------------------------------------------
         'Retrieves Registry Key Value...
         '------------------------------------------------------------
-        rc = RegOpenKeyEx(KeyRoot, KeyName, 0, KEY_ALL_ACCESS, hKey) 'Open Registry Key
+        rc = RegOpenKeyEx(KeyRoot, KeyName, 0, KEY_READ, hKey) 'Open Registry Key
 
         If rc <> ERROR_SUCCESS Then GoTo GetKeyError '...Handle Error
 
