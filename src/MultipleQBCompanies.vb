@@ -85,7 +85,7 @@ Module MultipleQBCompanies
                 End If
             Next
             ' This second pass runs only when some row has a column D. It tests the uppercased
-            ' pIIFFn against column A, starting from pIIFFn's exact position in column D, and a
+            ' pIIFFn against column D, starting from pIIFFn's exact position in column D, and a
             ' match here overwrites the folder match.
             If CompaniesUsingFNPattern AndAlso pIIFFn <> "" Then
                 TstS = UCase(pIIFFn)
@@ -94,7 +94,7 @@ Module MultipleQBCompanies
                     TstIndex = 0
                 End If
                 For i = TstIndex To CompaniesNdx - 1
-                    If TstS Like UCase$(CompaniesIIFFolderAR(i)) Then
+                    If TstS Like UCase$(CompaniesIIFFnAR(i)) Then
                         GetFileQBFFn = CompaniesQBFFNAR(i)
                         sAR = Split(CompaniesQBFFNAR(i), "\")
                         sarCnt = UBound(sAR)
