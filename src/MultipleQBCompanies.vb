@@ -403,8 +403,7 @@ Err_:
 
         End If
         ' With no open company, the user opens one in QuickBooks first, and QBOpen with the
-        ' launch-UI connection attaches to it. A failure leaves through Exit_2, which sets the
-        ' result True.
+        ' launch-UI connection attaches to it. A failure leaves with the result False.
         If Not QBOpened Then
             BarS = "Please close QuickBooks (if opened) then Open the QuickBooks Company to be added as Admin (if authorization is needed)" & vbCrLf & vbCrLf _
             & "YES AFTER QuickBooks is opened and you logged in"
@@ -433,7 +432,7 @@ Err_:
             Else
                 FormMain.lblMsg.Text = "Count not open QuickBooks " & vbCrLf & FormMain.cboCompanyCurr.Text _
                                         & vbCrLf & pOutReason
-                GoTo Exit_2
+                GoTo Exit_
             End If
         End If
         ' Duplicates are found by exact, case-sensitive company name over every slot, including
@@ -568,8 +567,7 @@ Continue_:
         If FnNum > 0 Then FileClose(FnNum)
         BarI = BarI
 Exit_2:
-        ' Exit_2 is reached both after a successful save and from the failed first open, and both
-        ' paths return True.
+        ' Exit_2 is reached only after a successful save.
         QBDAddCompany = True
 Exit_:
         fnDebug("QBD Add Company " & QBDAddCompany & " " & pOutReason & " Company name=" & QBCompanyName & " Ffn=" & QBCompanyFileNameCurr, 5)
