@@ -30,13 +30,15 @@ Partial Friend Class frmMain
             lblMsg.Text = "Opening " & AccntAP
             lblMsg.Refresh()
             ' A file is only checked for existence when mapping is on and both the path and the
-            ' file name are filled in; a missing file ends the routine after the message box.
+            ' file name are filled in; a missing file ends the routine after the message box, with
+            ' the controls enabled again.
             If chkFileMappingEnabled.Checked Then
                 If txtQBPth.Text <> "" Then
                     If txtQBFn.Text <> "" Then
                         QBCompFile = SlashAdd(txtQBPth.Text) & txtQBFn.Text
                         If Not My.Computer.FileSystem.FileExists(QBCompFile) Then
                             retB = MsgBox(AccntAP & " file not found " & QBCompFile)
+                            SetCtls(True)
                             Exit Sub
                         End If
                     End If
