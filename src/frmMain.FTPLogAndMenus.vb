@@ -283,11 +283,10 @@ Partial Friend Class frmMain
 			l = ShellExecute(0, Nothing, newF, Nothing, DordavioTeXEXEPath, SW_SHOWNORMAL)
 			Call DoEvents()
 			Call Sleep(1000)
-			If ErrLog = True Then OpenErrLog("APPEND", True, True, "")
 			
 		End If
 		
-		Exit Sub
+		GoTo mnuHelpSeeLogExit
 		
 		mnuHelpSeeLogErr: 
 		Ern = Err.Number
@@ -314,10 +313,12 @@ Partial Friend Class frmMain
 			MyMsgBox(Msg, MsgBoxStyle.OkOnly, "", Nothing, Nothing)
 			Resume 
 		End If
-		' Every other error is reported as CRITICAL and then falls through to the exit label.
+		' Every other error is reported as CRITICAL and then falls through to the exit label, which
+		' reopens the log as every other way out does.
 		DoErrorsNoReturn(Msg, "CRITICAL" & vbTab & vbTab & vbTab & vbTab & Msg, "YES to continue, NO to terminate", MsgBoxStyle.YesNo, MsgBoxResult.No, False, False, True, True)
 		
 		mnuHelpSeeLogExit: 
+		If ErrLog = True Then OpenErrLog("APPEND", True, True, "")
 		
 	End Sub
 	

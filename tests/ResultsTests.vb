@@ -30,6 +30,28 @@ Public Class ResultsTests
         Return Itm.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text).ToArray()
     End Function
 
+    ''' <summary>Help > See Log with a log the file search does not find (a ";" in its name splits the search pattern) keeps the log open.</summary>
+    <Fact>
+    Public Sub SeeLogThatFindsNoFileKeepsTheLogOpen()
+        Dim FM As frmMain = ProgramStart.Started()
+        Dim WasFFN As String = CommonM.TheErrFFN, WasFn As String = CommonM.TheErrFn
+        CommonM.CloseErrLog()
+        CommonM.TheErrFn = "Err;" & Now.Ticks & ".Log"
+        CommonM.TheErrFFN = OSCommon.ProdPath & CommonM.TheErrFn
+        CommonM.OpenErrLog("APPEND", True, True, "")
+        Try
+            Assert.True(CommonM.ErrLogOpened)
+            FM.mnuHelpSeeLog.PerformClick()
+            Assert.Contains(ProgramStart.Asked, Function(q) q.Contains("No Error log files found"))
+            Assert.True(CommonM.ErrLogOpened)
+        Finally
+            CommonM.CloseErrLog()
+            CommonM.TheErrFn = WasFn
+            CommonM.TheErrFFN = WasFFN
+            CommonM.OpenErrLog("APPEND", True, True, "")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub AddedListRecordsReachTheirPages()
         ProgramStart.Started()
