@@ -144,7 +144,8 @@ TryErr:
     End Function
     ''' <summary>
     ''' If the name is blank, it sets pOutReason to "Blank". Otherwise it closes the current
-    ''' QuickBooks connection.
+    ''' QuickBooks connection and opens the named company, and returns True when it is open and
+    ''' QBInit succeeds.
     ''' </summary>
     Private Function DoMultiCompaniesSwap(ByRef pNewCompanyFn As String, Optional ByRef pOutReason As String = "") As Boolean
         On Error GoTo TryErr
@@ -153,6 +154,9 @@ TryErr:
             pOutReason = "Blank"
         Else
             qbCommon.QBClose("")
+            qbCommon.QBCompFile = pNewCompanyFn
+            DoMultiCompaniesSwap = qbCommon.QBOpen("", qbCommon.QBCompFile, Interop.QBFC13.ENOpenMode.omDontCare, Interop.QBFC13.ENConnectionType.ctLocalQBD, True, pOutReason) _
+                AndAlso FormMain.QBInit(pOutReason)
         End If
 TryExit:
         Me.Refresh()
