@@ -595,8 +595,9 @@ Err_:
         retB = 0
         pOutReason = ""
         FormMain.cboCompanyCurr.Items.Clear()
-        ' The leading blank item shifts the combo by one, so a company at array index n is
-        ' selected as n + 1 below.
+        ' The leading blank item shifts the combo by one, and rows with an empty column B or no
+        ' column C are not listed, so below the open company is selected by its item text, not
+        ' by its array index.
         FormMain.cboCompanyCurr.Items.Add("") ' need a blank
 
         Dim CompsCnt As Integer
@@ -651,13 +652,16 @@ Err_:
             If QBOECurrentNdx + 1 <= FormMain.cboCompanyCurr.Items.Count - 1 Then
                 If QBOpened Then
                     ' The start row is found by company name, then by file name, otherwise 0. From
-                    ' there column B is compared with the open file, ignoring case.
+                    ' there column B is compared with the open file, ignoring case. No match, or a
+                    ' matched row with no item of its text (not listed, or column B in quotes),
+                    ' leaves nothing selected.
                     CPNdx4 = Array.IndexOf(CompaniesQBCodeAR, QBCompanyName)
                     If CPNdx4 < 0 Then
                         CPNdx4 = Array.IndexOf(CompaniesQBFFNAR, QBCompanyFileNameCurr)
                     End If
                     If CPNdx4 < 0 Then CPNdx4 = 0
                     SaK1 = UCase(QBCompanyFileNameCurr)
+                    CPNdx3 = -1
                     For CPNdx4 = CPNdx4 To CompaniesQBFFNAR.Length - 1
                         If SaK1 = UCase(CompaniesQBFFNAR(CPNdx4)) Then
                             CPNdx3 = CPNdx4
@@ -666,7 +670,7 @@ Err_:
                     Next
 
                     If CPNdx3 > -1 Then
-                        FormMain.cboCompanyCurr.SelectedIndex = CPNdx3 + 1
+                        FormMain.cboCompanyCurr.SelectedIndex = FormMain.cboCompanyCurr.Items.IndexOf(CompaniesQBCodeAR(CPNdx3) & CompaniesSepStr & CompaniesQBFFNAR(CPNdx3))
                     End If
                 End If
             End If
