@@ -716,7 +716,8 @@ Err_:
             End If
             ' With no selection, the branch follows retB: Cancel only closes QuickBooks, while Yes
             ' and Abort set a message (Abort also closes) and then call QBOpen. The combo is then
-            ' searched for an item whose whole text equals the opened company name.
+            ' searched for an item whose name, the text before CompaniesSepStr, equals the opened
+            ' company name.
             If QBCompanySelectedFromForm = "" Then
                 If retB = MsgBoxResult.Cancel Then
                     ' bypass comp message , continue
@@ -731,7 +732,7 @@ Err_:
                     FormMain.lblMsg.Refresh()
                     If QBOpen() Then
                         For CPNdx3 = 0 To FormMain.cboCompanyCurr.Items.Count - 1
-                            If QBCompanyName = VB6.GetItemString(FormMain.cboCompanyCurr, CPNdx3) Then
+                            If QBCompanyName = Trim(Split(VB6.GetItemString(FormMain.cboCompanyCurr, CPNdx3), CompaniesSepStr)(0)) Then
                                 FormMain.cboCompanyCurr.SelectedIndex = CPNdx3 ' this fires the comp change index
                                 DoQBDMultiCompanySetup = True
                                 GoTo Exit_2
