@@ -5,9 +5,9 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 ''' <summary>
 ''' The four arrays below are parallel and share one index, with CompaniesNdx counting the loaded
-''' rows. CompaniesFileLoad must fill them before the lookup, setup and remove routines run, because
-''' those index them without loading them. QBDAddCompany is the exception: it forces a load when
-''' they have not been created yet.
+''' rows. CompaniesFileLoad must fill them before the lookup and setup routines run, because
+''' those index them without loading them. QBDAddCompany and DoRemoveQBDCompany are the exceptions:
+''' they force a load when they have not been created yet.
 ''' </summary>
 Module MultipleQBCompanies
     ''' <summary>
@@ -819,9 +819,10 @@ Err_:
         Resume Exit_2
     End Function
     ''' <summary>
-    ''' Returns True when a non-empty company name in the map equals the whole combo text, ignoring
-    ''' case. The arrays, combo and file are left unchanged. A blank combo returns False with a
-    ''' message, and with no error handler, arrays that are Nothing raise the error to the caller.
+    ''' Returns True when a non-empty company name in the map equals the combo text's company name
+    ''' (the part before CompaniesSepStr), ignoring case. Arrays that are Nothing are loaded first,
+    ''' as QBDAddCompany does; the combo and file are left unchanged. A blank combo returns False
+    ''' with a message.
     ''' </summary>
     Public Function DoRemoveQBDCompany(Optional ByRef pOutReason As String = "") As Boolean
         Dim BariI As Integer
@@ -831,9 +832,10 @@ Err_:
             FormMain.lblMsg.Text = "Company is blank"
             Exit Function
         End If
+        If CompaniesIIFFnAR Is Nothing Then CompaniesFileLoad(True, pOutReason)
         For BariI = 0 To CompaniesIIFFnAR.Length - 1
             BarS1 = CompaniesQBCodeAR(BariI)
-            If BarS1 <> "" AndAlso BarS1.ToUpper = FormMain.cboCompanyCurr.Text.ToUpper Then
+            If BarS1 <> "" AndAlso BarS1.ToUpper = Split(FormMain.cboCompanyCurr.Text, CompaniesSepStr)(0).ToUpper Then
                 BarFnd = True
                 Exit For
             End If
