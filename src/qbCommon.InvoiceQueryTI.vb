@@ -220,9 +220,6 @@ SkipError:
 
                 Dim count2 As Integer
                 Dim invNdx As Integer
-                ' count2 counts detail lines across all invoices in this page, not per invoice,
-                ' and it starts again at zero on each page.
-                count2 = 0
                 For invNdx = 0 To invoiceList.Count - 1
                     fnDebug("invndx=" & CStr(invNdx), 5, False, True, True)
                     InvoiceRet = invoiceList.GetAt(invNdx)
@@ -267,6 +264,8 @@ SkipError:
 
                     If InvoiceRet.ORInvoiceLineRetList Is Nothing = False Then
 
+                        ' count2 counts the detail lines of this invoice only.
+                        count2 = 0
                         For iDList = 0 To InvoiceRet.ORInvoiceLineRetList.Count - 1
 
                             If InvoiceRet.ORInvoiceLineRetList.Count <= 0 Or iDList < 0 Then
@@ -299,8 +298,8 @@ SkipError:
 
                             End If
                             count2 = count2 + 1
-                            ' If more than 30000 lines come back in a single page, the program
-                            ' stops completely through End.
+                            ' If one invoice has more than 30000 lines, the program stops
+                            ' completely through End.
                             If count2 > 30000 Then
                                 Msg = "Invoice Query Sub Next Line Loop encountered"
                                 fnDebug(Msg, 5, False, True, True)

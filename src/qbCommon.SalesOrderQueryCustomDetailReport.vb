@@ -202,8 +202,6 @@ Partial Module qbCommon
 
         fnDebug("Sales Order Query Sub count=" & SalesOrderRetList.Count, 5, False, True, True)
 
-        l = 0
-
         For Ordndx = 0 To SalesOrderRetList.Count - 1
             fnDebug("Orderndx=" & Ordndx, 5, False, True, True)
             SalesOrderRet = SalesOrderRetList.GetAt(Ordndx)
@@ -266,6 +264,7 @@ Partial Module qbCommon
 
             If Not (SalesOrderRet.ORSalesOrderLineRetList Is Nothing) Then
 
+                l = 0
                 For m = 0 To SalesOrderRet.ORSalesOrderLineRetList.Count - 1
 
                     If SalesOrderRet.ORSalesOrderLineRetList.Count <= 0 Or m < 0 Then
@@ -297,7 +296,7 @@ Partial Module qbCommon
                     QtyStr = ""
 Line12:
 
-                    ' The counter l runs across all orders in this call. Once more than 30000
+                    ' The counter l counts the lines of this order only. Once more than 30000
                     ' lines have been read, the program is ended with End.
                     l = l + 1
                     If l > 30000 Then
