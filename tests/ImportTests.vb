@@ -429,4 +429,26 @@ Public Class ImportTests
             QBCache.QBCachePth = WasPth
         End Try
     End Sub
+
+    ''' <summary>A query by customer name gives every line of the customer's two invoices of 15001 lines
+    ''' each, more than 30000 in all.</summary>
+    <Fact>
+    Public Sub InvoiceQueryByNameGivesTheLinesOfEveryInvoice()
+        ProgramStart.Started()
+        qbCommon.QBOpen()
+        Dim Rq = qbCommon.QBSessionManager.CreateMsgSetRequest("US", 13, 0), Lines As New Collection
+        Dim Inv As String = "<InvoiceAddRq><InvoiceAdd><CustomerRef><FullName>Long Order Deli</FullName></CustomerRef><ORInvoiceLineAddList>" &
+            String.Concat(Enumerable.Repeat("<ORInvoiceLineAdd><InvoiceLineAdd><Desc>Tin</Desc></InvoiceLineAdd></ORInvoiceLineAdd>", 15001)) & "</ORInvoiceLineAddList></InvoiceAdd></InvoiceAddRq>"
+        Dim Rs = qbCommon.QBSessionManager.DoRequestsFromXMLString("<QBXML><QBXMLMsgsRq><CustomerAddRq><CustomerAdd><Name>Long Order Deli</Name></CustomerAdd></CustomerAddRq>" & Inv & Inv & "</QBXMLMsgsRq></QBXML>").ResponseList
+        Try
+            Assert.True(qbCommon.InvoiceQuerySubTI("Long Order Deli", pColLines:=Lines))
+            Assert.Equal(30002, Lines.Count)
+        Finally
+            For I As Integer = 1 To 2
+                Dim Del = Rq.AppendTxnDelRq()
+                Del.TxnDelType.SetValue(Interop.QBFC13.ENTxnDelType.tdtInvoice) : Del.TxnID.SetValue(Rs.GetAt(I).Detail.TxnID.GetValue())
+            Next
+            qbCommon.QBSessionManager.DoRequests(Rq)
+        End Try
+    End Sub
 End Class
