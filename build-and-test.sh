@@ -20,5 +20,7 @@ rc=${PIPESTATUS[0]}
 set -e
 sed -n 's/.*Total: \([0-9]*\), Errors: [0-9]*, Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3/p' "$out" |
   while read -r t f s; do echo "$((t - f - s)) passed, $f failed, $s skipped"; done
+# A program that ends itself (End) stops the runner with no summary and exit code 0.
+grep -q "Total: " "$out" || rc=1
 rm -f "$out"
 exit "$rc"
